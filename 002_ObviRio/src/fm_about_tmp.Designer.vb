@@ -1,0 +1,2 @@
+Public Class fm_about_tmp
+End Class
