@@ -196,6 +196,10 @@ Public Class LogResult
 End Class
 
 Public Class SesjaProgramu
+    ''' <summary>Kinds of session besides IdWiadomosciEnum, written to the same OperacjaId slot.</summary>
+    Public Enum KategoriaEnum
+        KSeF = 6
+    End Enum
 
     ''' <summary>
     ''' -1 and empty strings mean "not set" in every field.

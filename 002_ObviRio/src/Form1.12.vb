@@ -39,7 +39,7 @@ Partial Public Class Form1
             LogFL.ZapiszLog("Błąd odczytu należności do dodania do wezwań na dzień: " + dt2str(DataWezGen), True)
         End If
         ' The grid is refreshed even after a failed read, but only when running interactively.
-        If pSynchAutomat = False Then UstawDGV(False)
+        If pSynchAutomat = False Then UstawDGV(False, False)
         Return OK
     End Function
 
@@ -59,7 +59,7 @@ Partial Public Class Form1
             If pSynchAutomat = False Then blad("Błąd odczytu dokumentów do dodania faktur/korekt do wysyłki na dzień: " + dt2str(DataFSgen))
             LogFL.ZapiszLog("Błąd odczytu dokumentów do dodania faktur/korekt do wysyłki na dzień: " + dt2str(DataFSgen), True)
         End If
-        If pSynchAutomat = False Then UstawDGV(False)
+        If pSynchAutomat = False Then UstawDGV(False, False)
         Return OK
     End Function
 
@@ -77,7 +77,7 @@ Partial Public Class Form1
             If pSynchAutomat = False Then blad("Błąd odczytu dokumentów do dodania faktur/korekt do wysyłki KSEF na dzień: " + dt2str(DataFSgen))
             LogFL.ZapiszLog("Błąd odczytu dokumentów do dodania faktur/korekt do wysyłki KSEF na dzień: " + dt2str(DataFSgen), True)
         End If
-        If pSynchAutomat = False Then UstawDGV(False)
+        If pSynchAutomat = False Then UstawDGV(False, False)
         Return OK
     End Function
 
@@ -132,11 +132,11 @@ Partial Public Class Form1
         Dim Wzorzec As Integer
 
         'powstaje pobrać wzorzec wezwania  i weźnięc z niego ilość dni
-        Wzorzec = PodajTrescWiadomosci(IdWiadomosciEnum.WezwanieEmail).IdWzorca
+        Wzorzec = PodajTrescWiadomosci(IdWiadomosciEnum.WezwanieEmail, pSynchAutomat).IdWzorca
         ' A negative WzorzecId means the default reminder template. Wzorzec is still kept, because
         ' the sent-log join below uses it.
         If WzorzecId < 0 Then WzorzecId = Wzorzec
-        Dim IloscDni As Integer = PodajTrescWiadomosci(IdWiadomosciEnum.WezwanieEmail, , WzorzecId).IloscDniWez
+        Dim IloscDni As Integer = PodajTrescWiadomosci(IdWiadomosciEnum.WezwanieEmail, pSynchAutomat, WzorzecId).IloscDniWez
         'aby nie dodać dokumentu przenaloznego do wezwania na kilka dni przed uzyskaniem widoczności
         DoDaty = DataWezGen.AddDays(-IloscDni)
         OdDaty = PodajDateWezStart.AddDays(-IloscDni)

@@ -55,6 +55,10 @@ Partial Public Class Form1
 End Class
 
 Public Class KontoEmailKonfiguracja
+    ''' <summary>Program ids under which e-mail accounts are kept (42 is this program's).</summary>
+    Public Enum Grupa
+        WysylkaZakupy = 42
+    End Enum
     Private ReadOnly LSqlConn As SqlClient.SqlConnection = Nothing
     Private ReadOnly LProgramId As Integer = -1
 

@@ -16,7 +16,6 @@ Imports System.Net.NetworkInformation
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private Const Reg_Proj_Update_Url As String = "https://updates.example/dane/AktualneWersje/WysylkaFSNalWez.xml"
 
     Private Sub WyjścieToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles WyjścieToolStripMenuItem.Click
         ' End is called after Close so the whole process stops, not just this form.

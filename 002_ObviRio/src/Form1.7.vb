@@ -404,9 +404,9 @@ Partial Public Class Form1
             Case 0
                 PDFWaterMarkColor = BaseColor.GRAY
             Case 1
-                PDFWaterMarkColor = BaseColor.LIGHT_GRAY
+                PDFWaterMarkColor = BaseColor.LightGray
             Case 2
-                PDFWaterMarkColor = BaseColor.DARK_GRAY
+                PDFWaterMarkColor = BaseColor.DarkGray
             Case 3
                 PDFWaterMarkColor = BaseColor.BLACK
             Case 4

@@ -10,8 +10,6 @@ Partial Public Class Form1
 
 #Region "Definicje zmiennych"
 
-    Private Shared oSGT As InsERT.Subiekt
-    Private Shared oNav As InsERT.Navireo
 
 #End Region
 

@@ -22,7 +22,7 @@ Public Class fm_KreatorWyboruKh
 
   Private Sub lk_Tw_Poj_Lista_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lk_Tw_Poj_Lista.LinkClicked
     Dim opisNazwy As String = ""
-    Dim ld As List(Of GT_TwList.StrTwResult) = GT_TwList.GTTwListInit(Me, Form1.Myconn.SqlConn, GT_TwList.RodzajTowarowEnum.Klasyfikacja_Coi + GT_TwList.RodzajTowarowEnum.Uslugi, False, True, True, True, True, True, "", LWybraneTw, "RalsaZaTwLista", "")
+    Dim ld As List(Of GT_TwList.StrTwResult) = GT_TwList.GTTwListInit(Me, Form1.Myconn.SqlConn, GT_TwList.RodzajTowarowEnum.Towar + GT_TwList.RodzajTowarowEnum.Usługa, False, True, True, True, True, True, "", LWybraneTw, "RalsaZaTwLista", "")
     If ld.Count > 0 Then
       lk_Tw_Poj_Lista.Text = "Wybrano towarów: " + (ld.Count).ToString
       ' A new pick replaces the old list; an empty pick clears it, so no product filter is

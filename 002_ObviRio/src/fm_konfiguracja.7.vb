@@ -101,7 +101,7 @@ Partial Public Class fm_konfiguracja
         If sql_Select(Form1.Myconn.SqlConn, True, dt, ssql, "Bład odczytu Faktury", Nothing, 1500, Nothing) Then
             If dt.Rows.Count > 0 Then
                 ' dt.Select("1=1") hands over every row of the result as an array.
-                ErrMess = Form1.WysylkaPotwierdzenia(False, "", dt.Select("1=1"), Form1.IdWiadomosciEnum.Wiad_Faktura, Date.Now, Dane, Temat, baz_wiad.EmailOd, baz_wiad.SMTPServer, baz_wiad.SMTPLogin, Wspolne_RALSAZA.PassDeCode(baz_wiad.SMTPHaslo), baz_wiad.SMTPPort, tx_email_alert.Text, True, "", baz_wiad.SMTPSSL, -1, True, -2, Nothing, baz_wiad.OAuth2)
+                ErrMess = Form1.WysylkaPotwierdzenia(False, "", dt.Select("1=1"), Form1.IdWiadomosciEnum.InfoFS, Date.Now, Dane, Temat, baz_wiad.EmailOd, baz_wiad.SMTPServer, baz_wiad.SMTPLogin, Wspolne_RALSAZA.PassDeCode(baz_wiad.SMTPHaslo), baz_wiad.SMTPPort, tx_email_alert.Text, True, "", baz_wiad.SMTPSSL, -1, True, -2, Nothing, baz_wiad.OAuth2)
                 Cursor = Cursors.Default
                 ' An empty error text means the send succeeded.
                 If ErrMess.Trim.Length = 0 Then
@@ -183,7 +183,7 @@ Partial Public Class fm_konfiguracja
                 "'' as Email, CAST (0 as money) as Ilosc, NULL as eml_Opis, CAST (20000 as money) as MaxKredyt, CAST (0 as bit) as eml_OpisJest, CAST ('' as nvarchar) as DokumZK FROM dbo.pd__Podmiot LEFT JOIN (SELECT TOP 1 J.* FROM dbo.adr__Ewid J INNER JOIN dbo.kh__kontrahent K ON (J.adr_IdObiektu=K.kh_id AND J.adr_TypAdresu=1)) A ON 1=1"
         If sql_Select(Form1.Myconn.SqlConn, True, dt, SQLTest, "Bład odczytu dokumentu próbnego", Nothing, 1500, Nothing) Then
             If dt.Rows.Count > 0 Then
-                ErrMess = Form1.WysylkaPotwierdzenia(False, "", dt.Select("1=1"), Form1.IdWiadomosciEnum.Wiad_Naleznosc, Date.Now, Opis, Temat, baz_wiad.EmailOd, baz_wiad.SMTPServer, baz_wiad.SMTPLogin, Wspolne_RALSAZA.PassDeCode(baz_wiad.SMTPHaslo), baz_wiad.SMTPPort, tx_email_alert.Text, True, "", baz_wiad.SMTPSSL, -1, True, -2, Nothing, baz_wiad.OAuth2)
+                ErrMess = Form1.WysylkaPotwierdzenia(False, "", dt.Select("1=1"), Form1.IdWiadomosciEnum.InfoNal, Date.Now, Opis, Temat, baz_wiad.EmailOd, baz_wiad.SMTPServer, baz_wiad.SMTPLogin, Wspolne_RALSAZA.PassDeCode(baz_wiad.SMTPHaslo), baz_wiad.SMTPPort, tx_email_alert.Text, True, "", baz_wiad.SMTPSSL, -1, True, -2, Nothing, baz_wiad.OAuth2)
                 Cursor = Cursors.Default
                 If ErrMess.Trim.Length = 0 Then
                     info("Wysłano powiadomienie poprawnie")
@@ -258,7 +258,7 @@ Partial Public Class fm_konfiguracja
             If dt.Rows.Count > 0 Then
                 ' Only the payment-demand test passes the template's second body, htm_Dane2. The
                 ' other two tests pass an empty string here.
-                ErrMess = Form1.WysylkaPotwierdzenia(False, "", dt.Select("1=1"), Form1.IdWiadomosciEnum.wiad_WezwanieDoZaplaty, Date.Now, Opis, Temat, baz_wiad.EmailOd, baz_wiad.SMTPServer, baz_wiad.SMTPLogin, Wspolne_RALSAZA.PassDeCode(baz_wiad.SMTPHaslo), baz_wiad.SMTPPort, tx_email_alert.Text, True, Dane2, baz_wiad.SMTPSSL, -1, True, -2, Nothing, baz_wiad.OAuth2)
+                ErrMess = Form1.WysylkaPotwierdzenia(False, "", dt.Select("1=1"), Form1.IdWiadomosciEnum.WezwanieEmail, Date.Now, Opis, Temat, baz_wiad.EmailOd, baz_wiad.SMTPServer, baz_wiad.SMTPLogin, Wspolne_RALSAZA.PassDeCode(baz_wiad.SMTPHaslo), baz_wiad.SMTPPort, tx_email_alert.Text, True, Dane2, baz_wiad.SMTPSSL, -1, True, -2, Nothing, baz_wiad.OAuth2)
                 If ErrMess.Trim.Length = 0 Then
                     info("Wysłano powiadomienie poprawnie")
                 Else

@@ -1,3 +1,4 @@
+Imports ObviRio.Form1
 Partial Public Class fm_konfiguracja
     Inherits System.Windows.Forms.Form
 

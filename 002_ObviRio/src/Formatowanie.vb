@@ -1,0 +1,5 @@
+Public Class Formatowanie
+    Public Shared Function LiczbaSlownie(Liczba As Integer) As String
+        Return ""
+    End Function
+End Class
