@@ -17,8 +17,14 @@ Public Class OAuth2Helper
     Private Shared ReadOnly M365Zakresy As String() = {"https://outlook.office.com/SMTP.Send"}
     Private Const CzasOczekiwaniaSek As Integer = 180
 
-    ''' <summary>Opens the sign-in page; the system browser unless replaced.</summary>
-    Public Shared OtworzPrzegladarke As Action(Of String) = Sub(Url) Process.Start(New ProcessStartInfo(Url) With {.UseShellExecute = True})
+    ''' <summary>Opens the sign-in page; the system browser unless replaced (xdg-open where the shell can't open a URL, as under Mono).</summary>
+    Public Shared OtworzPrzegladarke As Action(Of String) = Sub(Url)
+                                                                Try
+                                                                    Process.Start(New ProcessStartInfo(Url) With {.UseShellExecute = True})
+                                                                Catch ex As ComponentModel.Win32Exception
+                                                                    Process.Start("xdg-open", """" & Url & """")
+                                                                End Try
+                                                            End Sub
 
     Private LSqlConn As SqlConnection = Nothing
     Private LKonfId As Integer = -1

@@ -1,4 +1,5 @@
 Imports System.Net.Http
+Imports System.Windows.Forms
 
 ''' <summary>
 ''' OAuth2Helper against the sign-in stand-in (stubs/OAuthStandIn), started in-process. No browser:
@@ -102,5 +103,46 @@ Public Class OAuthTests
         Assert.Equal(nowy, ke3.oAuth2TokenAccess)
         Assert.True(ke3.oAuth2TokenWaznosc > Date.Now.AddMinutes(50))
         Wspolne_RALSAZA.sql_Exec(Form1.Myconn.SqlConn, True, "DELETE FROM dbo.ralsaza_konfiguracja WHERE konf_id=@id", Nothing, Nothing, New SqlClient.SqlParameter() {New SqlClient.SqlParameter("@id", ke3.EmailKonfId)})
+    End Sub
+    Private Shared Function Kontrolka(Of T As Control)(fm As Form, Nazwa As String) As T
+        Return CType(fm.Controls.Find(Nazwa, True)(0), T)
+    End Function
+
+    <Fact>
+    Public Sub OknoKonta_PrzyciskGoogleUstawiaKontoOAuth()
+        Using fm As New fm_KonfigEmail
+            fm.Show()
+            Kontrolka(Of Button)(fm, "bt_GoogleOAuth2").PerformClick()
+            Assert.Equal("Użytkownik Testowy <uzytkownik@example.com>", Kontrolka(Of TextBox)(fm, "tx_email_od").Text)
+            Assert.Equal("uzytkownik@example.com", Kontrolka(Of TextBox)(fm, "tx_smtp_login").Text)
+            Assert.Equal("smtp.gmail.com", Kontrolka(Of TextBox)(fm, "tx_smtp_server").Text)
+            Assert.StartsWith("oAuth2: GMAIL/Google, Ważność autoryzacji do: ", Kontrolka(Of Label)(fm, "lb_oAuth2").Text)
+            fm.Close()
+        End Using
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub OknoKonta_KontoGoogleZapisaneIOtwarteDoPoprawy()
+        TestDb.Polacz()
+        Dim ke As New KontoEmailKonfiguracja(Form1.Myconn.SqlConn, 42)
+        Dim przed As Integer = ke.LiczbaSkonfigurowanychKontEmail()
+        Using fm As New fm_KonfigEmail
+            fm.Show()
+            Kontrolka(Of Button)(fm, "bt_GoogleOAuth2").PerformClick()
+            Kontrolka(Of TextBox)(fm, "tx_smtp_server").Text = "127.0.0.1"
+            Kontrolka(Of Button)(fm, "bt_OK").PerformClick()
+            Assert.Equal(1, fm.WynikDodawaniaKonta)
+        End Using
+        Assert.Equal(przed + 1, ke.LiczbaSkonfigurowanychKontEmail())
+        Dim id As Integer = -1
+        Wspolne_RALSAZA.sql_Select_Value(Form1.Myconn.SqlConn, True, id, "SELECT max(konf_konfId) AS M FROM dbo.ralsaza_konfiguracja WHERE konf_prgId=42 AND konf_int1=1974", "M", Nothing, Nothing, 1500, Nothing)
+        Using fm As New fm_KonfigEmail
+            fm.KonfiguracjaId = id
+            fm.Show()
+            Assert.Equal("127.0.0.1", Kontrolka(Of TextBox)(fm, "tx_smtp_server").Text)
+            Assert.StartsWith("oAuth2: GMAIL/Google, Ważność autoryzacji do: ", Kontrolka(Of Label)(fm, "lb_oAuth2").Text)
+            fm.Close()
+        End Using
+        Wspolne_RALSAZA.sql_Exec(Form1.Myconn.SqlConn, True, "DELETE FROM dbo.ralsaza_konfiguracja WHERE konf_prgId=42 AND konf_konfId=@id", Nothing, Nothing, New SqlClient.SqlParameter() {New SqlClient.SqlParameter("@id", id)})
     End Sub
 End Class
