@@ -76,15 +76,17 @@ Namespace JR.Utils.GUI.Forms                           ' = ObviRio.JR.Utils.GUI.
             Dim Tekst As New RichTextBox With {.ReadOnly = True, .BorderStyle = BorderStyle.None, .BackColor = SystemColors.Control, .Dock = DockStyle.Fill,
                                                 .ScrollBars = RichTextBoxScrollBars.Vertical, .TabStop = False, .DetectUrls = False, .WordWrap = True}
             Dim Zwykla As Font = Tekst.Font
+            Tekst.CreateControl()
             For Each f In PodzielZnaczniki(If(text, "").Replace(vbCrLf, vbLf))
-                Tekst.SelectionStart = Tekst.TextLength
-                Tekst.SelectionLength = 0
+                ' The run is appended first and formatted as a selection (this also works on Mono).
+                Dim Poczatek As Integer = Tekst.TextLength
+                Tekst.AppendText(f.Tekst)
+                Tekst.Select(Poczatek, Tekst.TextLength - Poczatek)
                 Tekst.SelectionFont = New Font(Zwykla, If(f.Pogrubiony, FontStyle.Bold, FontStyle.Regular))
                 Tekst.SelectionColor = If(f.Czerwony, Color.Red, SystemColors.ControlText)
                 Tekst.SelectionAlignment = If(f.Wysrodkowany, HorizontalAlignment.Center, HorizontalAlignment.Left)
-                Tekst.SelectedText = f.Tekst
             Next
-            Tekst.SelectionStart = 0
+            Tekst.Select(0, 0)
 
             ' Size from the longest line and the number of lines, within most of the screen.
             Dim Ekran As Rectangle = Screen.PrimaryScreen.WorkingArea

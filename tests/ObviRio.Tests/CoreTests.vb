@@ -154,7 +154,12 @@ Public Class CoreTests
     <Fact>
     Public Sub WyborDaty_EveryPeriodRestoredFromRegistryIsAcceptedAtStart()
         ' Form1_Load keeps 0-7, 11 and 12 from "LogOkres" and turns the rest into 7.
+        Dim Gotowe = {enumWyborDatyOkresy.Nieokreslony, enumWyborDatyOkresy.BiezacyDzien, enumWyborDatyOkresy.BiezacyTydzien, enumWyborDatyOkresy.BiezacyMiesiac,
+                      enumWyborDatyOkresy.PoprzedniMiesiac, enumWyborDatyOkresy.BiezacyKwartal, enumWyborDatyOkresy.BiezacyRok,
+                      enumWyborDatyOkresy.Ostatnie7Dni, enumWyborDatyOkresy.Ostatnie30Dni, enumWyborDatyOkresy.Ostatnie60Dni}
         For Each Zapisany In {0, 1, 2, 3, 4, 5, 6, 7, 11, 12}
+            ' Checked first: Init shows an error box for any other kind.
+            Assert.Contains(CType(Zapisany, enumWyborDatyOkresy), Gotowe)
             Dim Okres As New GT_WyborDaty
             Using Link As New LinkLabel
                 Assert.True(Okres.Init(Link, CType(Zapisany, enumWyborDatyOkresy)), "okres " & Zapisany)
