@@ -684,10 +684,10 @@ INSERT INTO sl_Waluta (wl_Id, wl_Symbol, wl_Nazwa, wl_LiczbaJednostek, wl_Aktywn
 INSERT INTO sl_Magazyn (mag_Id, mag_Symbol, mag_Nazwa, mag_Opis, mag_Glowny, mag_Status) VALUES (1, 'MAG', 'Magazyn główny', '', 1, 1);
 
 -- The operator (login name "Kowalski Jan": surname then first name). uz_Haslo holds the
--- password as the host's password encoding stores it; the program's stand-in for that
--- encoding (Szyfruj) is plain for now, so this is the plain password 'demo'.
+-- password as the host's password encoding stores it (see GT_DekodujHaslo and the stand-in
+-- InsERT.Dodatki.Szyfruj): here the password 'demo'.
 INSERT INTO pd_Uzytkownik (uz_Id, uz_Nazwisko, uz_Imie, uz_Identyfikator, uz_Haslo, uz_IdKasy, uz_IdMagazynu, uz_Status)
-  VALUES (1, 'Kowalski', 'Jan', 'JK', 'demo', NULL, 1, 1);
+  VALUES (1, 'Kowalski', 'Jan', 'JK', '004F005900200031', NULL, 1, 1);
 -- The operator's employee address (type 15); the collection code reads its adr_Id.
 INSERT INTO adr__Ewid (adr_Id, adr_IdObiektu, adr_TypAdresu, adr_Symbol, adr_Nazwa, adr_NazwaPelna)
   VALUES (2, 1, 15, 'JK', 'Kowalski Jan', 'Jan Kowalski');
