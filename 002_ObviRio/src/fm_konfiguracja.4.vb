@@ -46,7 +46,7 @@ Partial Public Class fm_konfiguracja
             Exit Sub
         End If
 
-        If CmbZipFS.CzekaNaWybor Then
+        If CmbFSEmail.CzekaNaWybor Then
             tbc.SelectTab(tb_FS)
             TipShowUni(lk_FS_Email, ToolTip1, "Nie wybrane konto Email", True, 1.5D)
             Exit Sub
@@ -61,7 +61,7 @@ Partial Public Class fm_konfiguracja
             TipShowUni(lk_Wez_Email, ToolTip1, "Nie wybrane konto Email", True, 1.5D)
             Exit Sub
         End If
-        If CmbZipMail.CzekaNaWybor Then
+        If CmbMailEmail.CzekaNaWybor Then
             tbc.SelectTab(tb_Mailing)
             TipShowUni(lk_Mail_Email, ToolTip1, "Nie wybrane konto Email", True, 1.5D)
             Exit Sub
@@ -240,10 +240,10 @@ Partial Public Class fm_konfiguracja
             TipShowUni(cmb_FS_wz_PAI, ToolTip1, "Wybierz wzorzec", True, 1.5D)
             Exit Sub
         End If
-        If Form1.IsGarlara AndAlso String.IsNullOrEmpty(tx_torvador_KodDostawcy.Text) Then
+        If Form1.IsGarlara AndAlso String.IsNullOrEmpty(tx_kghm_KodDostawcy.Text) Then
             tbc.SelectTab(tb_FS2)
-            tbc_fs2_Pliki.SelectTab(tb2_torvador)
-            TipShowUni(tx_torvador_KodDostawcy, ToolTip1, "Wpisz kod dostawcy TORVADOR", True, 1.5D)
+            tbc_fs2_Pliki.SelectTab(tb2_kghm)
+            TipShowUni(tx_kghm_KodDostawcy, ToolTip1, "Wpisz kod dostawcy KGHM", True, 1.5D)
             Exit Sub
         End If
         If ch_FS_wz_WZ.Checked AndAlso DicWZ.SelectedIndex < 0 Then
@@ -324,9 +324,8 @@ Partial Public Class fm_konfiguracja
             .VStrL10 = OpcUzKonfig.ZaznaczoneIdStrToSplit
             .VInt1 = CmbFSEmail.WybraneId
             If ch_Ogolne_PoleWlasneKh_Brak_Zgody.Checked Then
-                ' Stores the field's IDPola, not its list index. The list position is looked up in
-                ' Form1.KhPolaWlasne, so that list must be in the same order as the combo.
-                .VInt2 = Form1.KhPolaWlasne(cmb_Ogolne_PoleWlasneKh_Brak_Zgody.SelectedIndex).IDPola
+                ' Stores the field's IDPola, not its list index.
+                .VInt2 = DicKhPwBrakZgody.SelectedId
             Else
                 ' -1100 marks "no field". The matching slots in konfFS.VInt6 and konfMailing.VInt2
                 ' use -1110 instead, so keep each value as it is.
@@ -611,10 +610,10 @@ Partial Public Class fm_konfiguracja
 
             .VBool1 = ch_Nal_NieWysylajKFS.Checked
             .VBool2 = ch_Mail_EmailGlowny.Checked
-            .VBool3 = ch_torvador_PDF.Checked
+            .VBool3 = ch_kghm_PDF.Checked
             ' On a GTWersja below 7100 this is always stored as False, whatever the box shows.
             .VBool4 = Form1.Myconn.GTWersja >= 7100 AndAlso ch_FS_KSEF.Checked
-            .VBool6 = ch_torvador_PozZam.Checked
+            .VBool6 = ch_kghm_PozZam.Checked
             .VBool7 = ch_FS_NrFakturyPlik.Checked
 
             If ch_Mail_Kopia_email.Checked Then
@@ -625,7 +624,7 @@ Partial Public Class fm_konfiguracja
 
             ' Saved even when IsGarlara is off. The check above requires it only when IsGarlara
             ' is on.
-            .VStr5 = tx_torvador_KodDostawcy.Text.Trim
+            .VStr5 = tx_kghm_KodDostawcy.Text.Trim
             If ch_Mail_zapisz_html_pdf.Checked Then
                 .VStr6 = tx_Mail_zapisz_html_pdf.Text
             Else

@@ -160,8 +160,8 @@ Partial Public Class fm_konfiguracja
 
         ch_Nal_NieWysylajKFS.Checked = Form1.konfMailing.VBool1
 
-        ch_torvador_PDF.Checked = Form1.konfMailing.VBool3
-        ch_torvador_PozZam.Checked = Form1.konfMailing.VBool6
+        ch_kghm_PDF.Checked = Form1.konfMailing.VBool3
+        ch_kghm_PozZam.Checked = Form1.konfMailing.VBool6
         ch_FS_NrFakturyPlik.Checked = Form1.konfMailing.VBool7
         ' KSeF e-mailing can be on only from GT version 7100 upward. Below that version the stored
         ' VBool4 is ignored and the box is shown unchecked and disabled.
@@ -644,7 +644,7 @@ Partial Public Class fm_konfiguracja
             tx_Mail_Kopia_email.Text = Form1.konfMailing.VStr1.Trim()
         End If
 
-        tx_torvador_KodDostawcy.Text = Form1.konfMailing.VStr5
+        tx_kghm_KodDostawcy.Text = Form1.konfMailing.VStr5
 
         ReloadKontaEmail()
 
@@ -656,8 +656,8 @@ Partial Public Class fm_konfiguracja
             HideTabPage(Me.tb_Nal)
             HideTabPage(Me.tb_Wez)
 
-            ch_torvador_PDF.Visible = True
-            ch_torvador_PozZam.Visible = True
+            ch_kghm_PDF.Visible = True
+            ch_kghm_PozZam.Visible = True
 
             ch_FS_wz_FSzal.Visible = False
             lb_FS_wz_FSzal.Visible = False
@@ -699,8 +699,8 @@ Partial Public Class fm_konfiguracja
             ch_Wez_PoleWlasne_Email.Checked = False
         Else
             HideTabPage(Me.tb_FS2)
-            ch_torvador_PDF.Visible = False
-            ch_torvador_PozZam.Visible = False
+            ch_kghm_PDF.Visible = False
+            ch_kghm_PozZam.Visible = False
         End If
 
         tx_KSEF_email_blad.Text = Form1.konfKsef.VStr1

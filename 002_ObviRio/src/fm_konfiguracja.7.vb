@@ -16,6 +16,20 @@ Partial Public Class fm_konfiguracja
         ReloadPolaWlasneKonfig()
     End Sub
 
+    Private Sub bt_Ogolne_zgoda_dla_wszystkich_Click(sender As Object, e As EventArgs) Handles bt_Ogolne_zgoda_dla_wszystkich.Click
+        If MsgBox("Przyznać zgodę na wysyłkę E-maili wszystkim kontrahentom, którzy jej nie mają ?", vbYesNo + vbDefaultButton2, "Pytanie") = vbYes Then
+            If NadajZgodeEmailWszystkim() Then TipShowUni(bt_Ogolne_zgoda_dla_wszystkich, ToolTip1, "Gotowe", True, 1.5D)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Sets kh_ZgodaEMail, the consent column the send filters read, for every contractor that
+    ''' lacks it. GT's own consent register (kh_Zgody) is left as it is.
+    ''' </summary>
+    Friend Shared Function NadajZgodeEmailWszystkim() As Boolean
+        Return sql_Exec(Form1.Myconn.SqlConn, True, "UPDATE dbo.kh__Kontrahent SET kh_ZgodaEMail=@Zgoda WHERE ISNULL(kh_ZgodaEMail,0)<>@Zgoda", "Błąd nadawania zgody na wysyłkę E-maili", Nothing, New SqlClient.SqlParameter() {New SqlClient.SqlParameter("@Zgoda", True)}, 1500)
+    End Function
+
     ''' <summary>
     ''' Returns -1 when nothing is selected. With several rows selected, the value comes from the
     ''' last row enumerated.
@@ -345,6 +359,21 @@ Partial Public Class fm_konfiguracja
     Private Sub ch_FS_wz_FS_CheckedChanged(sender As Object, e As EventArgs) Handles ch_FS_wz_FS.CheckedChanged
         cmb_FS_wz_FS.Enabled = ch_FS_wz_FS.Checked
         lb_FS_wz_FS.Visible = Not ch_FS_wz_FS.Checked
+    End Sub
+
+    Private Sub ch_FS_wz_KFS_CheckedChanged(sender As Object, e As EventArgs) Handles ch_FS_wz_KFS.CheckedChanged
+        cmb_FS_wz_KFS.Enabled = ch_FS_wz_KFS.Checked
+        lb_FS_wz_KFS.Visible = Not ch_FS_wz_KFS.Checked
+    End Sub
+
+    Private Sub ch_FS_wz_FSzal_CheckedChanged(sender As Object, e As EventArgs) Handles ch_FS_wz_FSzal.CheckedChanged
+        cmb_FS_wz_FSzal.Enabled = ch_FS_wz_FSzal.Checked
+        lb_FS_wz_FSzal.Visible = Not ch_FS_wz_FSzal.Checked
+    End Sub
+
+    Private Sub ch_FS_wz_FS_zalN_CheckedChanged(sender As Object, e As EventArgs) Handles ch_FS_wz_FS_zalN.CheckedChanged
+        cmb_FS_wz_FS_zalN.Enabled = ch_FS_wz_FS_zalN.Checked
+        lb_FS_wz_FS_zalN.Visible = Not ch_FS_wz_FS_zalN.Checked
     End Sub
 
     Private Sub ch_Wez_zpisz_html_pdf_CheckedChanged(sender As Object, e As EventArgs) Handles ch_Wez_zapisz_html_pdf.CheckedChanged

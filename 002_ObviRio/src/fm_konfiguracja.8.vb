@@ -7,6 +7,10 @@ Partial Public Class fm_konfiguracja
         lk_Nal_Cecha_Wysji_Nal_Tekst.Enabled = ch_Nal_Cecha_Wysji_Nal.Checked
     End Sub
 
+    Private Sub ch_FS_Cecha_Wysji_FS_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ch_FS_Cecha_Wysji_FS.CheckedChanged
+        cmb_FS_Cecha_Wysji_FS.Enabled = ch_FS_Cecha_Wysji_FS.Checked
+    End Sub
+
     Private Sub bt_Nal_zpisz_html_pdf_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bt_Nal_zapisz_html_pdf.Click
         Call WybierzKatalog(tx_Nal_zapisz_html_pdf)
     End Sub
@@ -45,6 +49,10 @@ Partial Public Class fm_konfiguracja
 
     Private Sub ch_Wezl_Kopia_email_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ch_Wez_Kopia_email.CheckedChanged
         tx_Wez_Kopia_email.Enabled = ch_Wez_Kopia_email.Checked
+    End Sub
+
+    Private Sub ch_FS_Kopia_email_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ch_FS_Kopia_email.CheckedChanged
+        tx_FS_Kopia_email.Enabled = ch_FS_Kopia_email.Checked
     End Sub
 
     Private Sub ch_Wez_Cecha_Wysji_Wez_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ch_Wez_Cecha_Wysji_Wez.CheckedChanged
@@ -427,6 +435,12 @@ Partial Public Class fm_konfiguracja
         cmb_Personel.Enabled = ch_Personel.Checked
     End Sub
 
+    Private Sub ch_Ogolne_PoleWlasneKh_Brak_Zgody_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ch_Ogolne_PoleWlasneKh_Brak_Zgody.CheckedChanged
+        cmb_Ogolne_PoleWlasneKh_Brak_Zgody.Enabled = ch_Ogolne_PoleWlasneKh_Brak_Zgody.Checked
+        cmb_Ogolne_PoleWlasneKh_Brak_Zgody_Wartosc.Enabled = ch_Ogolne_PoleWlasneKh_Brak_Zgody.Checked
+        lb_Ogolne_PoleWlasneKh_Brak_Zgody.Enabled = ch_Ogolne_PoleWlasneKh_Brak_Zgody.Checked
+    End Sub
+
     Private Sub ch_Wez_RachBank_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ch_Wez_RachBank.CheckedChanged
         cmb_Wez_RachBank.Enabled = ch_Wez_RachBank.Checked
     End Sub
@@ -435,6 +449,10 @@ Partial Public Class fm_konfiguracja
     Private Sub bt_FS_Popraw_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bt_FS_Popraw.Click
         Call PoprawWzorzecGrid(dgv_dok_FS, ToolTip1, bt_FS_Popraw)
         Call UstawDGVWzorec(dgv_dok_FS, DTFSWzorzecEmail, IdWiadomosciEnum.InfoFS)
+    End Sub
+
+    Private Sub dgv_dok_FS_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgv_dok_FS.CellDoubleClick
+        If e.RowIndex >= 0 Then bt_FS_Popraw_Click(Nothing, Nothing)
     End Sub
 
     ''' <summary>

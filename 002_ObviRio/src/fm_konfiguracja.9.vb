@@ -16,6 +16,12 @@ Partial Public Class fm_konfiguracja
         PoprawWzorzecGridWez(dgv_dok_Wez, ToolTip1, bt_Wez_Popraw)
         UstawDGVWzorec(dgv_dok_Wez, DTWezWzorzecEmail, Form1.IdWiadomosciEnum.WezwanieEmail)
     End Sub
+    Private Sub dgv_dok_Nal_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgv_dok_Nal.CellDoubleClick
+        If e.RowIndex >= 0 Then bt_Nal_Popraw_Click(Nothing, Nothing)
+    End Sub
+    Private Sub dgv_dok_Wez_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgv_dok_Wez.CellDoubleClick
+        If e.RowIndex >= 0 Then bt_Wez_Popraw_Click(Nothing, Nothing)
+    End Sub
 
     Private Sub bt_Nal_Usun_Click(sender As Object, e As EventArgs) Handles bt_Nal_Usun.Click
         ' The grid is rebuilt after the removal so the deleted template no longer shows.
@@ -37,6 +43,9 @@ Partial Public Class fm_konfiguracja
     Private Sub bt_Mail_Popraw_Click(sender As Object, e As EventArgs) Handles bt_Mail_Popraw.Click
         PoprawWzorzecGrid(dgv_dok_Mail, ToolTip1, bt_Mail_Popraw)
         UstawDGVWzorec(dgv_dok_Mail, DTMailWzorzecEmail, Form1.IdWiadomosciEnum.Mailing)
+    End Sub
+    Private Sub dgv_dok_Mail_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgv_dok_Mail.CellDoubleClick
+        If e.RowIndex >= 0 Then bt_Mail_Popraw_Click(Nothing, Nothing)
     End Sub
     Private Sub bt_Mail_Usun_Click(sender As Object, e As EventArgs) Handles bt_Mail_Usun.Click
         UsunWzorzecZGrid(dgv_dok_Mail)
@@ -82,6 +91,21 @@ Partial Public Class fm_konfiguracja
         Next
         If Htm_Id < 0 Then
             Wspolne_RALSAZA.TipShowUni(bt_Nal_PodgladHTML, ToolTip1, "Nie wybrano wzorca", True)
+            Return
+        End If
+
+        PodgladDokum(Html_Zrodlo)
+    End Sub
+
+    Private Sub bt_FS_PodgladHTML_Click(sender As Object, e As EventArgs) Handles bt_FS_PodgladHTML.Click
+        Dim Htm_Id As Integer = -1
+        Dim Html_Zrodlo As String = ""
+        For Each Row As DataGridViewRow In dgv_dok_FS.SelectedRows
+            Htm_Id = Row.Cells("htm_id").Value
+            Html_Zrodlo = Row.Cells("htm_Dane").Value
+        Next
+        If Htm_Id < 0 Then
+            Wspolne_RALSAZA.TipShowUni(bt_FS_PodgladHTML, ToolTip1, "Nie wybrano wzorca", True)
             Return
         End If
 
@@ -346,6 +370,14 @@ Partial Public Class fm_konfiguracja
     Private Sub bt_Wez_WZ_reguly_Click(sender As Object, e As EventArgs) Handles bt_Wez_WZ_reguly.Click
         Dim fm As New fm_WzorceWydruku
         fm.RodzajWzorca = 3
+        fm.ShowDialog(Me)
+        fm.Close()
+        fm.Dispose()
+    End Sub
+    Private Sub bt_fs_wz_reguly_Click(sender As Object, e As EventArgs) Handles bt_fs_wz_reguly.Click
+        Dim fm As New fm_WzorceWydruku
+        ' 1 is the sales-document mode: the rules choose a print template as well.
+        fm.RodzajWzorca = 1
         fm.ShowDialog(Me)
         fm.Close()
         fm.Dispose()
