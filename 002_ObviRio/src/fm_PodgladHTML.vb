@@ -139,7 +139,7 @@ Public Class fm_PodgladHTML
             Next
         End If
         dgvFile.DataSource = DtFl
-        dgvFile.Columns("ID").Visible = False
+        dgvFile.Columns("Id").Visible = False
         dgvFile.Columns("File").Visible = True
 
         If TylkoPliki Then
@@ -173,12 +173,16 @@ Public Class fm_PodgladHTML
         ' Assigning DocumentText first gives the control a document, so OpenNew and Write can
         ' replace its content with sOpis.
         ie_web.DocumentText = "0"
-        ie_web.Document.OpenNew(True)
-        ie_web.Document.Write(sOpis)
+        ' A WebBrowser without an HTML engine (Mono) gives no document: doc stays Nothing, the
+        ' editing commands find nothing to act on and sOpis is kept as it came.
+        If ie_web.Document IsNot Nothing Then
+            ie_web.Document.OpenNew(True)
+            ie_web.Document.Write(sOpis)
 
-        ' Every state query and ReadyState uses doc, so none of them can work before this
-        ' assignment.
-        doc = CType(ie_web.Document.DomDocument, mshtml.IHTMLDocument2)
+            ' Every state query and ReadyState uses doc, so none of them can work before this
+            ' assignment.
+            doc = CType(ie_web.Document.DomDocument, mshtml.IHTMLDocument2)
+        End If
         If Edit Then
             Me.lb_txt.Visible = True
             Me.lb_txt2.Visible = True
@@ -188,7 +192,7 @@ Public Class fm_PodgladHTML
             Me.bt_Anuluj.Visible = True
             Me.bt_Anuluj.Text = "&Anuluj"
             ' Makes the body editable.
-            doc.designMode = "On"
+            If doc IsNot Nothing Then doc.designMode = "On"
             If DodajTagi Then
                 LoadTagMnu()
                 ie_web.ContextMenuStrip = MnuTag
@@ -206,7 +210,7 @@ Public Class fm_PodgladHTML
             Me.bt_Anuluj.Visible = True
             Me.bt_Anuluj.Text = "&Zamknij"
             ie_web.ContextMenu = Nothing
-            doc.designMode = "Off"
+            If doc IsNot Nothing Then doc.designMode = "Off"
             Me.Text = "Podgląd Wiadomości"
             bt_PlikDodaj.Visible = False
             bt_PlikUsun.Visible = False
@@ -579,7 +583,7 @@ Public Class fm_PodgladHTML
             sFileList = ""
         End If
         ' Takes the full DocumentText, including the html and body markup.
-        sOpis = ie_web.DocumentText
+        If doc IsNot Nothing Then sOpis = ie_web.DocumentText
         ' Callers should read OKWynik, not the dialog result. bt_OK carries DialogResult.Cancel
         ' from the designer, and OKWynik is set to True only here.
         OKWynik = True
@@ -677,8 +681,8 @@ Public Class fm_PodgladHTML
             ' IDs are collected first and rows deleted afterwards, so the deletes do not disturb
             ' the selection being enumerated.
             For Each nrID As DataGridViewRow In dgvFile.SelectedRows
-                If Not IsDBNull(nrID.Cells("ID").Value) Then
-                    ListID.Add(CInt(nrID.Cells("ID").Value))
+                If Not IsDBNull(nrID.Cells("Id").Value) Then
+                    ListID.Add(CInt(nrID.Cells("Id").Value))
                 End If
             Next
             For Each nsID As Integer In ListID
