@@ -8,6 +8,4 @@ Partial Public Class Form1
                                                 KontoEmailId As Integer, Watki As List(Of Threading.Thread), OAuth2 As OAuth2Helper) As String
         Return ""
     End Function
-    Private Sub LemarPrzeksztalc()
-    End Sub
 End Class
