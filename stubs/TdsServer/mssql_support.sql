@@ -143,7 +143,7 @@ BEGIN
   n := parts[array_length(parts, 1)];
   IF array_length(parts, 1) >= 2 THEN s := parts[array_length(parts, 1) - 1]; END IF;
   IF s IS NULL OR s = '' OR s = 'dbo' THEN
-    SELECT o.id INTO r FROM public.sysobjects o WHERE o.name = n AND ($2 IS NULL OR o.xtype = trim($2)) LIMIT 1;
+    SELECT o.id INTO r FROM public.sysobjects o WHERE lower(o.name::text) = n AND ($2 IS NULL OR upper(o.xtype::text) = upper(trim($2))) LIMIT 1;
   ELSE
     SELECT c.oid::integer INTO r FROM pg_class c JOIN pg_namespace ns ON ns.oid = c.relnamespace
      WHERE c.relname = n AND ns.nspname = s AND ($2 IS NULL OR upper(trim($2)) IN ('U', 'V')) LIMIT 1;
