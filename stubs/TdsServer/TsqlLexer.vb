@@ -240,6 +240,12 @@ Public Class TsqlParser
         Dim seenSet = False, seenValues = False, actionSeen = False
         While p < t.Count
             Dim x = t(p)
+            If isCondition AndAlso depth = 0 AndAlso r.Count > 0 AndAlso x.IsOp("(") AndAlso p + 1 < t.Count AndAlso t(p + 1).Kw("SELECT") Then
+                Dim prev = r(r.Count - 1)
+                ' IF cond (SELECT ...): a parenthesized statement after a complete condition
+                If prev.IsOp(")") OrElse prev.Kind = TokKind.Num OrElse prev.Kind = TokKind.Str OrElse prev.Kind = TokKind.Var OrElse
+                   (prev.IsName AndAlso Not prev.Kw("EXISTS", "IN", "NOT", "AND", "OR", "ALL", "ANY", "SOME")) Then Exit While
+            End If
             If x.IsOp("(") Then
                 depth += 1
             ElseIf x.IsOp(")") Then
