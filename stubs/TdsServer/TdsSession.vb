@@ -526,13 +526,23 @@ Public Class TdsSession
                 Next
                 Dim inTx = tranCount > 0
                 If inTx Then PgExec("SAVEPOINT tds_stmt")
+                ' a client "attention" (cancel) arriving while PostgreSQL works cancels the query; it is acknowledged afterwards
+                Dim watch As New Timer(Sub()
+                                           Try
+                                               Dim b(0) As Byte
+                                               If client.Available > 0 AndAlso client.Client.Receive(b, 0, 1, SocketFlags.Peek) = 1 AndAlso b(0) = 6 Then cmd.Cancel()
+                                           Catch
+                                           End Try
+                                       End Sub, Nothing, 250, 250)
                 Try
                     Using rd = cmd.ExecuteReader()
                         use(rd)
                     End Using
+                    watch.Dispose()
                     If inTx Then PgExec("RELEASE SAVEPOINT tds_stmt")
                     Return
                 Catch ex As PostgresException
+                    watch.Dispose()
                     If inTx Then PgExec("ROLLBACK TO SAVEPOINT tds_stmt") : PgExec("RELEASE SAVEPOINT tds_stmt")
                     If ex.SqlState = "42P18" AndAlso Not typed Then
                         typed = True
