@@ -157,6 +157,7 @@ Public Class TdsSession
                 Using c As New NpgsqlCommand(File.ReadAllText(SupportSqlPath), pg)
                     c.ExecuteNonQuery()
                 End Using
+                pg.ReloadTypes() ' citext and the domains are new to this connection's type cache
             End If
             supported.Add(db)
         End SyncLock

@@ -21,7 +21,7 @@ if ! $AS_PG "$PGBIN/pg_ctl" -D "$PGDATA_DIR" status >/dev/null 2>&1; then
   $AS_PG "$PGBIN/pg_ctl" -D "$PGDATA_DIR" -l "$PGDATA_DIR.log" -w \
     -o "-c listen_addresses=127.0.0.1 -p $PG_PORT -k /tmp -c max_connections=200" start
 fi
-PSQL="$PGBIN/psql -h 127.0.0.1 -p $PG_PORT -U postgres -v ON_ERROR_STOP=1 -q"
+PSQL="$AS_PG $PGBIN/psql -h /tmp -p $PG_PORT -U postgres -v ON_ERROR_STOP=1 -q"
 $PSQL -d postgres -c "DO \$\$ BEGIN IF NOT EXISTS (SELECT 1 FROM pg_roles WHERE rolname = lower('$SA_LOGIN')) THEN
   CREATE ROLE \"$(echo "$SA_LOGIN" | tr A-Z a-z)\" LOGIN SUPERUSER; END IF; END \$\$;"
 $PSQL -d postgres -c "ALTER ROLE \"$(echo "$SA_LOGIN" | tr A-Z a-z)\" PASSWORD '$SA_PASSWORD'"
