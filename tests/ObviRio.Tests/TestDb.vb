@@ -5,7 +5,7 @@
 Public Module TestDb
     Public ReadOnly Property Serwer As String = If(Environment.GetEnvironmentVariable("OBVIRIO_SQLSRV"), "127.0.0.1,14330")
     Public ReadOnly Property Login As String = If(Environment.GetEnvironmentVariable("OBVIRIO_SQLLOGIN"), "sa")
-    Public ReadOnly Property Haslo As String = If(Environment.GetEnvironmentVariable("OBVIRIO_SQLPASS"), "ObviRio.2026")
+    Public ReadOnly Property Haslo As String = If(Environment.GetEnvironmentVariable("OBVIRIO_SQLPASS"), "Sa_12345")
     Public ReadOnly Property Baza As String = If(Environment.GetEnvironmentVariable("OBVIRIO_SQLDB"), "subiekt_test")
 
     ''' <summary>Opens Form1.Myconn on the test database the way the program does (UstawSQL).</summary>
