@@ -29,17 +29,8 @@ Public Class ConfigTests
         Return t.GetMethod(Nazwa, F Or BindingFlags.DeclaredOnly).Invoke(If(TypeOf o Is Type, Nothing, o), Arg)
     End Function
 
-    ''' <summary>The start path of Form1 that the window relies on: tables, settings, dictionaries.</summary>
     Private Shared Sub Przygotuj()
-        TestDb.Polacz()
-        Dim f1 As Type = GetType(Form1)
-        Wywolaj(Runtime.Serialization.FormatterServices.GetUninitializedObject(f1), "TworzTabele")
-        Dim Nazwy() As String = {"konf", "konfFS", "konfNal", "konfMailing", "konfKsef"}
-        For i As Integer = 0 To 4
-            f1.GetField(Nazwy(i), F).SetValue(Nothing, New Konfiguracja_RALSAZA(Form1.Myconn.SqlConn, i, 42, Nothing))
-        Next
-        Assert.True(sql_Select(Form1.Myconn.SqlConn, True, Pole(f1, "DTPersonel"), "SELECT uz_id, LTRIM(RTRIM(uz_Nazwisko+' '+uz_Imie)) as uz_Login FROM dbo.pd_Uzytkownik WHERE uz_Status=1"))
-        Assert.True(CBool(Wywolaj(f1, "Init_Form")))
+        TestDb.Przygotuj()
     End Sub
 
     Private Shared Function Konto(Domyslne As Boolean) As Integer

@@ -81,7 +81,7 @@ Public Class OAuthTests
 
     <Fact, Trait("Baza", "Tak")>
     Public Sub Tokeny_ZapisaneIOdczytaneZKonta()
-        TestDb.Polacz()
+        TestDb.Przygotuj()
         Dim oa As New OAuth2Helper(Nothing, -1)
         Assert.True(oa.StartGoogleoAuth2(), oa.ErrorFunctionResult)
         Dim ke As New KontoEmailKonfiguracja(Form1.Myconn.SqlConn, 42, 1, oa)
@@ -123,7 +123,7 @@ Public Class OAuthTests
 
     <Fact, Trait("Baza", "Tak")>
     Public Sub OknoKonta_KontoGoogleZapisaneIOtwarteDoPoprawy()
-        TestDb.Polacz()
+        TestDb.Przygotuj()
         Dim ke As New KontoEmailKonfiguracja(Form1.Myconn.SqlConn, 42)
         Dim przed As Integer = ke.LiczbaSkonfigurowanychKontEmail()
         Using fm As New fm_KonfigEmail
