@@ -488,167 +488,7 @@ Partial Public Class Form1
 
         End If
 
-        ' Defaults are written only when a configuration set holds default data. VInt10 starts at
-        ' the current program version so a fresh database passes the version checks. VInt5 = 1
-        ' matches the unattended user fallback.
-        If konf.DefaultData Then
-            konf.VStr1 = ""
-            konf.VStr2 = ""
-            konf.VStr3 = ""
-            konf.VStr4 = ""
-            konf.VStr5 = ""
-            konf.VStr6 = ""
-            konf.VStr7 = ""
-            konf.VStrL8 = ""
-            konf.VStrL9 = "-1"
-            konf.VStrL10 = "-1"
-            konf.VBool1 = False
-            konf.VBool2 = False
-            konf.VBool3 = False
-            konf.VBool4 = False
-            konf.VBool5 = False
-            konf.VBool6 = False
-            konf.VBool7 = False
-            konf.VBool8 = False
-            konf.VBool9 = False
-            konf.VBool10 = False
-            konf.VMoney1 = 1
-            konf.VMoney2 = 1
-            konf.VMoney3 = 1
-            konf.VMoney4 = 1
-            konf.VMoney5 = -1
-            konf.VInt1 = -1
-            konf.VInt2 = -1999999999
-            konf.VInt3 = 0
-            konf.VInt4 = 5
-            konf.VInt5 = 1
-            konf.VInt7 = -1
-            konf.VInt8 = 0
-            konf.VInt9 = 3
-            konf.VInt10 = Reg_Proj_Wersja_Int
-            konf.WriteConfig(Nothing, Nothing)
-        End If
-
-        If konfFS.DefaultData Then
-            konfFS.VInt1 = -1
-            konfFS.VInt2 = -1
-            konfFS.VInt3 = -1
-            konfFS.VInt4 = -1
-            konfFS.VInt5 = -1
-            konfFS.VInt6 = -1
-            konfFS.VInt7 = -1
-            konfFS.VInt8 = -1
-            konfFS.VInt9 = -1
-            konfFS.VInt10 = -1
-            konfFS.VStr1 = ""
-            konfFS.VStr2 = ""
-            konfFS.VStr3 = ""
-            konfFS.VStr4 = dt2str(Date.Today, Daty2StrEnum.Dt2StrPolska)
-            ' Four entries joined with Chr(253) between them.
-            konfFS.VStr5 = "2" & Chr(253) & "3" & Chr(253) & "4" & Chr(253) & "6"
-            konfFS.VStr6 = ""
-            konfFS.VStrL8 = "-1"
-            konfFS.VStrL9 = ""
-            konfFS.VBool1 = True
-            konfFS.VBool2 = True
-            konfFS.VBool3 = True
-            konfFS.VBool4 = True
-            konfFS.VBool5 = False
-            konfFS.VBool6 = True
-            konfFS.VBool7 = False
-            konfFS.VBool8 = False
-            konfFS.VBool9 = False
-            konfFS.VBool10 = False
-            konfFS.WriteConfig(Nothing, Nothing)
-        End If
-
-        If konfNal.DefaultData Then
-            konfNal.VInt1 = -1
-            konfNal.VInt2 = -1999999999
-            konfNal.VInt3 = -1
-            konfNal.VInt4 = 1
-            konfNal.VInt5 = -1
-            konfNal.VInt6 = -1999999999
-            konfNal.VInt7 = -1
-            konfNal.VInt8 = 1
-            konfNal.VInt9 = 1
-            konfNal.VInt10 = -1
-            konfNal.VStr1 = "Elektroniczna kopia faktury"
-            konfNal.VStr2 = ""
-            konfNal.VStr3 = ""
-            konfNal.VStr4 = "Elektroniczna kopia faktury"
-            konfNal.VStr5 = ""
-            konfNal.VStr6 = ""
-            konfNal.VStr7 = dt2str(Date.Today, Daty2StrEnum.Dt2StrPolska)
-            konfNal.VStrL8 = "-1"
-            konfNal.VStrL9 = "-1"
-            konfNal.VBool1 = True
-            konfNal.VBool2 = True
-            konfNal.VBool3 = True
-            konfNal.VBool4 = True
-            konfNal.VBool5 = True
-            konfNal.VBool6 = True
-            konfNal.VBool7 = True
-            konfNal.VBool8 = True
-            konfNal.VBool9 = True
-            konfNal.VBool10 = True
-            konfNal.VMoney1 = 45
-            konfNal.VMoney2 = 45
-            konfNal.VMoney3 = 45
-            konfNal.VMoney4 = 45
-            konfNal.VMoney5 = -1
-            konfNal.WriteConfig(Nothing, Nothing)
-        End If
-
-        If konfMailing.DefaultData Then
-            konfMailing.VInt1 = 587
-            konfMailing.VInt2 = -1999999999
-            konfMailing.VInt3 = -1
-            konfMailing.VInt4 = -1
-            konfMailing.VInt5 = -1
-            konfMailing.VInt6 = -1
-            konfMailing.VInt7 = -1
-            konfMailing.VInt8 = -1
-            konfMailing.VStr1 = ""
-            konfMailing.VStr2 = ""
-            konfMailing.VStr3 = ""
-            konfMailing.VStr4 = ""
-            konfMailing.VStr5 = ""
-            konfMailing.VStr6 = ""
-            konfMailing.VStr7 = dt2str(New Date(1980, 1, 1), Daty2StrEnum.Dt2StrPolska)
-            konfMailing.VBool1 = False
-            konfMailing.VBool2 = True
-            konfMailing.VBool3 = False
-            konfMailing.VBool4 = False
-            konfMailing.VBool5 = False
-            konfMailing.VBool6 = False
-            konfMailing.VBool7 = False
-            konfMailing.WriteConfig(Nothing, Nothing)
-        End If
-
-        If konfKsef.DefaultData Then
-            konfKsef.VStr1 = ""
-            konfKsef.VStr4 = dt2str(New Date(2024, 1, 1), Daty2StrEnum.Dt2StrPolska)
-            konfKsef.VInt1 = 50
-            konfKsef.VBool1 = True
-            konfKsef.VBool3 = False
-            konfKsef.VInt8 = -1
-            konfKsef.VInt9 = -1
-
-            konfKsef.WriteConfig(Nothing, Nothing)
-        End If
-
-        ' Blank lists in saved settings are normalised to "-1", the same value as the defaults,
-        ' and each fix is saved at once.
-        If String.IsNullOrEmpty(konf.VStrL9.Trim) Then
-            konf.VStrL9 = "-1"
-            konf.WriteConfig(Nothing, Nothing)
-        End If
-
-        If String.IsNullOrEmpty(konf.VStrL10.Trim) Then
-            konf.VStrL10 = "-1"
-            konf.WriteConfig(Nothing, Nothing)
-        End If
+        UstawUstawieniaDomyslne()
 
         Me.Text = Reg_Proj & " - " & Myconn.GTNazwaPodmiotu
         Me.lb_Status.Text = "Zalogowano: " & Myconn.GTUserNazwiskoImie & "  Wersja SQL " & Myconn.SqlConn.ServerVersion
@@ -965,6 +805,174 @@ Partial Public Class Form1
         UstawDGV(True, True)
         lb_odswiez_LinkClicked(Nothing, Nothing)
 
+    End Sub
+
+    ''' <summary>
+    ''' Writes the settings that a new database needs (after the tables exist) and normalises blank
+    ''' lists. Part of the start; tests prepare their database with it too.
+    ''' </summary>
+    Friend Shared Sub UstawUstawieniaDomyslne()
+        ' Defaults are written only when a configuration set holds default data. VInt10 starts at
+        ' the current program version so a fresh database passes the version checks. VInt5 = 1
+        ' matches the unattended user fallback.
+        If konf.DefaultData Then
+            konf.VStr1 = ""
+            konf.VStr2 = ""
+            konf.VStr3 = ""
+            konf.VStr4 = ""
+            konf.VStr5 = ""
+            konf.VStr6 = ""
+            konf.VStr7 = ""
+            konf.VStrL8 = ""
+            konf.VStrL9 = "-1"
+            konf.VStrL10 = "-1"
+            konf.VBool1 = False
+            konf.VBool2 = False
+            konf.VBool3 = False
+            konf.VBool4 = False
+            konf.VBool5 = False
+            konf.VBool6 = False
+            konf.VBool7 = False
+            konf.VBool8 = False
+            konf.VBool9 = False
+            konf.VBool10 = False
+            konf.VMoney1 = 1
+            konf.VMoney2 = 1
+            konf.VMoney3 = 1
+            konf.VMoney4 = 1
+            konf.VMoney5 = -1
+            konf.VInt1 = -1
+            konf.VInt2 = -1999999999
+            konf.VInt3 = 0
+            konf.VInt4 = 5
+            konf.VInt5 = 1
+            konf.VInt7 = -1
+            konf.VInt8 = 0
+            konf.VInt9 = 3
+            konf.VInt10 = Reg_Proj_Wersja_Int
+            konf.WriteConfig(Nothing, Nothing)
+        End If
+
+        If konfFS.DefaultData Then
+            konfFS.VInt1 = -1
+            konfFS.VInt2 = -1
+            konfFS.VInt3 = -1
+            konfFS.VInt4 = -1
+            konfFS.VInt5 = -1
+            konfFS.VInt6 = -1
+            konfFS.VInt7 = -1
+            konfFS.VInt8 = -1
+            konfFS.VInt9 = -1
+            konfFS.VInt10 = -1
+            konfFS.VStr1 = ""
+            konfFS.VStr2 = ""
+            konfFS.VStr3 = ""
+            konfFS.VStr4 = dt2str(Date.Today, Daty2StrEnum.Dt2StrPolska)
+            ' Four entries joined with Chr(253) between them.
+            konfFS.VStr5 = "2" & Chr(253) & "3" & Chr(253) & "4" & Chr(253) & "6"
+            konfFS.VStr6 = ""
+            konfFS.VStrL8 = "-1"
+            konfFS.VStrL9 = ""
+            konfFS.VBool1 = True
+            konfFS.VBool2 = True
+            konfFS.VBool3 = True
+            konfFS.VBool4 = True
+            konfFS.VBool5 = False
+            konfFS.VBool6 = True
+            konfFS.VBool7 = False
+            konfFS.VBool8 = False
+            konfFS.VBool9 = False
+            konfFS.VBool10 = False
+            konfFS.WriteConfig(Nothing, Nothing)
+        End If
+
+        If konfNal.DefaultData Then
+            konfNal.VInt1 = -1
+            konfNal.VInt2 = -1999999999
+            konfNal.VInt3 = -1
+            konfNal.VInt4 = 1
+            konfNal.VInt5 = -1
+            konfNal.VInt6 = -1999999999
+            konfNal.VInt7 = -1
+            konfNal.VInt8 = 1
+            konfNal.VInt9 = 1
+            konfNal.VInt10 = -1
+            konfNal.VStr1 = "Elektroniczna kopia faktury"
+            konfNal.VStr2 = ""
+            konfNal.VStr3 = ""
+            konfNal.VStr4 = "Elektroniczna kopia faktury"
+            konfNal.VStr5 = ""
+            konfNal.VStr6 = ""
+            konfNal.VStr7 = dt2str(Date.Today, Daty2StrEnum.Dt2StrPolska)
+            konfNal.VStrL8 = "-1"
+            konfNal.VStrL9 = "-1"
+            konfNal.VBool1 = True
+            konfNal.VBool2 = True
+            konfNal.VBool3 = True
+            konfNal.VBool4 = True
+            konfNal.VBool5 = True
+            konfNal.VBool6 = True
+            konfNal.VBool7 = True
+            konfNal.VBool8 = True
+            konfNal.VBool9 = True
+            konfNal.VBool10 = True
+            konfNal.VMoney1 = 45
+            konfNal.VMoney2 = 45
+            konfNal.VMoney3 = 45
+            konfNal.VMoney4 = 45
+            konfNal.VMoney5 = -1
+            konfNal.WriteConfig(Nothing, Nothing)
+        End If
+
+        If konfMailing.DefaultData Then
+            konfMailing.VInt1 = 587
+            konfMailing.VInt2 = -1999999999
+            konfMailing.VInt3 = -1
+            konfMailing.VInt4 = -1
+            konfMailing.VInt5 = -1
+            konfMailing.VInt6 = -1
+            konfMailing.VInt7 = -1
+            konfMailing.VInt8 = -1
+            konfMailing.VStr1 = ""
+            konfMailing.VStr2 = ""
+            konfMailing.VStr3 = ""
+            konfMailing.VStr4 = ""
+            konfMailing.VStr5 = ""
+            konfMailing.VStr6 = ""
+            konfMailing.VStr7 = dt2str(New Date(1980, 1, 1), Daty2StrEnum.Dt2StrPolska)
+            konfMailing.VBool1 = False
+            konfMailing.VBool2 = True
+            konfMailing.VBool3 = False
+            konfMailing.VBool4 = False
+            konfMailing.VBool5 = False
+            konfMailing.VBool6 = False
+            konfMailing.VBool7 = False
+            konfMailing.WriteConfig(Nothing, Nothing)
+        End If
+
+        If konfKsef.DefaultData Then
+            konfKsef.VStr1 = ""
+            konfKsef.VStr4 = dt2str(New Date(2024, 1, 1), Daty2StrEnum.Dt2StrPolska)
+            konfKsef.VInt1 = 50
+            konfKsef.VBool1 = True
+            konfKsef.VBool3 = False
+            konfKsef.VInt8 = -1
+            konfKsef.VInt9 = -1
+
+            konfKsef.WriteConfig(Nothing, Nothing)
+        End If
+
+        ' Blank lists in saved settings are normalised to "-1", the same value as the defaults,
+        ' and each fix is saved at once.
+        If String.IsNullOrEmpty(konf.VStrL9.Trim) Then
+            konf.VStrL9 = "-1"
+            konf.WriteConfig(Nothing, Nothing)
+        End If
+
+        If String.IsNullOrEmpty(konf.VStrL10.Trim) Then
+            konf.VStrL10 = "-1"
+            konf.WriteConfig(Nothing, Nothing)
+        End If
     End Sub
 
 

@@ -27,8 +27,8 @@ Public Module TestDb
     ''' <summary>
     ''' Connects and prepares the database the way Form1_Start does after login: the settings sets
     ''' (which create ralsaza_konfiguracja), the session table, the program's own tables
-    ''' (TworzTabele), the user list and the dictionaries of Init_Form. The settings are read anew
-    ''' at each call.
+    ''' (TworzTabele), the settings of a new database, the user list and the dictionaries of
+    ''' Init_Form. The settings are read anew at each call.
     ''' </summary>
     Public Function Przygotuj() As Wspolne_RALSAZA.StructBazaSQL_NonCOM
         Polacz()
@@ -41,6 +41,7 @@ Public Module TestDb
         Next
         Assert.True(New SesjaProgramu(Form1.Myconn.SqlConn, 42, Form1.Myconn.GTUserId, -1).SesjaInited)
         f1.GetMethod("TworzTabele", F).Invoke(Runtime.Serialization.FormatterServices.GetUninitializedObject(f1), Nothing)
+        f1.GetMethod("UstawUstawieniaDomyslne", F).Invoke(Nothing, Nothing)
         Dim Personel As DataTable = f1.GetField("DTPersonel", F).GetValue(Nothing)
         Assert.True(Wspolne_RALSAZA.sql_Select(Form1.Myconn.SqlConn, True, Personel, "SELECT uz_id, uz_Imie, uz_Nazwisko, LTRIM (RTRIM (uz_Nazwisko+' '+uz_Imie)) as uz_Login, uz_Haslo, adr_Id FROM dbo.pd_Uzytkownik U LEFT JOIN dbo.adr__Ewid A ON (A.adr_TypAdresu=15 AND A.adr_IdObiektu=U.uz_Id) WHERE uz_Status=1 ORDER BY uz_Nazwisko, uz_Imie"))
         Assert.True(CBool(f1.GetMethod("Init_Form", F).Invoke(Nothing, Nothing)))
