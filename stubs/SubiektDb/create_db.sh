@@ -34,4 +34,16 @@ $AS_PG "$PGBIN/createdb" -h "$PG_HOST" -p "$PG_PORT" -U "$PG_USER" $OWNER_OPT "$
 [ -n "$OWNER_OPT" ] && export PGOPTIONS="-c role=$OWNER"
 $PSQL -d "$DB" -1 <"$SUPPORT"
 $PSQL -d "$DB" -1 <"$SCHEMA"
+# PostgreSQL folds the column names to lower case; their spelling in the schema is kept as the
+# column comment, which the listener gives back as the name (as for the tables it creates).
+SPELT="$(grep -o '[A-Za-z_][A-Za-z0-9_]*' "$SCHEMA" | grep '[A-Z]' | sort -u | sed "s/.*/('&')/" | paste -sd,)"
+$PSQL -d "$DB" -1 <<EOF
+DO \$\$ DECLARE r record; BEGIN
+  FOR r IN SELECT DISTINCT ON (c.table_name, c.column_name) c.table_name, c.column_name, s.sp
+           FROM information_schema.columns c JOIN (VALUES $SPELT) s(sp) ON lower(s.sp) = c.column_name
+           WHERE c.table_schema = 'public' ORDER BY c.table_name, c.column_name, s.sp LOOP
+    EXECUTE format('COMMENT ON COLUMN %I.%I IS %L', r.table_name, r.column_name, r.sp);
+  END LOOP;
+END \$\$;
+EOF
 echo "database $DB created on $PG_HOST:$PG_PORT"

@@ -822,10 +822,38 @@ Public Class TdsSession
                         End Sub)
         If result IsNot Nothing Then
             result.MarkBits(Function(i) tr.BitNames.Contains(result.ColumnName(i).ToLowerInvariant()) OrElse IsBitColumn(result.Origins(i)))
-            rowCount = result.Write(out, tr.Names)
+            ' columns the statement does not spell (SELECT *) come back as their CREATE TABLE spelled them
+            Dim names = tr.Names
+            For i = 0 To result.Origins.Length - 1
+                Dim nm = result.ColumnName(i).ToLowerInvariant()
+                If names.ContainsKey(nm) Then Continue For
+                Dim sp = ColumnSpelling(result.Origins(i))
+                If sp IsNot Nothing AndAlso sp.ToLowerInvariant() = nm Then
+                    If names Is tr.Names Then names = New Dictionary(Of String, String)(tr.Names)
+                    names(nm) = sp
+                End If
+            Next
+            rowCount = result.Write(out, names)
             DoneStmt(&HC1, rowCount)
         End If
     End Sub
+
+    Private ReadOnly spellings As New Dictionary(Of (UInteger, Integer), String)
+
+    ' the comment that CREATE TABLE / ALTER TABLE ADD left on a table column (see TsqlTranslator.Translate)
+    Private Function ColumnSpelling(o As (Table As UInteger, Att As Integer)) As String
+        If o.Table = 0 OrElse o.Att <= 0 Then Return Nothing
+        Dim r As String = Nothing
+        If spellings.TryGetValue((o.Table, o.Att), r) Then Return r
+        Using c As New NpgsqlCommand("SELECT col_description($1, $2)", pg)
+            c.Parameters.Add(New NpgsqlParameter With {.Value = o.Table, .NpgsqlDbType = NpgsqlDbType.Oid})
+            c.Parameters.Add(New NpgsqlParameter With {.Value = o.Att, .NpgsqlDbType = NpgsqlDbType.Integer})
+            Dim v = c.ExecuteScalar()
+            r = If(TypeOf v Is String, CStr(v), Nothing)
+        End Using
+        spellings((o.Table, o.Att)) = r
+        Return r
+    End Function
 
     Private ReadOnly bitCols As New Dictionary(Of (UInteger, Integer), Boolean)
 

@@ -19,6 +19,8 @@ Public Class TsqlTranslator
     ' values the batch runner puts in for @@ variables
     Public RowCount As Long
     Public TranCount As Integer
+    ' column names as CREATE TABLE / ALTER TABLE ADD spell them (PostgreSQL folds them to lower case)
+    Private ReadOnly spelled As New List(Of String)
 
     Private Shared ReadOnly PgReserved As New HashSet(Of String)(StringComparer.Ordinal) From {
         "all", "analyse", "analyze", "and", "any", "array", "as", "asc", "asymmetric", "both", "case", "cast", "check", "collate",
@@ -142,10 +144,14 @@ Public Class TsqlTranslator
         FindBitAliases(src, res.BitNames)
         Dim l = StripNoise(src)
         l = FixNames(l)
+        Dim tabela As List(Of Tok) = Nothing
         If l.Count >= 2 AndAlso l(0).Kw("ALTER") AndAlso l(1).Kw("TABLE") Then
+            If l.Count > 2 Then tabela = l.GetRange(2, 1)
             l = FixAlterTable(l)
             If l Is Nothing Then res.Sql = "" : Return res
         ElseIf l.Count >= 2 AndAlso l(0).Kw("CREATE") AndAlso l(1).Kw("TABLE") Then
+            Dim opIdx = l.FindIndex(Function(x) x.IsOp("("))
+            If opIdx > 2 Then tabela = l.GetRange(2, opIdx - 2)
             l = FixCreateTable(l)
         ElseIf l.Count >= 2 AndAlso l(0).Kw("DROP") AndAlso l(1).Kw("INDEX") Then
             l = FixDropIndex(l)
@@ -158,6 +164,13 @@ Public Class TsqlTranslator
         If l.Count > 1 AndAlso l(0).Kw("DELETE") AndAlso Not l(1).Kw("FROM") AndAlso Not (l.Count > 2 AndAlso l.Skip(2).Any(Function(x) x.Kw("FROM"))) Then l.Insert(1, Id("FROM"))
         If l.Count > 1 AndAlso l(0).Kw("UPDATE") Then l = FixUpdate(l)
         res.Sql = Render(l, res.Vars)
+        ' The spelling is kept as the column's comment; results give it back for columns the statement does not spell.
+        If tabela IsNot Nothing Then
+            Dim t = Render(tabela, New List(Of String))
+            For Each c In spelled.Where(Function(x) x <> x.ToLowerInvariant())
+                res.Sql &= "; COMMENT ON COLUMN " & t & "." & RenderName(c) & " IS " & Quote(c)
+            Next
+        End If
         Return res
     End Function
 
@@ -256,6 +269,7 @@ Public Class TsqlTranslator
             Return
         End If
         o.Add(def(0))
+        spelled.Add(def(0).Text)
         If def.Count = 1 Then Return
         Dim ti As TypeInfoPg = Nothing
         Dim j = 1
