@@ -23,3 +23,18 @@ nohup python3 -m aiosmtpd -n -l "127.0.0.1:$OBVIRIO_SMTP_PORT" -c aiosmtpd.handl
   >/tmp/obvirio_smtp.log 2>&1 &
 for i in $(seq 1 50); do (echo > "/dev/tcp/127.0.0.1/$OBVIRIO_SMTP_PORT") 2>/dev/null && break; sleep 0.2; done
 echo "SMTP stand-in on 127.0.0.1:$OBVIRIO_SMTP_PORT, messages in $OBVIRIO_MAILDIR"
+
+# Outside services the program names, pointed at this machine: the time servers of the licence
+# check (nothing answers there, so the time comes from SQL) and the sign-in stand-in.
+export OBVIRIO_NTP_SERVERS="127.0.0.1" OBVIRIO_TIME_URL="http://127.0.0.1:9/"
+OAUTH_PORT="${OAUTH_PORT:-14380}"
+export OBVIRIO_OAUTH_GOOGLE_AUTH_URL="http://127.0.0.1:$OAUTH_PORT/o/oauth2/v2/auth" \
+  OBVIRIO_OAUTH_GOOGLE_TOKEN_URL="http://127.0.0.1:$OAUTH_PORT/token" \
+  OBVIRIO_OAUTH_GOOGLE_USERINFO_URL="http://127.0.0.1:$OAUTH_PORT/v1/userinfo" \
+  OBVIRIO_OAUTH_M365_AUTHORITY="http://127.0.0.1:$OAUTH_PORT/common"
+OAUTH_EXE="$ALL_HERE/OAuthStandIn/bin/Debug/net48/OAuthStandIn.exe"
+if [ -f "$OAUTH_EXE" ]; then
+  pkill -f "OAuthStandIn.exe $OAUTH_PORT" 2>/dev/null || true
+  nohup mono "$OAUTH_EXE" "$OAUTH_PORT" >/tmp/obvirio_oauth.log 2>&1 &
+  echo "sign-in stand-in on 127.0.0.1:$OAUTH_PORT"
+fi

@@ -21,12 +21,14 @@ Public Class cDateTimeProvider
     Private Const NtpTimeout As Integer = 3000
     Private Const HttpTimeout As Integer = 4000
 
-    Private Shared ReadOnly NtpServers() As String = {
+    ' The setting OBVIRIO_NTP_SERVERS (comma-separated hosts) replaces the list, e.g. to point
+    ' tries and tests at this machine.
+    Private Shared ReadOnly NtpServers() As String = If(Environment.GetEnvironmentVariable("OBVIRIO_NTP_SERVERS")?.Split(","c), New String() {
         "time.windows.com",     ' Microsoft
         "ntp.task.gda.pl",      ' Polska (Task.gda.pl)
         "time.google.com",      ' Google
         "time.cloudflare.com"   ' Cloudflare
-    }
+    })
 
     Private lSQLConn As SqlClient.SqlConnection = Nothing
     Private lSQLDbName As String = ""
@@ -127,6 +129,8 @@ Public Class cDateTimeProvider
     ''' Starts the background fetch at once. A non-empty URL overrides the built-in fallback.
     ''' </summary>
     Public Sub New(Optional ByVal httpFallbackUrl As String = "")
+        ' The setting OBVIRIO_TIME_URL replaces the HTTPS fallback when no address is given.
+        If String.IsNullOrEmpty(httpFallbackUrl) Then httpFallbackUrl = Environment.GetEnvironmentVariable("OBVIRIO_TIME_URL")
         If Not String.IsNullOrEmpty(httpFallbackUrl) Then _httpFallbackUrl = httpFallbackUrl
         EnsureFetchStarted()
     End Sub
