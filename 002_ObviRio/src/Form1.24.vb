@@ -59,10 +59,11 @@ Partial Public Class Form1
         End If
         Dim Token As String = If(OAuth2 IsNot Nothing AndAlso Not String.IsNullOrEmpty(OAuth2.AccessToken), OAuth2.GetCurrentAccessToken, "")
 
-        ' Settings of the kind: copy address, read confirmation, priority, copy folder and its form.
+        ' Settings of the kind (not for the test mail): copy address, read confirmation, priority, copy folder and its form.
         Dim EmailBCC As String = "", Potwierdzenie As Boolean = False, Priorytet As Boolean = False
         Dim KatalogZapisu As String = "", RodzajZapisu As Decimal = 1
-        Select Case Rodzaj
+        If Not WysylkaTestowa Then
+          Select Case Rodzaj
             Case IdWiadomosciEnum.InfoFS
                 EmailBCC = konfFS.VStr2 : Potwierdzenie = konfFS.VBool4 : KatalogZapisu = konfFS.VStr3 : RodzajZapisu = konf.VMoney1
             Case IdWiadomosciEnum.InfoNal
@@ -71,7 +72,8 @@ Partial Public Class Form1
                 EmailBCC = konfNal.VStr6 : Potwierdzenie = konfNal.VBool9 : Priorytet = konfNal.VBool10 : KatalogZapisu = konfNal.VStr5 : RodzajZapisu = konf.VMoney3
             Case IdWiadomosciEnum.Mailing
                 EmailBCC = konfMailing.VStr1 : KatalogZapisu = konfMailing.VStr6 : RodzajZapisu = konf.VMoney4
-        End Select
+          End Select
+        End If
 
         ' Texts with the tags filled in: subject plain, bodies HTML-encoded.
         Dim DataWystawienia As Date = If(Rw0.Table.Columns.Contains("Data") AndAlso Not IsDBNull(Rw0("Data")), CDate(Rw0("Data")), DataWysylki)
