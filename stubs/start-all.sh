@@ -11,8 +11,9 @@ export OBVIRIO_SQLSRV="127.0.0.1,$TDS_PORT" OBVIRIO_SQLLOGIN="$SA_LOGIN" OBVIRIO
 export OBVIRIO_SQLDB="${OBVIRIO_SQLDB:-subiekt_test}"
 export OBVIRIO_SMTP_PORT="${OBVIRIO_SMTP_PORT:-2525}" OBVIRIO_MAILDIR="${OBVIRIO_MAILDIR:-/tmp/obvirio_maildir}"
 
-pkill -f 'TdsServer.dll' 2>/dev/null || true
-pkill -f "aiosmtpd.*127.0.0.1:$OBVIRIO_SMTP_PORT" 2>/dev/null || true
+# stop only the stand-ins on these ports (others may run on other ports); start.sh stops the listener
+SMTP_PID_FILE="/tmp/obvirio_smtp_$OBVIRIO_SMTP_PORT.pid"
+[ -f "$SMTP_PID_FILE" ] && kill "$(cat "$SMTP_PID_FILE")" 2>/dev/null || true
 TDS_DATABASES="" bash "$ALL_HERE/TdsServer/start.sh"
 PGBIN_ALL="$(ls -d /usr/lib/postgresql/*/bin | sort -V | tail -1)"
 runuser -u postgres -- "$PGBIN_ALL/dropdb" -h /tmp -p "$PG_PORT" --if-exists --force "$OBVIRIO_SQLDB"
@@ -20,7 +21,8 @@ bash "$ALL_HERE/SubiektDb/create_db.sh" "$OBVIRIO_SQLDB"
 
 rm -rf "$OBVIRIO_MAILDIR"; mkdir -p "$OBVIRIO_MAILDIR"
 nohup python3 -m aiosmtpd -n -l "127.0.0.1:$OBVIRIO_SMTP_PORT" -c aiosmtpd.handlers.Mailbox "$OBVIRIO_MAILDIR" \
-  >/tmp/obvirio_smtp.log 2>&1 &
+  >"/tmp/obvirio_smtp_$OBVIRIO_SMTP_PORT.log" 2>&1 &
+echo $! >"$SMTP_PID_FILE"
 for i in $(seq 1 50); do (echo > "/dev/tcp/127.0.0.1/$OBVIRIO_SMTP_PORT") 2>/dev/null && break; sleep 0.2; done
 echo "SMTP stand-in on 127.0.0.1:$OBVIRIO_SMTP_PORT, messages in $OBVIRIO_MAILDIR"
 

@@ -41,8 +41,14 @@ if [ ! -f "$DLL" ] || [ -n "$(find "$HERE" -maxdepth 1 \( -name '*.vb' -o -name 
   dotnet build "$HERE/TdsServer.vbproj" -c Release -nologo -v q >/tmp/tds_build.log 2>&1 || { cat /tmp/tds_build.log; exit 1; }
 fi
 LOG="${TDS_LOG:-/tmp/tds_server.log}"
+# stop the listener that an earlier start left on this port (only that one: others may run on other ports)
+PID_FILE="/tmp/tds_server_$TDS_PORT.pid"
+if [ -f "$PID_FILE" ] && kill "$(cat "$PID_FILE")" 2>/dev/null; then
+  for i in $(seq 1 50); do kill -0 "$(cat "$PID_FILE")" 2>/dev/null || break; sleep 0.1; done
+fi
 TDS_PORT="$TDS_PORT" PG_HOST=127.0.0.1 PG_PORT="$PG_PORT" TDS_SUPPORT_SQL="$HERE/mssql_support.sql" \
   nohup dotnet "$DLL" >"$LOG" 2>&1 &
 PID=$!
+echo "$PID" >"$PID_FILE"
 for i in $(seq 1 50); do grep -q 'listening' "$LOG" 2>/dev/null && break; sleep 0.2; done
 echo "TdsServer pid $PID, log $LOG, port $TDS_PORT (PostgreSQL port $PG_PORT, data $PGDATA_DIR, login $SA_LOGIN)"
