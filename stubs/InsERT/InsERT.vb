@@ -175,13 +175,5 @@ Namespace InsERT
     End Class
     Public Class SuDokumentyLista                      ' only declared: Form1.vb:81 (field PoDokLista, never used)
     End Class
-    Public Class Dodatki                               ' New InsERT.Dodatki  GT_Login.vb:218
-        Public Function Szyfruj(Haslo As String) As String
-            Return Haslo
-        End Function
-        Public Function SzyfrySaRowne(Szyfr1 As String, Szyfr2 As String) As Boolean
-            Return True
-        End Function
-    End Class
 End Namespace
 
