@@ -91,7 +91,7 @@ Public Class WysylkaFSWezNalClass
 
             ' The executable is looked up beside the DLL that is registered for this class, not in
             ' the working directory.
-            plik = System.IO.Path.GetDirectoryName(plik) & "\" & Nazwapliku
+            plik = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(plik), Nazwapliku)
 
             If File.Exists(plik) Then
                 ' The quotes keep the encoded text and its suffix together as a single argument.

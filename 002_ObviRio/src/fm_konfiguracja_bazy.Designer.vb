@@ -174,9 +174,9 @@ Partial Class fm_konfiguracja_bazy
         '
         'lb_Info
         '
-        Me.lb_Info.Location = New System.Drawing.Point(12, 370)
+        Me.lb_Info.Location = New System.Drawing.Point(12, 367)
         Me.lb_Info.Name = "lb_Info"
-        Me.lb_Info.Size = New System.Drawing.Size(536, 20)
+        Me.lb_Info.Size = New System.Drawing.Size(536, 26)
         '
         'bt_OK
         '
