@@ -1,7 +1,110 @@
-''' <summary>The program's shared helpers as the start path uses them.</summary>
+Imports System.IO
+Imports System.Windows.Forms
+Imports ObviRio_COM
+
+''' <summary>Start and login: database choice, the add-in's hand-over, update check, licence.</summary>
 Public Class StartTests
+    ''' <summary>The add-in's parameter as WysylkaFSWezNalClass.Wykonaj builds it.</summary>
+    Private Shared Function ParametrDodatku(ParamArray pola As String()) As String
+        Dim p As String = ""
+        For Each s As String In pola
+            p &= s & Chr(&HFE)
+        Next
+        Return Chr(34) & Str2Hex(p, 2) & "TzG3" & Chr(34)
+    End Function
+
+    Private Shared Function NowaLista() As String
+        Return Path.Combine(Path.GetTempPath(), "obvirio-bazy-" & Guid.NewGuid().ToString("N") & ".xml")
+    End Function
+
     <Fact>
-    Public Sub Str2Date_ReadsPolishDate()
-        Assert.Equal(New Date(2026, 12, 15), Wspolne_RALSAZA.Str2Date("15.12.2026"))
+    Public Sub Init_ZParametremDodatku_LogujeBezOkna()
+        Dim fm As New fm_konfiguracja_bazy With {.PlikXML = NowaLista()}
+        Dim par As String = ParametrDodatku("3", "7", "Kowalski Jan", "demo", "0", "subiekt_test", "127.0.0.1,14330", "sa", PassCode("tajne"))
+        Assert.True(fm.Init(Nothing, fm_konfiguracja_bazy.RodzajUzyciaEnum.Logowanie, "ObviRio", "WysylkaFSWezNal", fm_konfiguracja_bazy.RodzajBazLoginEnum.SqlServerLoginWpisywany,
+                            "", "", "", False, fm_konfiguracja_bazy.ZapiszWybranaBazeEnum.ZapiszWybranaBazeIPokazKonfiguracjeJednejBazy, par))
+        Assert.True(fm.com_dll)
+        Assert.True(fm.fmResult)
+        Assert.False(fm.Visible)
+        Assert.Equal("subiekt_test", fm.SQLWybranaBaza)
+        Assert.Equal(7, fm.com_GTUserID)
+        Assert.Equal("Kowalski Jan", fm.com_GTUserNazwiskoImie)
+        Assert.Equal("demo", fm.com_GTUserPasswd)
+        Assert.False(File.Exists(fm.PlikXML))
+    End Sub
+
+    <Fact>
+    Public Sub Init_BezBazyNaLiscie_ZostawiaWyborOknu()
+        Dim fm As New fm_konfiguracja_bazy With {.PlikXML = NowaLista()}
+        Assert.True(fm.Init(Nothing, fm_konfiguracja_bazy.RodzajUzyciaEnum.Logowanie, "ObviRio", "WysylkaFSWezNal", fm_konfiguracja_bazy.RodzajBazLoginEnum.SqlServerLoginWpisywany,
+                            "", "", "", False, fm_konfiguracja_bazy.ZapiszWybranaBazeEnum.ZapiszWybranaBazeIPokazKonfiguracjeJednejBazy, ""))
+        Assert.False(fm.com_dll)
+        Assert.False(fm.fmResult)
+        Assert.Equal("", fm.SQLWybranaBaza)
+    End Sub
+
+    <Fact>
+    Public Sub WybierzBaze_SerwerNieOdpowiada_NieWybieraINieZapisuje()
+        Dim fm As New fm_konfiguracja_bazy With {.PlikXML = NowaLista()}
+        fm.Init(Nothing, fm_konfiguracja_bazy.RodzajUzyciaEnum.Logowanie, "ObviRio", "WysylkaFSWezNal", fm_konfiguracja_bazy.RodzajBazLoginEnum.SqlServerLoginWpisywany,
+                "", "", "", False, fm_konfiguracja_bazy.ZapiszWybranaBazeEnum.LogowanieDoBazyNawetJakJestJedna, "")
+        Assert.False(fm.WybierzBaze("127.0.0.1,1", "sa", "x", False, "subiekt_test"))
+        Assert.False(fm.fmResult)
+        Assert.False(File.Exists(fm.PlikXML))
+    End Sub
+
+    <Fact>
+    Public Sub DllFileName_PodajePlikDodatku()
+        Dim dll As String = GT_COM.DllFileName("ObviRio_COM.WysylkaFSWezNalClass")
+        Assert.Equal(GetType(WysylkaFSWezNalClass).Assembly.Location, dll)
+        Assert.Equal("", GT_COM.DllFileName("ObviRio_COM.BrakTakiejKlasy"))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateInfoVersion_BezPolaczenia_MowiOTymWStatusie()
+        Dim status As New ToolStripStatusLabel("Zalogowano")
+        Dim menu As New ToolStripMenuItem("Pomoc")
+        Dim obrazek As New PictureBox With {.Visible = False}
+        Dim nw As New UpdateProgramVersion("", "", -1)
+        nw.Init("http://127.0.0.1:1/AktualneWersje.xml", "WysylkaFSWezNal", 7, False, menu, Nothing, obrazek, status, 100, 241, "Subiekt", Nothing)
+        Assert.False(nw.UpdateInfoVersion())
+        Assert.Contains("brak połączenia", status.Text)
+        Assert.False(obrazek.Visible)
+        Assert.False(nw.DownloadUpdateFiles(Path.GetTempPath(), "", Nothing))
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub ZmianaBazy_ZapamietujeWybranaIWybieraJaPrzyStarcie()
+        TestDb.Polacz()
+        Dim lista As String = NowaLista()
+        Dim fm As New fm_konfiguracja_bazy With {.PlikXML = lista}
+        Assert.True(fm.Init(Nothing, fm_konfiguracja_bazy.RodzajUzyciaEnum.ZmianaBazy, "ObviRio", "WysylkaFSWezNal", fm_konfiguracja_bazy.RodzajBazLoginEnum.SqlServerLoginWpisywany,
+                            TestDb.Serwer, TestDb.Login, TestDb.Haslo, False, fm_konfiguracja_bazy.ZapiszWybranaBazeEnum.ZapiszWybranaBaze, ""))
+        Assert.True(fm.WybierzBaze(TestDb.Serwer, TestDb.Login, TestDb.Haslo, False, TestDb.Baza))
+        Dim m As New StructBazaSQL_NonCOM
+        fm.UstawSQLDaneBaza(m)
+        Assert.Equal(TestDb.Baza, m.SqlBaza)
+        Assert.True(m.GTWersja >= 8700)
+        Assert.False(String.IsNullOrEmpty(m.GTNazwaPodmiotu))
+
+        ' The next start without /Z takes the saved database without the window; with /Z it asks.
+        Dim fm2 As New fm_konfiguracja_bazy With {.PlikXML = lista}
+        fm2.Init(Nothing, fm_konfiguracja_bazy.RodzajUzyciaEnum.Logowanie, "ObviRio", "WysylkaFSWezNal", fm_konfiguracja_bazy.RodzajBazLoginEnum.SqlServerLoginWpisywany,
+                 "", "", "", False, fm_konfiguracja_bazy.ZapiszWybranaBazeEnum.ZapiszWybranaBazeIPokazKonfiguracjeJednejBazy, "")
+        Assert.Equal(TestDb.Baza, fm2.SQLWybranaBaza)
+        Dim fm3 As New fm_konfiguracja_bazy With {.PlikXML = lista}
+        fm3.Init(Nothing, fm_konfiguracja_bazy.RodzajUzyciaEnum.Logowanie, "ObviRio", "WysylkaFSWezNal", fm_konfiguracja_bazy.RodzajBazLoginEnum.SqlServerLoginWpisywany,
+                 "", "", "", False, fm_konfiguracja_bazy.ZapiszWybranaBazeEnum.LogowanieDoBazyNawetJakJestJedna, "")
+        Assert.Equal("", fm3.SQLWybranaBaza)
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub WczytanieLicencji_ZlyPlik_Odrzucone()
+        Dim m = TestDb.Polacz()
+        Dim plik As String = Path.Combine(Path.GetTempPath(), "obvirio-zla-" & Guid.NewGuid().ToString("N") & ".lic")
+        File.WriteAllLines(plik, {"TRGTv2004202410", "2099123100001", "000", "1111111111", "Firma", "x", "0000"})
+        Dim lic As New RALSAZALicense(42, 240, Nothing, Nothing, -1, True, Nothing)
+        Assert.False(lic.ReadLicenseDB(m.SqlConn, True, plik, True, 0))
+        Assert.True(lic.WersjaDemo)
     End Sub
 End Class
