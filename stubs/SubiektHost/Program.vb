@@ -21,7 +21,7 @@ Module Program
         Public ReadOnly Property Haslo As String = Env("OBVIRIO_SQLPASS", "") Implements IZestawienieComDane.Haslo
         Public ReadOnly Property UzytkownikId As Integer = CInt(Env("OBVIRIO_GTUSERID", "1")) Implements IZestawienieComDane.UzytkownikId
         Public ReadOnly Property UzytkownikNazwa As String = Env("OBVIRIO_GTUSER", "Kowalski Jan") Implements IZestawienieComDane.UzytkownikNazwa
-        Public ReadOnly Property UzytkownikHaslo As String = Env("OBVIRIO_GTHASLO", "demo") Implements IZestawienieComDane.UzytkownikHaslo
+        Public ReadOnly Property UzytkownikHaslo As String = Env("OBVIRIO_GTHASLO", "004F005900200031") Implements IZestawienieComDane.UzytkownikHaslo
     End Class
 
     Sub Main()

@@ -20,7 +20,7 @@ Public Class StartTests
     <Fact>
     Public Sub Init_ZParametremDodatku_LogujeBezOkna()
         Dim fm As New fm_konfiguracja_bazy With {.PlikXML = NowaLista()}
-        Dim par As String = ParametrDodatku("3", "7", "Kowalski Jan", "demo", "0", "subiekt_test", "127.0.0.1,14330", "sa", PassCode("tajne"))
+        Dim par As String = ParametrDodatku("3", "7", "Kowalski Jan", "004F005900200031", "0", "subiekt_test", "127.0.0.1,14330", "sa", PassCode("tajne"))
         Assert.True(fm.Init(Nothing, fm_konfiguracja_bazy.RodzajUzyciaEnum.Logowanie, "ObviRio", "WysylkaFSWezNal", fm_konfiguracja_bazy.RodzajBazLoginEnum.SqlServerLoginWpisywany,
                             "", "", "", False, fm_konfiguracja_bazy.ZapiszWybranaBazeEnum.ZapiszWybranaBazeIPokazKonfiguracjeJednejBazy, par))
         Assert.True(fm.com_dll)
@@ -29,7 +29,7 @@ Public Class StartTests
         Assert.Equal("subiekt_test", fm.SQLWybranaBaza)
         Assert.Equal(7, fm.com_GTUserID)
         Assert.Equal("Kowalski Jan", fm.com_GTUserNazwiskoImie)
-        Assert.Equal("demo", fm.com_GTUserPasswd)
+        Assert.Equal("004F005900200031", fm.com_GTUserPasswd)
         Assert.False(File.Exists(fm.PlikXML))
     End Sub
 
