@@ -143,10 +143,11 @@ Public Class RALSAZADemoInfo
 
         ' ### nowe
         If InfoTxtBold.Length > 0 Then
-            LicForm.tx_info.Text = InfoTxtBold
+            ' non-ASCII letters go through the RTF as \uN? (Mono's RTF writer garbles them)
+            LicForm.tx_info.Text = System.Text.RegularExpressions.Regex.Replace(InfoTxtBold, "[^\x00-\x7F]", Function(m) "<u" & AscW(m.Value) & ">")
             Application.DoEvents()
 
-            InfoTxtBold = LicForm.tx_info.Rtf.Replace("<b>", "\b ").Replace("</b>", "\b0 ").Replace("<i>", "\i ").Replace("</i>", "\i0 ").Replace("<c>", "\qc ").Replace("</c>", "\pard ").Replace("<l>", "\ql ").Replace("<d>", "\pard ").Replace("<r>", "\qr")
+            InfoTxtBold = System.Text.RegularExpressions.Regex.Replace(LicForm.tx_info.Rtf, "<u(-?\d+)>", "\u$1?").Replace("<b>", "\b ").Replace("</b>", "\b0 ").Replace("<i>", "\i ").Replace("</i>", "\i0 ").Replace("<c>", "\qc ").Replace("</c>", "\pard ").Replace("<l>", "\ql ").Replace("<d>", "\pard ").Replace("<r>", "\qr")
             Try
                 LicForm.tx_info.Rtf = InfoTxtBold
             Catch ex As Exception

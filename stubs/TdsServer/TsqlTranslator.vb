@@ -246,6 +246,9 @@ Public Class TsqlTranslator
                 i += 2 ' [db].[dbo].x / master.sys.x
             ElseIf x.IsName AndAlso x.Lower = "dbo" AndAlso at(1) IsNot Nothing AndAlso at(1).IsOp(".") AndAlso at(2) IsNot Nothing AndAlso at(2).IsName Then
                 i += 2
+            ElseIf x.IsName AndAlso x.Lower = "information_schema" AndAlso at(1) IsNot Nothing AndAlso at(1).IsOp(".") AndAlso at(2) IsNot Nothing AndAlso at(2).IsName Then
+                ' INFORMATION_SCHEMA.x as SQL Server gives it (schema dbo): the view sys.information_schema_x
+                l.Add(Id("sys")) : l.Add(Op(".")) : l.Add(Id("information_schema_" & at(2).Lower)) : i += 3
             ElseIf x.IsOp("::") Then
                 i += 1
             ElseIf x.Kind = TokKind.Ident AndAlso (x.Lower = "sysprocesses" OrElse x.Lower = "sysdatabases") AndAlso Not (l.Count > 0 AndAlso l(l.Count - 1).IsOp(".")) Then

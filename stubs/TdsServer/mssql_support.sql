@@ -13,7 +13,8 @@
 -- Tables: mssql_extended_properties(name citext primary key, value text)  -- database-level extended properties
 --         mssql_triggers(name citext primary key, parent_table citext, body text)  -- recorded T-SQL triggers, not run
 -- Views: sysobjects(id, name, xtype, type, parent_obj, crdate, uid); schema sys: sys.databases, sys.sysdatabases,
---        sys.sysprocesses, sys.extended_properties, sys.objects, sys.tables
+--        sys.sysprocesses, sys.extended_properties, sys.objects, sys.tables,
+--        sys.information_schema_columns/_tables (INFORMATION_SCHEMA.COLUMNS/TABLES)
 -- Functions: object_id(text[,text]), db_id([text]), db_name([int]), fn_listextendedproperty(7 x text),
 --        getdate(), len(text), charindex(text,text[,int]), dateadd(text,int,timestamp), datediff(text,ts,ts),
 --        datepart(text,ts), year/month/day(ts), stuff(text,int,int,text), round(double precision,int), isnumeric(text)
@@ -174,7 +175,27 @@ CREATE OR REPLACE VIEW sys.sysprocesses AS
          coalesce(a.state, '')::citext AS status, ''::citext AS cmd
     FROM pg_stat_activity a WHERE a.backend_type = 'client backend';
 CREATE OR REPLACE VIEW sys.extended_properties AS
-  SELECT 0 AS class, 0 AS major_id, 0 AS minor_id, p.name, p.value FROM public.mssql_extended_properties p;
+  SELECT 0 AS class, 0 AS major_id, 0 AS minor_id, p.name, p.value, 'DATABASE'::citext AS class_desc
+    FROM public.mssql_extended_properties p;
+-- INFORMATION_SCHEMA.COLUMNS / TABLES as SQL Server gives them (the listener reads INFORMATION_SCHEMA.x
+-- as sys.information_schema_x): schema public is dbo, names as CREATE TABLE spelled them (column comments)
+CREATE OR REPLACE VIEW sys.information_schema_tables AS
+  SELECT current_database()::citext AS table_catalog,
+         (CASE n.nspname WHEN 'public' THEN 'dbo' ELSE n.nspname END)::citext AS table_schema,
+         c.relname::citext AS table_name, (CASE WHEN c.relkind IN ('v', 'm') THEN 'VIEW' ELSE 'BASE TABLE' END)::citext AS table_type
+    FROM pg_class c JOIN pg_namespace n ON n.oid = c.relnamespace
+   WHERE c.relkind IN ('r', 'p', 'v', 'm') AND n.nspname NOT IN ('pg_catalog', 'information_schema', 'pg_toast', 'sys');
+CREATE OR REPLACE VIEW sys.information_schema_columns AS
+  SELECT current_database()::citext AS table_catalog,
+         (CASE c.table_schema WHEN 'public' THEN 'dbo' ELSE c.table_schema END)::citext AS table_schema,
+         c.table_name::citext AS table_name,
+         coalesce(col_description((quote_ident(c.table_schema) || '.' || quote_ident(c.table_name))::regclass, c.ordinal_position::integer),
+                  c.column_name)::citext AS column_name,
+         c.ordinal_position::integer AS ordinal_position, c.column_default::citext AS column_default,
+         c.is_nullable::citext AS is_nullable, c.data_type::citext AS data_type,
+         c.character_maximum_length::integer AS character_maximum_length
+    FROM information_schema.columns c
+   WHERE c.table_schema NOT IN ('pg_catalog', 'information_schema', 'sys');
 CREATE OR REPLACE VIEW sys.objects AS
   SELECT o.id AS object_id, o.name, o.xtype AS type, o.parent_obj AS parent_object_id FROM public.sysobjects o;
 CREATE OR REPLACE VIEW sys.tables AS
