@@ -29,6 +29,8 @@ echo "SMTP stand-in on 127.0.0.1:$OBVIRIO_SMTP_PORT, messages in $OBVIRIO_MAILDI
 # Outside services the program names, pointed at this machine: the time servers of the licence
 # check (nothing answers there, so the time comes from SQL) and the sign-in stand-in.
 export OBVIRIO_NTP_SERVERS="127.0.0.1" OBVIRIO_TIME_URL="http://127.0.0.1:9/"
+# the new-version check at start (nothing answers there either: the status bar says so)
+export OBVIRIO_UPDATE_URL="http://127.0.0.1:9/AktualneWersje.xml"
 OAUTH_PORT="${OAUTH_PORT:-14380}"
 export OBVIRIO_OAUTH_GOOGLE_AUTH_URL="http://127.0.0.1:$OAUTH_PORT/o/oauth2/v2/auth" \
   OBVIRIO_OAUTH_GOOGLE_TOKEN_URL="http://127.0.0.1:$OAUTH_PORT/token" \

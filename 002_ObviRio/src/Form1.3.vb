@@ -68,7 +68,7 @@ Partial Public Class Form1
         Catch ex As Exception
         End Try
 
-        NowaWersja.Init(Reg_Proj_Update_Url, Reg_Proj_XML, 7, True, PomocToolStripMenuItem, pg1, pic_NowaWersja, lb_Status, WersjaUprawenien, Reg_Proj_Wersja_Int, "Subiekt", LicInfo)
+        NowaWersja.Init(If(Environment.GetEnvironmentVariable("OBVIRIO_UPDATE_URL"), Reg_Proj_Update_Url), Reg_Proj_XML, 7, True, PomocToolStripMenuItem, pg1, pic_NowaWersja, lb_Status, WersjaUprawenien, Reg_Proj_Wersja_Int, "Subiekt", LicInfo)
 
         Form1_Start()
         If IsGarlara Then NowaWersja.HideUpdateMenu()

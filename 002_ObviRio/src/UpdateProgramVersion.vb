@@ -18,6 +18,8 @@ Public Class UpdateProgramVersion
     Private WithEvents pObrazek As PictureBox
     Private pStatus As ToolStripStatusLabel
     Private pPasek As ToolStripProgressBar
+    Private pBlad As String = ""
+    Private Const UwagaBrakPolaczenia As String = "   (Aktualizacja: brak połączenia z serwerem aktualizacji)"
 
     Public ReadOnly Property NewProgramVersion As Integer = -1
 
@@ -59,6 +61,8 @@ Public Class UpdateProgramVersion
 
     ''' <summary>Sets the picture's image (Nothing keeps the designer's one) and shows it when a newer version is known.</summary>
     Public Sub SetUpPictureNewVersion(Obrazek As Object)
+        ' the start rewrites the status bar after a check that ended early: the note comes back
+        If pBlad <> "" Then PokazInfo(pBlad)
         If pObrazek Is Nothing Then Exit Sub
         If TypeOf Obrazek Is Image Then pObrazek.Image = CType(Obrazek, Image)
         pObrazek.Cursor = Cursors.Hand
@@ -148,8 +152,9 @@ Public Class UpdateProgramVersion
     End Function
 
     Private Sub PokazInfo(Blad As String)
+        pBlad = Blad
         If Blad <> "" Then
-            If pStatus IsNot Nothing Then pStatus.Text &= "   (Aktualizacja: brak połączenia z serwerem aktualizacji)"
+            If pStatus IsNot Nothing AndAlso Not pStatus.Text.Contains(UwagaBrakPolaczenia) Then pStatus.Text &= UwagaBrakPolaczenia
             Exit Sub
         End If
         If pMenu IsNot Nothing Then pMenu.Visible = JestNowsza()
