@@ -14,6 +14,8 @@ export OBVIRIO_SMTP_PORT="${OBVIRIO_SMTP_PORT:-2525}" OBVIRIO_MAILDIR="${OBVIRIO
 # stop only the stand-ins on these ports (others may run on other ports); start.sh stops the listener
 SMTP_PID_FILE="/tmp/obvirio_smtp_$OBVIRIO_SMTP_PORT.pid"
 [ -f "$SMTP_PID_FILE" ] && kill "$(cat "$SMTP_PID_FILE")" 2>/dev/null || true
+# whatever still holds these ports (e.g. a listener that knew the database before it was made anew)
+fuser -k -n tcp "$TDS_PORT" "$OBVIRIO_SMTP_PORT" "${OAUTH_PORT:-14380}" >/dev/null 2>&1 || true
 TDS_DATABASES="" bash "$ALL_HERE/TdsServer/start.sh"
 PGBIN_ALL="$(ls -d /usr/lib/postgresql/*/bin | sort -V | tail -1)"
 runuser -u postgres -- "$PGBIN_ALL/dropdb" -h /tmp -p "$PG_PORT" --if-exists --force "$OBVIRIO_SQLDB"
