@@ -27,6 +27,8 @@ Public Class fm_WybierzFlage
 
     Private Sub fm_WybierzFlage_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' The grid's data source must supply flw and ID columns before Load.
+        ' Mono's grid makes no column for a Byte() field (.NET makes an image column)
+        If dgv.Columns("flw") Is Nothing Then dgv.Columns.Add(New DataGridViewImageColumn With {.Name = "flw", .DataPropertyName = CType(dgv.DataSource, DataTable).Columns("flw").ColumnName})
         dgv.Columns("flw").Visible = True
         dgv.Columns("ID").Visible = False
         dgv.Columns("flw").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter

@@ -559,9 +559,10 @@ CREATE TABLE sl_Panstwo (
   pa_KodPanstwaUE citext  NULL
 );
 
--- Currencies; wl_Id is the currency code (document and rule columns hold the code).
+-- Currencies; wl_Symbol is the currency code (document and rule columns hold the code), wl_Id
+-- a number (the filter lists of the rule windows take it as an integer id).
 CREATE TABLE sl_Waluta (
-  wl_Id              citext  NOT NULL PRIMARY KEY,
+  wl_Id              integer NOT NULL PRIMARY KEY,
   wl_Symbol          citext  NULL,
   wl_Nazwa           citext  NULL,
   wl_LiczbaJednostek integer NULL DEFAULT 1,
@@ -680,7 +681,7 @@ INSERT INTO adr__Ewid (adr_Id, adr_IdObiektu, adr_TypAdresu, adr_Symbol, adr_Naz
   VALUES (1, 1, 8, 'FIRMA', 'Hurtownia Testowa', 'Hurtownia Testowa Sp. z o.o.', 'ul. Przykładowa 1', '00-001', 'Warszawa', '526-025-02-74', '22 000 00 00', '');
 INSERT INTO rb__RachBankowy (rb_Id, rb_TypObiektu, rb_Podstawowy, rb_Nazwa, rb_Numer, rb_Bank, rb_IdWaluty)
   VALUES (1, 0, 1, 'Rachunek podstawowy', '60 1020 1026 0000 1234 5678 9012', 'Bank Testowy', 'PLN');
-INSERT INTO sl_Waluta (wl_Id, wl_Symbol, wl_Nazwa, wl_LiczbaJednostek, wl_Aktywna) VALUES ('PLN', 'PLN', 'złoty polski', 1, 1);
+INSERT INTO sl_Waluta (wl_Id, wl_Symbol, wl_Nazwa, wl_LiczbaJednostek, wl_Aktywna) VALUES (1, 'PLN', 'złoty polski', 1, 1);
 INSERT INTO sl_Magazyn (mag_Id, mag_Symbol, mag_Nazwa, mag_Opis, mag_Glowny, mag_Status) VALUES (1, 'MAG', 'Magazyn główny', '', 1, 1);
 
 -- The operator (login name "Kowalski Jan": surname then first name). uz_Haslo holds the
@@ -696,3 +697,11 @@ INSERT INTO adr__Ewid (adr_Id, adr_IdObiektu, adr_TypAdresu, adr_Symbol, adr_Naz
 INSERT INTO pd_Blokada (bl_Id, bl_BlokadaSubiekt, bl_BlokadaRew) VALUES (1, NULL, NULL);
 INSERT INTO kh_parametrG (khp_Id) VALUES (1);
 INSERT INTO tw_parametr (twp_Id) VALUES (1);
+
+-- Print types and layouts (the host's own dictionaries, never empty there): the print-template
+-- rules window lists the types and needs one to make a rule. Sales invoice, its correction.
+INSERT INTO wy_Typ (wtp_Id, wtp_Nazwa) VALUES (101, 'Faktura sprzedaży'), (107, 'Korekta faktury sprzedaży');
+INSERT INTO wy_Wzorzec (wzw_Id, wzw_Typ, wzw_Nazwa, wzw_TypPliku, wzw_Zablokowany) VALUES
+  (1, 101, 'Faktura VAT', 0, 0),
+  (2, 101, 'Faktura VAT z rabatem', 0, 0);
+INSERT INTO wy_WzDomyslny (wzd_Typ, wzd_WzorzecId, wzd_NazwaKomputera) VALUES (101, 1, NULL);

@@ -33,9 +33,55 @@ Public Class ConfigTests
         TestDb.Przygotuj()
     End Sub
 
+    Private Shared ReadOnly PortSmtp As Integer = CInt(If(Environment.GetEnvironmentVariable("OBVIRIO_SMTP_PORT"), "2525"))
+
+    ''' <summary>
+    ''' Drives a dialog that a job shows modally: once an open form of type T has been seen shown
+    ''' on two ticks of a timer (its Load is over), Akcja runs on it inside the dialog's loop.
+    ''' </summary>
+    Private Shared Sub GdyOtwarty(Of T As Form)(Akcja As Action(Of T))
+        Dim Widziany As Integer = 0
+        Dim tm As New Timer With {.Interval = 150}
+        AddHandler tm.Tick, Sub()
+                                Dim f As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal)
+                                Widziany = If(f Is Nothing, 0, Widziany + 1)
+                                If Widziany < 2 Then Return
+                                tm.Stop() : tm.Dispose()
+                                Akcja(f)
+                            End Sub
+        tm.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Answers every message box the job shows (MsgBox, FlexibleMessageBox) with the button of
+    ''' that text until the returned timer is stopped; the texts of the boxes go to Teksty.
+    ''' </summary>
+    Private Shared Function Odpowiadaj(Przycisk As String, Teksty As List(Of String)) As Timer
+        Dim tm As New Timer With {.Interval = 150}
+        AddHandler tm.Tick, Sub()
+                                For Each okno As Form In Application.OpenForms.Cast(Of Form).ToList
+                                    If Not okno.Visible OrElse Not okno.GetType.Name.Contains("MessageBox") Then Continue For
+                                    Dim Wszystkie As New List(Of Control)
+                                    Dim Zbierz As Action(Of Control) = Nothing
+                                    Zbierz = Sub(c)
+                                                 Wszystkie.Add(c)
+                                                 For Each d As Control In c.Controls : Zbierz(d) : Next
+                                             End Sub
+                                    Zbierz(okno)
+                                    Dim bt = Wszystkie.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = Przycisk)
+                                    If bt Is Nothing Then Continue For
+                                    Dim Napisy = okno.GetType.GetFields(F).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(okno)))
+                                    Teksty.Add(String.Join(" ", Wszystkie.Where(Function(c) TypeOf c IsNot Button).Select(Function(c) c.Text).Concat(Napisy)))
+                                    bt.PerformClick()
+                                Next
+                            End Sub
+        tm.Start()
+        Return tm
+    End Function
+
     Private Shared Function Konto(Domyslne As Boolean) As Integer
         Dim k As New KontoEmailKonfiguracja(Form1.Myconn.SqlConn, 42)
-        Assert.True(k.DodajPowrawKonfiguracjeEmail(-1, Domyslne, "biuro@example.com", "127.0.0.1", "", "", 2525, KontoEmailKonfiguracja.RodzajSzyfrowania.Brak, False, "potw@example.com"))
+        Assert.True(k.DodajPowrawKonfiguracjeEmail(-1, Domyslne, "biuro@example.com", "127.0.0.1", "", "", PortSmtp, KontoEmailKonfiguracja.RodzajSzyfrowania.Brak, False, "potw@example.com"))
         Dim Id As Integer = -1
         sql_Select_Value(Form1.Myconn.SqlConn, True, Id, "SELECT MAX(konf_konfId) AS Id FROM dbo.ralsaza_konfiguracja WHERE konf_prgId=42 AND konf_int1=1974", "Id")
         Return Id
@@ -206,5 +252,188 @@ Public Class ConfigTests
         Application.DoEvents()
         Assert.True(fm.Visible)
         fm.Close()
+    End Sub
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub WzorceWydruku_RegulyDodajPoprawPrzesunUsun()
+        Przygotuj()
+        sql_Exec(Form1.Myconn.SqlConn, True, "DELETE FROM dbo.ralsaza_EmailFSWzr WHERE wze_TypW>0")
+        Dim fm As New fm_WzorceWydruku With {.RodzajWzorca = 1}
+        fm.Show()
+        Application.DoEvents()
+        Dim Reguly As DataTable = Pole(fm, "DtDok")
+        Assert.Equal(0, Reguly.Rows.Count)
+        ' Two rules for sales invoices with the two layouts of wy_Wzorzec.
+        For Each Uklad As Integer In {1, 2}
+            GdyOtwarty(Of fm_DodajSchemat)(Sub(d)
+                                               Pole(d, "OpcTypWydruku").WybierzOpcjeID(101)
+                                               Pole(d, "OpcWzorzecWydruku").WybierzOpcjeID(Uklad)
+                                               CType(Pole(d, "bt_Ok"), Button).PerformClick()
+                                           End Sub)
+            Wywolaj(fm, "bt_dodaj_dok_Click", Nothing, EventArgs.Empty)
+        Next
+        Dim Uklady = Function() Reguly.Rows.Cast(Of DataRow).Select(Function(r) r("wzw_Nazwa").ToString).ToArray
+        Assert.Equal({"Faktura VAT", "Faktura VAT z rabatem"}, Uklady())
+        Assert.Equal("Faktura sprzedaży", Reguly.Rows(0)("wtp_Nazwa").ToString)
+
+        Dim dgv As DataGridView = Pole(fm, "dgv_dok")
+        dgv.ClearSelection() : dgv.Rows(1).Selected = True
+        Wywolaj(fm, "bt_up_Click", Nothing, EventArgs.Empty)
+        Assert.Equal({"Faktura VAT z rabatem", "Faktura VAT"}, Uklady())
+        dgv.ClearSelection() : dgv.Rows(0).Selected = True
+        Wywolaj(fm, "bt_down_Click", Nothing, EventArgs.Empty)
+        Assert.Equal({"Faktura VAT", "Faktura VAT z rabatem"}, Uklady())
+
+        ' Edit: a subtitle filter on the first rule.
+        dgv.ClearSelection() : dgv.Rows(0).Selected = True
+        GdyOtwarty(Of fm_DodajSchemat)(Sub(d)
+                                           Pole(d, "OpcUwagiPodtytEmail").WybierzOpcjeID(1)
+                                           Pole(d, "tx_UwagiPodtytulEmail").Text = "Eksport"
+                                           CType(Pole(d, "bt_Ok"), Button).PerformClick()
+                                       End Sub)
+        Wywolaj(fm, "bt_popraw_dok_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("Podtytul zawiera: Eksport", Reguly.Rows(0)("iPar1_info").ToString)
+
+        ' Delete the second rule after the question.
+        dgv.ClearSelection() : dgv.Rows(1).Selected = True
+        Dim Pytania As New List(Of String)
+        Dim tm = Odpowiadaj("Yes", Pytania)
+        Wywolaj(fm, "bt_usun_dok_Click", Nothing, EventArgs.Empty)
+        tm.Stop()
+        Assert.Single(Pytania)
+        Assert.Equal({"Faktura VAT"}, Uklady())
+        Assert.Equal(1, CInt(Reguly.Rows(0)("wze_Kolejnosc")))
+        fm.Close()
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub DodajSchemat_BezTypuIWzorcaOdmawia()
+        Przygotuj()
+        Dim d As New fm_DodajSchemat With {.RodzajWzorca = 1}
+        d.Show()
+        Application.DoEvents()
+        Dim Ok As Button = Pole(d, "bt_Ok")
+        Ok.PerformClick()
+        Assert.False(d.ParamWynikOK)
+        ' A type alone is not enough: a print layout or an e-mail template is required.
+        Pole(d, "OpcTypWydruku").WybierzOpcjeID(101)
+        Ok.PerformClick()
+        Assert.False(d.ParamWynikOK)
+        Assert.False(d.IsDisposed)
+        Pole(d, "OpcWzorzecWydruku").WybierzOpcjeID(2)
+        Ok.PerformClick()
+        Assert.True(d.ParamWynikOK)
+        Assert.Equal(2, d.ParamWzorzecWydruku)
+        d.Dispose()
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub PolaDomyslne_ZakladaPolaEmailKontrahenta()
+        Przygotuj()
+        sql_Exec(Form1.Myconn.SqlConn, True, "DELETE FROM dbo.pw_Pole WHERE pwp_Nazwa LIKE 'Adres E-mail%'")
+        Dim fm = Otworz()
+        Dim Pytania As New List(Of String)
+        Dim tm = Odpowiadaj("Yes", Pytania)
+        Wywolaj(fm, "bt_PolaDomyslne_Click", Nothing, EventArgs.Empty)
+        tm.Stop()
+        Assert.Contains(Pytania, Function(p) p.Contains("Adres E-mail e-Faktura"))
+        Dim Pola As New DataTable
+        sql_Select(Form1.Myconn.SqlConn, True, Pola, "SELECT pwp_Id, pwp_Nazwa FROM dbo.pw_Pole WHERE pwp_Nazwa LIKE 'Adres E-mail%' ORDER BY pwp_Nazwa")
+        Assert.Equal(2, Pola.Rows.Count)
+        Dim Faktura As Integer = CInt(Pola.Select("pwp_Nazwa='Adres E-mail e-Faktura'")(0)("pwp_Id"))
+        Assert.Equal(Faktura, New Konfiguracja_RALSAZA(Form1.Myconn.SqlConn, 1, 42, Nothing).VInt6)
+        Assert.True(New Konfiguracja_RALSAZA(Form1.Myconn.SqlConn, 0, 42, Nothing).VBool3)
+        fm.Close()
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub EmailTestowyNal_WiadomoscDochodziDoSerwera()
+        Przygotuj()
+        Konto(True)
+        Dim Skrzynka As String = IO.Path.Combine(If(Environment.GetEnvironmentVariable("OBVIRIO_MAILDIR"), "/tmp/obvirio_maildir"), "new")
+        Dim Przed As Integer = If(IO.Directory.Exists(Skrzynka), IO.Directory.GetFiles(Skrzynka).Length, 0)
+        Dim fm = Otworz()
+        Pole(fm, "tx_email_alert").Text = "alert-nal@example.com"
+        Pole(fm, "CmbNalEmail").WybierzDowolny()
+        Dim Komunikaty As New List(Of String)
+        Dim tm = Odpowiadaj("OK", Komunikaty)
+        Wywolaj(fm, "bt_Nal_email_testowy_Click", Nothing, EventArgs.Empty)
+        tm.Stop()
+        Assert.True(Komunikaty.Any(Function(k) k.Contains("Wysłano powiadomienie poprawnie")), String.Join("|", Komunikaty))
+        Dim Nowe = IO.Directory.GetFiles(Skrzynka).Select(Function(p) IO.File.ReadAllText(p)).Where(Function(t) t.Contains("alert-nal@example.com")).ToList
+        Assert.True(IO.Directory.GetFiles(Skrzynka).Length > Przed)
+        Assert.NotEmpty(Nowe)
+        fm.Close()
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub WzorceEmail_UsuwaWzorzecAleNieDomyslny()
+        Przygotuj()
+        Dim Nowy As New fm_EdytorWzorow With {.IdWzorca = -1, .TypWzorca = Form1.IdWiadomosciEnum.InfoFS}
+        Nowy.Show()
+        Pole(Nowy, "tx_Nazwa").Text = "Do usunięcia"
+        Pole(Nowy, "tx_Temat").Text = "Faktura"
+        Pole(Nowy, "tx_Tresc").Text = "<p>Faktura</p>"
+        Assert.True(CBool(Wywolaj(Nowy, "Zapisz")))
+        Nowy.Close()
+        ' A template marked default is refused.
+        sql_Exec(Form1.Myconn.SqlConn, True, "UPDATE dbo.ralsaza_EmailHTMLNal SET htm_Domyslny=1 WHERE htm_Nazwa='Do usunięcia'")
+        Dim fm = Otworz()
+        Dim Wiersz = Function() CType(Pole(fm, "dgv_dok_FS"), DataGridView).Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) r.Cells("htm_Nazwa").Value.ToString = "Do usunięcia")
+        Wiersz().Selected = True
+        Dim Komunikaty As New List(Of String)
+        Dim tmTak = Odpowiadaj("Yes", Komunikaty), tmOk = Odpowiadaj("OK", Komunikaty)
+        Wywolaj(fm, "bt_FS_Usun_Click", Nothing, EventArgs.Empty)
+        Assert.Contains(Komunikaty, Function(k) k.Contains("Nie można usunąć wzorca domyślnego"))
+        Assert.NotNull(Wiersz())
+        fm.Close()
+        sql_Exec(Form1.Myconn.SqlConn, True, "UPDATE dbo.ralsaza_EmailHTMLNal SET htm_Domyslny=0 WHERE htm_Nazwa='Do usunięcia'")
+        fm = Otworz()
+        Wiersz().Selected = True
+        Wywolaj(fm, "bt_FS_Usun_Click", Nothing, EventArgs.Empty)
+        tmTak.Stop() : tmOk.Stop()
+        Assert.Null(Wiersz())
+        fm.Close()
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub KontaEmail_DodajePoprawiaPrzezOkno()
+        Przygotuj()
+        Dim fm = Otworz()
+        Dim Konta As DataTable = Nothing
+        GdyOtwarty(Of fm_KonfigEmail)(Sub(d)
+                                          Pole(d, "tx_email_od").Text = "sklep@example.com"
+                                          Pole(d, "tx_smtp_server").Text = "127.0.0.1"
+                                          Pole(d, "tx_smtp_port").Text = PortSmtp.ToString
+                                          Pole(d, "tx_smtp_login").Text = "sklep"
+                                          Pole(d, "tx_smtp_haslo").Text = "tajne"
+                                          CType(Pole(d, "bt_OK"), Button).PerformClick()
+                                      End Sub)
+        Wywolaj(fm, "bt_EmailDodaj_Click", Nothing, EventArgs.Empty)
+        Dim dgv As DataGridView = Pole(fm, "dgvEmail")
+        Dim Wiersz = dgv.Rows.Cast(Of DataGridViewRow).Last(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) "sklep@example.com".Equals(c.Value)))
+        Dim Id As Integer = CInt(Wiersz.Cells("konf_konfId").Value)
+        dgv.ClearSelection() : Wiersz.Selected = True
+        GdyOtwarty(Of fm_KonfigEmail)(Sub(d)
+                                          Assert.Equal("tajne", Pole(d, "tx_smtp_haslo").Text)
+                                          Pole(d, "tx_smtp_server").Text = "localhost"
+                                          CType(Pole(d, "bt_OK"), Button).PerformClick()
+                                      End Sub)
+        Wywolaj(fm, "bt_EmailPopraw_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("localhost", New Konfiguracja_RALSAZA(Form1.Myconn.SqlConn, Id, 42, Nothing).VStr4)
+        fm.Close()
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub KonfigEmail_BezSerweraNieZapisuje()
+        Przygotuj()
+        Dim d As New fm_KonfigEmail With {.KonfiguracjaId = -1}
+        d.Show()
+        Application.DoEvents()
+        Pole(d, "tx_email_od").Text = "sklep@example.com"
+        Pole(d, "tx_smtp_server").Text = ""
+        CType(Pole(d, "bt_OK"), Button).PerformClick()
+        Assert.Equal(-1, d.WynikDodawaniaKonta)
+        Assert.False(d.IsDisposed)
+        d.Dispose()
     End Sub
 End Class
