@@ -169,6 +169,10 @@ Partial Public Class Form1
                                     logWysylki.iDokKsefStatus = 6
                                     logWysylki.iDokStatus = 0
                                     bWysylkaWystapilyBledy = True
+                                Else
+                                    ' The status of the generated e-invoice decides below
+                                    ' whether the document goes into the batch.
+                                    iDokStatus = dok.StatusKSeF
                                 End If
                             End If
                         End If
@@ -192,9 +196,9 @@ Partial Public Class Form1
 
                         End Try
                     End If
-                    ' iDokStatus is only changed to 6 on a failed generation; otherwise it keeps
-                    ' the value read from the row at the start of the iteration, and only statuses
-                    ' outside this set go into the batch.
+                    ' iDokStatus is 6 after a failed generation, the new status after a
+                    ' generation, else the value read from the row; only statuses outside this set
+                    ' go into the batch.
                     If {0, 2, 3, 6, 7}.Contains(iDokStatus) Then
                         If String.IsNullOrEmpty(StatusKSeF) Then logWysylki.sWynik = "Nie wysłano do KSeF, błędny status wygenerowanej EFaktury: " & KSeFStatus(iDokStatus)
                         logWysylki.iDokKsefStatus = iDokStatus

@@ -102,7 +102,6 @@ Namespace InsERT
         Public ReadOnly Property SuDokumentyManager As SuDokumentyManager
         Public ReadOnly Property KontrahenciManager As KontrahenciManager
         Public ReadOnly Property TowaryManager As TowaryManager
-        Public ReadOnly Property EFakturyKSeFManager As EFakturyKSeFManager
         Public Sub Zakoncz()
             Sesja.Zamknij()
         End Sub
@@ -119,7 +118,6 @@ Namespace InsERT
         Public ReadOnly Property SuDokumentyManager As SuDokumentyManager
         Public ReadOnly Property KontrahenciManager As KontrahenciManager
         Public ReadOnly Property TowaryManager As TowaryManager
-        Public ReadOnly Property EFakturyKSeFManager As EFakturyKSeFManager
         Public Sub Zakoncz()
             If Sesja IsNot Nothing Then Sesja.Zamknij()
         End Sub
@@ -132,8 +130,6 @@ Namespace InsERT
         gtaProduktGestor
     End Enum
     Public Enum AutentykacjaEnum : gtaAutentykacjaWindows : gtaAutentykacjaMieszana : End Enum
-    Public Enum StatusKSeFEnum : gtaStatusKSeFDoWyslania : End Enum
-    Public Enum TrybOczekiwaniaNaNrKSeFEnum : gtaTrybOczekiwaniaNaNrKSeFCzekaj : End Enum
     Public Enum KontrahentParamWyszukEnum : gtaKontrahentWgIdentyfikatora : End Enum
     Public Enum TowarParamWyszukEnum : gtaTowarWgIdentyfikatora : End Enum
     Public Enum TypPlikuEnum : gtaTypPlikuPDF : End Enum
@@ -331,23 +327,6 @@ Namespace InsERT
             If DT.Rows.Count = 0 Then Throw New Runtime.InteropServices.COMException("Nie znaleziono dokumentu o identyfikatorze " & Id.ToString)
             Return New SuDokument(Sesja, DT.Rows(0))
         End Function
-    End Class
-    Public Class EFakturyKSeFManager
-        Public Sub SprawdzPoprawnoscEFakturyKSeF(DokId As Integer)
-        End Sub
-        Public Sub GenerujEFaktureKSeF(DokId As Integer)
-        End Sub
-        Public Function WyslijEFakturyKSeF(DokIds As Integer(), Tryb As TrybOczekiwaniaNaNrKSeFEnum) As OperacjaWTle
-            Return Nothing
-        End Function
-    End Class
-    Public Class OperacjaWTle
-        Public ReadOnly Property Zakonczona As Boolean
-        Public ReadOnly Property Opis As String
-        Public ReadOnly Property Status As String
-        Public ReadOnly Property Blad As String
-        Public Sub Przerwij()
-        End Sub
     End Class
     Public Class SuPozycja
         Private ReadOnly Rw As DataRow
