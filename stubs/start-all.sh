@@ -21,8 +21,8 @@ PGBIN_ALL="$(ls -d /usr/lib/postgresql/*/bin | sort -V | tail -1)"
 runuser -u postgres -- "$PGBIN_ALL/dropdb" -h /tmp -p "$PG_PORT" --if-exists --force "$OBVIRIO_SQLDB"
 bash "$ALL_HERE/SubiektDb/create_db.sh" "$OBVIRIO_SQLDB"
 
-rm -rf "$OBVIRIO_MAILDIR"; mkdir -p "$OBVIRIO_MAILDIR"
-nohup python3 -m aiosmtpd -n -l "127.0.0.1:$OBVIRIO_SMTP_PORT" -c aiosmtpd.handlers.Mailbox "$OBVIRIO_MAILDIR" \
+rm -rf "$OBVIRIO_MAILDIR"
+nohup /usr/bin/python3 -m aiosmtpd -n -l "127.0.0.1:$OBVIRIO_SMTP_PORT" -c aiosmtpd.handlers.Mailbox "$OBVIRIO_MAILDIR" \
   >"/tmp/obvirio_smtp_$OBVIRIO_SMTP_PORT.log" 2>&1 &
 echo $! >"$SMTP_PID_FILE"
 for i in $(seq 1 50); do (echo > "/dev/tcp/127.0.0.1/$OBVIRIO_SMTP_PORT") 2>/dev/null && break; sleep 0.2; done
