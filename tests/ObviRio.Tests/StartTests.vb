@@ -107,4 +107,42 @@ Public Class StartTests
         Assert.False(lic.ReadLicenseDB(m.SqlConn, True, plik, True, 0))
         Assert.True(lic.WersjaDemo)
     End Sub
+
+    ''' <summary>
+    ''' Runs Pokaz, which opens a modal window of type T; when the window is up, Czytaj reads it
+    ''' and the window is closed by its button named Przycisk.
+    ''' </summary>
+    Private Shared Sub ZamknijOkno(Of T As Form)(Pokaz As Action, Przycisk As String, Czytaj As Action(Of T))
+        Dim tm As New Timer With {.Interval = 200}
+        AddHandler tm.Tick, Sub()
+                                Dim fm As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                If fm Is Nothing OrElse Not fm.Visible Then Exit Sub
+                                tm.Stop()
+                                Czytaj(fm)
+                                CType(fm.Controls.Find(Przycisk, True)(0), Button).PerformClick()
+                            End Sub
+        tm.Start()
+        Pokaz()
+        tm.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub InformacjaDemo_PokazujePolskieLitery()
+        Dim Tekst As String = ""
+        ZamknijOkno(Of RALSAZADemoInfo)(Sub() RALSAZADemoInfo.DemoInfoMsgBox(Nothing, 42, "<c>Aktywowano czasową wersję <b>próbną</b> żółć"), "bt_OK",
+                                         Sub(fm) Tekst = fm.Controls.Find("tx_info", True)(0).Text.Trim())
+        Assert.Equal("Aktywowano czasową wersję próbną żółć", Tekst)
+    End Sub
+
+    <Fact>
+    Public Sub OProgramie_PokazujeLicencjeINip()
+        Dim Nazwa As String = "", Nip As String = ""
+        ZamknijOkno(Of fm_about)(Sub() Call New fm_about().init(False, True), "OK_Button",
+                                  Sub(fm)
+                                      Nazwa = fm.Controls.Find("lb_nazwa", True)(0).Text
+                                      Nip = fm.Controls.Find("lb_nip", True)(0).Text
+                                  End Sub)
+        Assert.Equal(Form1.licNazwa, Nazwa)
+        Assert.Equal("NIP: " & Form1.okNip, Nip)
+    End Sub
 End Class
