@@ -74,7 +74,7 @@ Namespace JR.Utils.GUI.Forms                           ' = ObviRio.JR.Utils.GUI.
             Dim fm As New Form With {.Text = If(caption, ""), .FormBorderStyle = FormBorderStyle.Sizable, .MinimizeBox = False, .MaximizeBox = False,
                                      .ShowInTaskbar = False, .StartPosition = FormStartPosition.CenterScreen, .TopMost = True, .KeyPreview = True}
             Dim Tekst As New RichTextBox With {.ReadOnly = True, .BorderStyle = BorderStyle.None, .BackColor = SystemColors.Control, .Dock = DockStyle.Fill,
-                                                .ScrollBars = RichTextBoxScrollBars.Vertical, .TabStop = False, .DetectUrls = False, .WordWrap = True}
+                                                .ScrollBars = RichTextBoxScrollBars.Vertical, .TabStop = False, .DetectUrls = False, .WordWrap = False}
             Dim Zwykla As Font = Tekst.Font
             Tekst.CreateControl()
             For Each f In PodzielZnaczniki(If(text, "").Replace(vbCrLf, vbLf))
@@ -86,6 +86,8 @@ Namespace JR.Utils.GUI.Forms                           ' = ObviRio.JR.Utils.GUI.
                 Tekst.SelectionColor = If(f.Czerwony, Color.Red, SystemColors.ControlText)
                 Tekst.SelectionAlignment = If(f.Wysrodkowany, HorizontalAlignment.Center, HorizontalAlignment.Left)
             Next
+            ' Wrapping is turned on only now: Mono fails to align a line wrapped in the unsized box.
+            Tekst.WordWrap = True
             Tekst.Select(0, 0)
 
             ' Size from the longest line and the number of lines, within most of the screen.
