@@ -8,6 +8,8 @@ Public Class ComboBoxData
 
     Public Sub New(Combo As ComboBox)
         _Combo = Combo
+        ' Items the designer left in the combo have no id, so they go
+        _Combo.Items.Clear()
     End Sub
 
     Public Sub Add(Nazwa As String, Id As Integer)

@@ -552,6 +552,9 @@ Partial Public Class fm_konfiguracja
             ' than showing the previous list.
             dgv_dok.DataSource = Nothing
             If (DTWzorceWydr.Columns.Count > 0) Then
+                ' Mono binds anew, remaking the columns, when the grid's handle is made (for a grid
+                ' on a hidden tab: when the tab is first shown), so the handle is made first
+                Dim UchwytSiatki As IntPtr = dgv_dok.Handle
                 dgv_dok.DataSource = DTTable
                 ' Every column is first hidden and made read-only. Only the columns named below
                 ' are shown again.
