@@ -436,4 +436,36 @@ Public Class ConfigTests
         Assert.False(d.IsDisposed)
         d.Dispose()
     End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub FlagiWlasne_ZakladaFlageWPieciuGrupachPodWybranymNumerem()
+        TestDb.Polacz()
+        sql_Exec(Form1.Myconn.SqlConn, True, "DELETE FROM dbo.fl__Flagi WHERE flg_Text='Wysłany dokument E-mailem' OR flg_Id=9001")
+        ' Number 1 is taken in one of the five groups only: it is not offered.
+        sql_Exec(Form1.Myconn.SqlConn, True, "INSERT INTO dbo.fl__Flagi (flg_Id,flg_Numer,flg_Text,flg_IdGrupy,flg_Domyslna,flg_DomyslnyKomentarz) VALUES (9001,1,'Inna',12,0,'')")
+        Przygotuj()
+        ' The flag images that the start cuts from its strip; without them the picker's grid fails
+        ' to paint and the dialog closes at once.
+        Wywolaj(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Form1)), "LoadFlagaKsefStatus")
+        Dim fm = Otworz()
+        Dim Oferowane As New List(Of Integer)
+        GdyOtwarty(Of fm_WybierzFlage)(Sub(d)
+                                           Dim dgv As DataGridView = Pole(d, "dgv")
+                                           Oferowane.AddRange(dgv.Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells("ID").Value)))
+                                           dgv.CurrentCell = dgv.Rows(1).Cells("flw")
+                                           CType(Pole(d, "bt_OK"), Button).PerformClick()
+                                           Oferowane.Add(d.WybranaFlagaId)
+                                       End Sub)
+        Wywolaj(fm, "bt_FlagiWlasne_Click", Nothing, EventArgs.Empty)
+        Assert.DoesNotContain(1, Oferowane)
+        Assert.Equal(Oferowane(1), Oferowane.Last)
+        Dim Grupy As New DataTable
+        Assert.True(sql_Select(Form1.Myconn.SqlConn, True, Grupy, "SELECT flg_Id, flg_IdGrupy FROM dbo.fl__Flagi WHERE flg_Text='Wysłany dokument E-mailem' AND flg_Numer=" & Oferowane.Last.ToString & " ORDER BY flg_IdGrupy"))
+        Assert.Equal(New Integer() {4, 5, 6, 12, 16}, Grupy.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("flg_IdGrupy"))).ToArray)
+        Dim FS As New Konfiguracja_RALSAZA(Form1.Myconn.SqlConn, 1, 42, Nothing)
+        Assert.Equal(CInt(Grupy.Rows(0)("flg_Id")), FS.VInt7)
+        Assert.True(FS.VBool3)
+        Assert.Equal(FS.VInt7, Pole(fm, "DicFSFlaga").SelectedId)
+        fm.Close()
+    End Sub
 End Class
