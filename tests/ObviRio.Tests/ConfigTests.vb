@@ -103,7 +103,8 @@ Public Class ConfigTests
         Assert.NotEmpty(CType(Pole(GetType(fm_konfiguracja), "TagLista"), IList))
         Pole(fm, "OpcMagFS").ZaznaczID(-1) : Pole(fm, "OpcMagNal").ZaznaczID(-1) : Pole(fm, "OpcMagWez").ZaznaczID(-1)
         Pole(fm, "OpcDok").ZaznaczID("2")
-        Pole(fm, "OpcUzUruchom").ZaznaczID(-1) : Pole(fm, "OpcUzKonfig").ZaznaczID(-1)
+        Dim Uzytkownik As Integer = CInt(CType(Pole(GetType(Form1), "DTPersonel"), DataTable).Rows(0)("uz_id"))
+        Pole(fm, "OpcUzUruchom").ZaznaczID(-1) : Pole(fm, "OpcUzKonfig").ZaznaczID(Uzytkownik)
         For Each c In {"CmbFSEmail", "CmbNalEmail", "CmbWezEmail", "CmbMailEmail"}
             Pole(fm, c).WybierzDowolny()
         Next
@@ -111,6 +112,13 @@ Public Class ConfigTests
         Pole(fm, "ch_FS_Kopia_email").Checked = True
         Pole(fm, "tx_FS_Kopia_email").Text = "kopia@example.com"
         Pole(fm, "tx_email_alert").Text = "alert@example.com"
+        ' One option of each other tab: General, KSeF, receivables, demands, mailing.
+        Pole(fm, "ch_Ogolne_CRM_Zgoda_Email").Checked = True
+        Pole(fm, "ch_Personel").Checked = True : Pole(fm, "DicPersonel").SetSelectedID(Uzytkownik)
+        Pole(fm, "num_KSEF_paczka").Value = 20
+        Pole(fm, "ch_Nal_Kopia_email").Checked = True : Pole(fm, "tx_Nal_Kopia_email").Text = "nal@example.com"
+        Pole(fm, "ch_Wez_DolaczDokum").Checked = True
+        Pole(fm, "ch_Mail_Kopia_email").Checked = True : Pole(fm, "tx_Mail_Kopia_email").Text = "mail@example.com"
         Wywolaj(fm, "bt_zapisz_Click", Nothing, EventArgs.Empty)
         Application.DoEvents()
         Assert.True(fm.IsDisposed)
@@ -120,6 +128,20 @@ Public Class ConfigTests
         Assert.True(Pole(fm, "tx_FS_Kopia_email").Enabled)
         Assert.Equal("kopia@example.com", Pole(fm, "tx_FS_Kopia_email").Text)
         Assert.Equal(New Integer() {2}, Pole(fm, "OpcDok").ZaznaczoneID)
+        Assert.True(Pole(fm, "ch_Ogolne_CRM_Zgoda_Email").Checked)
+        Assert.Equal(Uzytkownik, Pole(fm, "DicPersonel").SelectedId)
+        Assert.Equal(CType(Pole(GetType(Form1), "DTPersonel"), DataTable).Rows(0)("uz_Login").ToString.Trim, Pole(fm, "cmb_Personel").Text)
+        Assert.Equal(20D, Pole(fm, "num_KSEF_paczka").Value)
+        Assert.Equal("nal@example.com", Pole(fm, "tx_Nal_Kopia_email").Text)
+        Assert.True(Pole(fm, "ch_Wez_DolaczDokum").Checked)
+        Assert.Equal("mail@example.com", Pole(fm, "tx_Mail_Kopia_email").Text)
+        Assert.Equal(New Integer() {Uzytkownik}, Pole(fm, "OpcUzKonfig").ZaznaczoneID)
+        ' The template grid of a tab shown later keeps the headers that Load gave it.
+        Dim dgvFS As DataGridView = Pole(fm, "dgv_dok_FS")
+        CType(Pole(fm, "tbc"), TabControl).SelectedTab = CType(dgvFS.Parent, TabPage)
+        Application.DoEvents()
+        Assert.Equal("Nazwa", dgvFS.Columns("htm_Nazwa").HeaderText)
+        Assert.False(dgvFS.Columns("htm_Dane").Visible)
         fm.Close()
     End Sub
 
