@@ -113,7 +113,7 @@ Public Class ConfigTests
         Pole(fm, "tx_FS_Kopia_email").Text = "kopia@example.com"
         Pole(fm, "tx_email_alert").Text = "alert@example.com"
         ' One option of each other tab: General, KSeF, receivables, demands, mailing.
-        Pole(fm, "ch_Ogolne_CRM_Zgoda_Email").Checked = True
+        Pole(fm, "num_ilosc_powtorzen").Value = 4
         Pole(fm, "ch_Personel").Checked = True : Pole(fm, "DicPersonel").SetSelectedID(Uzytkownik)
         Pole(fm, "num_KSEF_paczka").Value = 20
         Pole(fm, "ch_Nal_Kopia_email").Checked = True : Pole(fm, "tx_Nal_Kopia_email").Text = "nal@example.com"
@@ -128,7 +128,7 @@ Public Class ConfigTests
         Assert.True(Pole(fm, "tx_FS_Kopia_email").Enabled)
         Assert.Equal("kopia@example.com", Pole(fm, "tx_FS_Kopia_email").Text)
         Assert.Equal(New Integer() {2}, Pole(fm, "OpcDok").ZaznaczoneID)
-        Assert.True(Pole(fm, "ch_Ogolne_CRM_Zgoda_Email").Checked)
+        Assert.Equal(4D, Pole(fm, "num_ilosc_powtorzen").Value)
         Assert.Equal(Uzytkownik, Pole(fm, "DicPersonel").SelectedId)
         Assert.Equal(CType(Pole(GetType(Form1), "DTPersonel"), DataTable).Rows(0)("uz_Login").ToString.Trim, Pole(fm, "cmb_Personel").Text)
         Assert.Equal(20D, Pole(fm, "num_KSEF_paczka").Value)
