@@ -63,7 +63,7 @@ Partial Public Class Form1
                         ' from holding each loaded document.
                         If xEdok IsNot Nothing Then
                             xEdok.Zamknij()
-                            System.Runtime.InteropServices.Marshal.ReleaseComObject(xEdok)
+                            If System.Runtime.InteropServices.Marshal.IsComObject(xEdok) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(xEdok)
                         End If
                         xEdok = Nothing
                         If Not pSynchAutomat Then Application.DoEvents()
@@ -199,7 +199,7 @@ Partial Public Class Form1
 
                                     If EdokPomoc IsNot Nothing Then
                                         EdokPomoc.Zamknij()
-                                        System.Runtime.InteropServices.Marshal.ReleaseComObject(EdokPomoc)
+                                        If System.Runtime.InteropServices.Marshal.IsComObject(EdokPomoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(EdokPomoc)
                                     End If
                                     EdokPomoc = Nothing
 

@@ -1,6 +1,8 @@
+Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
+Imports System.Reflection
 
 ''' <summary>
 ''' Sending (WysylkaPotwierdzenia): one group of rows becomes one message. The SMTP server is
@@ -97,6 +99,120 @@ Public Class SendTests
         Dim Rows = Wiersze("", "FS 5/2026")
         Rows(0)("eml_Pliki") = "/nie/ma/takiego.pdf"
         Assert.StartsWith("Brak pliku do wysyłki", WyslijTest(Rows, "T", "B", "alert@firma.test", WolnyPort()))
+    End Sub
+
+
+    ' ---- The sending jobs against the database stand-in, driven as the unattended mode does ----
+
+    Private Const F As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
+    Private Okno As Form1
+    Private Log As GTLogFile
+
+    ''' <summary>The program's log entries of this test, for the failure messages.</summary>
+    Private Function Bledy() As String
+        Return String.Join(" | ", Log.LLogInfo.Where(Function(w) w.IsError).Select(Function(w) w.Opis))
+    End Function
+
+    ''' <summary>
+    ''' Prepares the database as the program's start does, an SMTP account (the default one) on the
+    ''' test's SMTP server, and the main window's state that Form1_Start sets before the automatic
+    ''' block: the log file, the send session, the temp folder and pSynchAutomat.
+    ''' </summary>
+    Private Sub PrzygotujWysylke(Optional Automat As Boolean = True)
+        TestDb.Przygotuj()
+        UruchomSmtp()
+        Sql("DELETE FROM dbo.ralsaza_LogWysylkiEmailNal")
+        Sql("DELETE FROM dbo.ralsaza_EmailHTMLNal")
+        Sql("DELETE FROM dbo.ralsaza_konfiguracja WHERE konf_konfId>99 AND konf_prgId=42")
+        Dim Konto As New KontoEmailKonfiguracja(Form1.Myconn.SqlConn, 42, 0, Nothing)
+        Assert.True(Konto.DodajPowrawKonfiguracjeEmail(-1, True, "biuro@firma.test", "127.0.0.1", "", "", Port, KontoEmailKonfiguracja.RodzajSzyfrowania.Brak, False, ""))
+        ' The program's default instance (My.Forms.Form1), which the send path itself uses.
+        Dim Formy As Object = GetType(Form1).Assembly.GetType("ObviRio.My.MyProject").GetProperty("Forms", F).GetValue(Nothing)
+        Okno = CType(Formy.GetType.GetProperty("Form1", F).GetValue(Formy), Form1)
+        Dim f1 As Type = GetType(Form1)
+        Log = New GTLogFile(False, Path.GetTempPath, False)
+        f1.GetField("LogFL", F).SetValue(Nothing, Log)
+        f1.GetField("pSesjaId", F).SetValue(Okno, New SesjaProgramu(Form1.Myconn.SqlConn, 42, Form1.Myconn.GTUserId, -1))
+        f1.GetField("TempDir", F).SetValue(Nothing, Path.GetTempPath)
+        f1.GetField("pSynchAutomat", F).SetValue(Nothing, Automat)
+        DTDok.Clear()
+    End Sub
+
+    Private Shared ReadOnly Property DTDok As DataTable
+        Get
+            Return CType(GetType(Form1).GetField("DTDok", F).GetValue(Nothing), DataTable)
+        End Get
+    End Property
+
+    Private Shared Function Wzorzec(Rodzaj As Form1.IdWiadomosciEnum, Temat As String, Tresc As String, Optional TrescPDF As String = "", Optional Nazwa As String = "Wzorzec testowy") As Integer
+        Assert.True(CBool(GetType(Form1).GetMethod("UpdateTrescWiadomosci", F).Invoke(Nothing, {Rodzaj, Temat, Tresc, TrescPDF, True, Nazwa, -1, True, -1, 0, -1, 0, 0, 0, -1})))
+        Return CInt(Wartosc("SELECT MAX(htm_Id) FROM dbo.ralsaza_EmailHTMLNal"))
+    End Function
+
+    Private Shared Function Sql(Polecenie As String, ParamArray Wartosci As Object()) As Integer
+        Using Cmd As New SqlCommand(Polecenie, Form1.Myconn.SqlConn)
+            For i As Integer = 0 To Wartosci.Length - 1
+                Cmd.Parameters.AddWithValue("@P" & (i + 1).ToString, Wartosci(i))
+            Next
+            Return Cmd.ExecuteNonQuery()
+        End Using
+    End Function
+
+    Private Shared Function Wartosc(Polecenie As String, ParamArray Wartosci As Object()) As Object
+        Using Cmd As New SqlCommand(Polecenie, Form1.Myconn.SqlConn)
+            For i As Integer = 0 To Wartosci.Length - 1
+                Cmd.Parameters.AddWithValue("@P" & (i + 1).ToString, Wartosci(i))
+            Next
+            Return Cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>A contractor with its address row (type 1); Email may be "" (none).</summary>
+    Private Shared Sub Kontrahent(Id As Integer, Symbol As String, Email As String, Optional ZgodaEmail As Boolean = True)
+        Sql("DELETE FROM dbo.kh__Kontrahent WHERE kh_Id=@P1", Id)
+        Sql("DELETE FROM dbo.adr__Ewid WHERE adr_TypAdresu=1 AND adr_IdObiektu=@P1", Id)
+        Sql("INSERT INTO dbo.kh__Kontrahent (kh_Id, kh_Symbol, kh_Rodzaj, kh_Email, kh_ZgodaEMail, kh_EFakturyZgoda, kh_EFakturyData) VALUES (@P1, @P2, 0, @P3, @P4, 1, @P5)", Id, Symbol, Email, If(ZgodaEmail, 1, 0), New Date(2020, 1, 1))
+        Sql("INSERT INTO dbo.adr__Ewid (adr_Id, adr_IdObiektu, adr_TypAdresu, adr_Symbol, adr_Nazwa, adr_NazwaPelna, adr_Adres, adr_Kod, adr_Miejscowosc, adr_NIP) VALUES (@P1, @P2, 1, @P3, @P4, @P5, 'ul. Testowa 5', '00-950', 'Kraków', '')",
+            1000 + Id, Id, Symbol, "Firma " & Symbol, "Firma " & Symbol & " Sp. z o.o.")
+    End Sub
+
+    ''' <summary>A sales document of the contractor, issued on the given day.</summary>
+    Private Shared Sub Dokument(Id As Integer, Typ As Integer, Numer As String, KhId As Integer, Data As Date, Brutto As Decimal)
+        Sql("DELETE FROM dbo.dok__Dokument WHERE dok_Id=@P1", Id)
+        Sql("INSERT INTO dbo.dok__Dokument (dok_Id, dok_Typ, dok_Podtyp, dok_Status, dok_Nr, dok_NrPelny, dok_DataWyst, dok_MagId, dok_PlatnikId, dok_OdbiorcaId, dok_WartNetto, dok_WartBrutto, dok_Waluta, dok_WalutaKurs, dok_WalutaLiczbaJednostek) " &
+            "VALUES (@P1, @P2, 0, 1, @P1, @P3, @P4, 1, @P5, @P5, @P6, @P7, 'PLN', 1, 1)", Id, Typ, Numer, Data.Date, KhId, Math.Round(Brutto / 1.23D, 2), Brutto)
+    End Sub
+
+    ''' <summary>A settings set of the program (konf, konfFS, konfNal, konfMailing) as Form1_Start loaded it.</summary>
+    Private Shared Function Ustawienia(Nazwa As String) As Konfiguracja_RALSAZA
+        Return CType(GetType(Form1).GetField(Nazwa, F).GetValue(Nothing), Konfiguracja_RALSAZA)
+    End Function
+
+    Private Function Wywolaj(Metoda As String, ParamArray Argumenty As Object()) As Object
+        Return GetType(Form1).GetMethod(Metoda, F).Invoke(Okno, Argumenty)
+    End Function
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub AutomatFS_WysylaFakturyDniaZPdfIZapisujeLog()
+        PrzygotujWysylke()
+        Ustawienia("konf").VBool1 = True ' only contractors with the e-mail consent
+        Wzorzec(Form1.IdWiadomosciEnum.InfoFS, "Faktury {DokNr}", "<p>W załączeniu dokumenty {DokNr}.</p>")
+        Kontrahent(501, "KH501", "jan@klient.test")
+        Kontrahent(502, "KH502", "ewa@klient.test", ZgodaEmail:=False)
+        Dokument(601, 2, "FS 1/2026", 501, Date.Today, 123D)
+        Dokument(602, 2, "FS 2/2026", 501, Date.Today, 246D)
+        Dokument(603, 2, "FS 3/2026", 502, Date.Today, 100D)
+        Dokument(604, 2, "FS 4/2026", 501, Date.Today.AddDays(-1), 100D)
+        Assert.True(CBool(Wywolaj("DodajFakturyAutomatem", Date.Now)))
+        Assert.Equal(2, DTDok.Rows.Count)
+        Assert.True(CBool(Wywolaj("WysylkaPowiadomien", True, Form1.IdWiadomosciEnum.InfoFS, Date.Now, -1)), Bledy())
+        Dim M = Wiadomosci()
+        Assert.Single(M)
+        Assert.Contains("Subject: Faktury FS 1/2026, FS 2/2026", M(0))
+        Assert.Contains("To: jan@klient.test", M(0))
+        Assert.Contains("application/pdf", M(0))
+        Assert.Equal(2, CInt(Wartosc("SELECT COUNT(*) FROM dbo.ralsaza_LogWysylkiEmailNal WHERE eml_Status=1 AND eml_Rodzaj=1")))
+        Assert.Equal(0, DTDok.Rows.Count)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
