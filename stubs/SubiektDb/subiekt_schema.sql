@@ -163,6 +163,7 @@ CREATE TABLE kh__Kontrahent (
   kh_ZgodaDO       mssql_bit NULL DEFAULT 0,
   kh_EFakturyZgoda mssql_bit NULL DEFAULT 0,
   kh_EFakturyData  timestamp NULL,
+  kh_Powitanie     citext  NULL,   -- greeting line of letters (the {FirmaPowitanie} tag)
   -- standard custom fields 1..8 (names in kh_parametrG)
   kh_Pole1 citext NULL, kh_Pole2 citext NULL, kh_Pole3 citext NULL, kh_Pole4 citext NULL,
   kh_Pole5 citext NULL, kh_Pole6 citext NULL, kh_Pole7 citext NULL, kh_Pole8 citext NULL

@@ -123,6 +123,9 @@ Public Class SendTests
         UruchomSmtp()
         Sql("DELETE FROM dbo.ralsaza_LogWysylkiEmailNal")
         Sql("DELETE FROM dbo.ralsaza_EmailHTMLNal")
+        ' this class's contractors, documents and receivables have ids 500..999
+        Sql("DELETE FROM dbo.nz__Finanse WHERE nzf_Id BETWEEN 500 AND 999")
+        Sql("DELETE FROM dbo.dok__Dokument WHERE dok_Id BETWEEN 500 AND 999")
         Sql("DELETE FROM dbo.ralsaza_konfiguracja WHERE konf_konfId>99 AND konf_prgId=42")
         Dim Konto As New KontoEmailKonfiguracja(Form1.Myconn.SqlConn, 42, 0, Nothing)
         Assert.True(Konto.DodajPowrawKonfiguracjeEmail(-1, True, "biuro@firma.test", "127.0.0.1", "", "", Port, KontoEmailKonfiguracja.RodzajSzyfrowania.Brak, False, ""))
@@ -144,8 +147,8 @@ Public Class SendTests
         End Get
     End Property
 
-    Private Shared Function Wzorzec(Rodzaj As Form1.IdWiadomosciEnum, Temat As String, Tresc As String, Optional TrescPDF As String = "", Optional Nazwa As String = "Wzorzec testowy") As Integer
-        Assert.True(CBool(GetType(Form1).GetMethod("UpdateTrescWiadomosci", F).Invoke(Nothing, {Rodzaj, Temat, Tresc, TrescPDF, True, Nazwa, -1, True, -1, 0, -1, 0, 0, 0, -1})))
+    Private Shared Function Wzorzec(Rodzaj As Form1.IdWiadomosciEnum, Temat As String, Tresc As String, Optional TrescPDF As String = "", Optional Nazwa As String = "Wzorzec testowy", Optional Poziom As Integer = -1, Optional Dni As Integer = 0) As Integer
+        Assert.True(CBool(GetType(Form1).GetMethod("UpdateTrescWiadomosci", F).Invoke(Nothing, {Rodzaj, Temat, Tresc, TrescPDF, True, Nazwa, -1, True, Poziom, Dni, -1, 0, 0, 0, -1})))
         Return CInt(Wartosc("SELECT MAX(htm_Id) FROM dbo.ralsaza_EmailHTMLNal"))
     End Function
 
@@ -212,6 +215,58 @@ Public Class SendTests
         Assert.Contains("To: jan@klient.test", M(0))
         Assert.Contains("application/pdf", M(0))
         Assert.Equal(2, CInt(Wartosc("SELECT COUNT(*) FROM dbo.ralsaza_LogWysylkiEmailNal WHERE eml_Status=1 AND eml_Rodzaj=1")))
+        Assert.Equal(0, DTDok.Rows.Count)
+    End Sub
+
+    ''' <summary>An open receivable (nzf_Typ 39) of the contractor, due on the given day.</summary>
+    Private Shared Sub Naleznosc(Id As Integer, KhId As Integer, Numer As String, Termin As Date, Kwota As Decimal)
+        Sql("DELETE FROM dbo.nz__Finanse WHERE nzf_Id=@P1", Id)
+        Sql("INSERT INTO dbo.nz__Finanse (nzf_Id, nzf_Typ, nzf_TypObiektu, nzf_IdObiektu, nzf_IdAdresu, nzf_IdDokumentAuto, nzf_Data, nzf_TerminPlatnosci, nzf_NumerPelny, nzf_IdWaluty, nzf_Kurs, nzf_Status, nzf_WartoscPierwotna, nzf_Wartosc, nzf_WartoscPierwotnaWaluta, nzf_WartoscWaluta) " &
+            "VALUES (@P1, 39, 1, @P2, @P3, NULL, @P4, @P5, @P6, 'PLN', 1, 1, @P7, @P7, @P7, @P7)", Id, KhId, 1000 + KhId, Termin.Date.AddDays(-14), Termin.Date, Numer, Kwota)
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub AutomatNL_D3_WysylaNaleznosciDoDniaIPrzeterminowanePoJednejNaKontrahenta()
+        PrzygotujWysylke()
+        Wzorzec(Form1.IdWiadomosciEnum.InfoNal, "Należności {FirmaNazwa}", "<p>Stan na dziś:</p>{TabelaNaleznosci}")
+        Kontrahent(511, "KH511", "anna@klient.test")
+        Kontrahent(512, "KH512", "piotr@klient.test")
+        Naleznosc(701, 511, "FS 11/2026", Date.Today.AddDays(-5), 100D)
+        Naleznosc(702, 511, "FS 12/2026", Date.Today.AddDays(2), 200D)
+        Naleznosc(703, 511, "FS 13/2026", Date.Today.AddDays(10), 300D)
+        Naleznosc(704, 512, "FS 14/2026", Date.Today.AddDays(-1), 400D)
+        ' /NL /D 3: due by today + 3 days and everything overdue
+        Assert.True(CBool(Wywolaj("DodajNaleznosciAutomatem", Date.Now.AddDays(3), True)), Bledy())
+        Assert.Equal(3, DTDok.Rows.Count)
+        Assert.True(CBool(Wywolaj("WysylkaPowiadomien", True, Form1.IdWiadomosciEnum.InfoNal, Date.Now.AddDays(3), -1)), Bledy())
+        Dim M = Wiadomosci()
+        Assert.Equal(2, M.Length)
+        Dim DoAnny As String = M.Single(Function(x) x.Contains("To: anna@klient.test"))
+        Assert.Contains("FS 11/2026", DoAnny)
+        Assert.Contains("FS 12/2026", DoAnny)
+        Assert.DoesNotContain("FS 13/2026", DoAnny)
+        Assert.Contains("Firma KH511", DoAnny)
+        Assert.Equal(3, CInt(Wartosc("SELECT COUNT(*) FROM dbo.ralsaza_LogWysylkiEmailNal WHERE eml_Status=1 AND eml_Rodzaj=2")))
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub AutomatWZ_WysylaWezwanieZPdfPoTerminieWzorca()
+        PrzygotujWysylke()
+        Dim IdWz As Integer = Wzorzec(Form1.IdWiadomosciEnum.WezwanieEmail, "Wezwanie do zapłaty {FirmaNazwa}", "<p>W załączeniu wezwanie.</p>",
+                                      "<h1>Wezwanie do zapłaty</h1><p>Prosimy o zapłatę:</p>{TabelaNaleznosci}", "Wezwanie 7 dni", 1, 7)
+        Kontrahent(521, "KH521", "marek@klient.test")
+        Naleznosc(711, 521, "FS 21/2026", Date.Today.AddDays(-7), 500D)
+        Naleznosc(712, 521, "FS 22/2026", Date.Today.AddDays(-3), 600D)
+        Assert.True(CBool(Wywolaj("DodajWezwaniaAutomatem", Date.Now, -1)), Bledy())
+        Assert.Equal(1, DTDok.Rows.Count)
+        Assert.True(CBool(Wywolaj("WysylkaPowiadomien", True, Form1.IdWiadomosciEnum.WezwanieEmail, Date.Now, -1)), Bledy())
+        Dim M = Wiadomosci()
+        Assert.Single(M)
+        Assert.Contains("To: marek@klient.test", M(0))
+        Assert.Contains("application/pdf", M(0))
+        Assert.Equal(IdWz, CInt(Wartosc("SELECT eml_htmId FROM dbo.ralsaza_LogWysylkiEmailNal WHERE eml_Status=1 AND eml_Rodzaj=3 AND eml_DokId=711")))
+        ' sent once: the next run finds nothing
+        Assert.True(CBool(Wywolaj("DodajWezwaniaAutomatem", Date.Now, -1)), Bledy())
         Assert.Equal(0, DTDok.Rows.Count)
     End Sub
 
