@@ -27,6 +27,8 @@ Partial Public Class Form1
         ' All columns are hidden and read-only first. A column added to the SELECT stays hidden
         ' unless it is set up below.
         For Each col As DataColumn In DTLog.Columns
+          ' Mono generates no column for a byte() field (eml_Opis); it gets its image column here.
+          If dgv_log.Columns(col.ColumnName) Is Nothing Then dgv_log.Columns.Add(New DataGridViewImageColumn With {.Name = col.ColumnName, .DataPropertyName = col.ColumnName})
           dgv_log.Columns(col.ColumnName).Visible = False
           dgv_log.Columns(col.ColumnName).ReadOnly = True
         Next

@@ -197,6 +197,8 @@ Partial Public Class Form1
             ' Every column starts hidden and read-only, and the blocks below show only those of
             ' the current mode.
             For Each cln In DTDok.Columns
+                ' Mono generates no column for a byte() (image) field; it gets its image column here.
+                If dgv_dok.Columns(cln.ColumnName) Is Nothing Then dgv_dok.Columns.Add(New DataGridViewImageColumn With {.Name = cln.ColumnName, .DataPropertyName = cln.ColumnName})
                 dgv_dok.Columns(cln.ColumnName).Visible = False
                 dgv_dok.Columns(cln.ColumnName).ReadOnly = True
             Next

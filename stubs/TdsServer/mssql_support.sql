@@ -174,7 +174,7 @@ CREATE OR REPLACE VIEW sys.sysprocesses AS
          coalesce(a.state, '')::citext AS status, ''::citext AS cmd
     FROM pg_stat_activity a WHERE a.backend_type = 'client backend';
 CREATE OR REPLACE VIEW sys.extended_properties AS
-  SELECT 0 AS class, 0 AS major_id, 0 AS minor_id, p.name, p.value FROM public.mssql_extended_properties p;
+  SELECT 0 AS class, 'DATABASE'::citext AS class_desc, 0 AS major_id, 0 AS minor_id, p.name, p.value FROM public.mssql_extended_properties p;
 CREATE OR REPLACE VIEW sys.objects AS
   SELECT o.id AS object_id, o.name, o.xtype AS type, o.parent_obj AS parent_object_id FROM public.sysobjects o;
 CREATE OR REPLACE VIEW sys.tables AS
