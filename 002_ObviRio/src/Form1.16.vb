@@ -242,6 +242,8 @@ Partial Public Class Form1
                 End If
             End If
         End If
+        ' An image cell with no picture is drawn empty (Mono cannot convert a null to an image).
+        If TypeOf dgv_dok.Columns(e.ColumnIndex) Is DataGridViewImageColumn AndAlso (e.Value Is Nothing OrElse IsDBNull(e.Value)) Then e.Value = Nothing : e.FormattingApplied = True
     End Sub
     Private Sub mnu_dg_log_pokazOpis_Click(sender As Object, e As EventArgs) Handles mnu_dg_log_pokazOpis.Click
         Dim dc As DataGridViewRow
