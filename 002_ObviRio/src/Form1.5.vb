@@ -925,7 +925,7 @@ Partial Public Class Form1
         End If
 
         If konfMailing.DefaultData Then
-            konfMailing.VInt1 = 587
+            konfMailing.VInt1 = -1 ' the mailing's account; -1 sends through the default account
             konfMailing.VInt2 = -1999999999
             konfMailing.VInt3 = -1
             konfMailing.VInt4 = -1

@@ -3,6 +3,7 @@ Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
+Imports System.Windows.Forms
 
 ''' <summary>
 ''' Sending (WysylkaPotwierdzenia): one group of rows becomes one message. The SMTP server is
@@ -126,6 +127,7 @@ Public Class SendTests
         ' this class's contractors, documents and receivables have ids 500..999
         Sql("DELETE FROM dbo.nz__Finanse WHERE nzf_Id BETWEEN 500 AND 999")
         Sql("DELETE FROM dbo.dok__Dokument WHERE dok_Id BETWEEN 500 AND 999")
+        Ustawienia("konf").VInt9 = 3
         Sql("DELETE FROM dbo.ralsaza_konfiguracja WHERE konf_konfId>99 AND konf_prgId=42")
         Dim Konto As New KontoEmailKonfiguracja(Form1.Myconn.SqlConn, 42, 0, Nothing)
         Assert.True(Konto.DodajPowrawKonfiguracjeEmail(-1, True, "biuro@firma.test", "127.0.0.1", "", "", Port, KontoEmailKonfiguracja.RodzajSzyfrowania.Brak, False, ""))
@@ -149,6 +151,7 @@ Public Class SendTests
 
     Private Shared Function Wzorzec(Rodzaj As Form1.IdWiadomosciEnum, Temat As String, Tresc As String, Optional TrescPDF As String = "", Optional Nazwa As String = "Wzorzec testowy", Optional Poziom As Integer = -1, Optional Dni As Integer = 0) As Integer
         Assert.True(CBool(GetType(Form1).GetMethod("UpdateTrescWiadomosci", F).Invoke(Nothing, {Rodzaj, Temat, Tresc, TrescPDF, True, Nazwa, -1, True, Poziom, Dni, -1, 0, 0, 0, -1})))
+        Assert.True(CBool(GetType(Form1).GetMethod("Init_Form", F).Invoke(Nothing, Nothing))) ' the window's template list, read anew
         Return CInt(Wartosc("SELECT MAX(htm_Id) FROM dbo.ralsaza_EmailHTMLNal"))
     End Function
 
@@ -189,6 +192,12 @@ Public Class SendTests
     ''' <summary>A settings set of the program (konf, konfFS, konfNal, konfMailing) as Form1_Start loaded it.</summary>
     Private Shared Function Ustawienia(Nazwa As String) As Konfiguracja_RALSAZA
         Return CType(GetType(Form1).GetField(Nazwa, F).GetValue(Nothing), Konfiguracja_RALSAZA)
+    End Function
+
+    ''' <summary>A member of the window: a field, or a control (WithEvents members are properties).</summary>
+    Private Function Kontrolka(Nazwa As String) As Object
+        Dim Pole As FieldInfo = GetType(Form1).GetField(Nazwa, F)
+        Return If(Pole IsNot Nothing, Pole.GetValue(Okno), GetType(Form1).GetProperty(Nazwa, F).GetValue(Okno))
     End Function
 
     Private Function Wywolaj(Metoda As String, ParamArray Argumenty As Object()) As Object
@@ -268,6 +277,135 @@ Public Class SendTests
         ' sent once: the next run finds nothing
         Assert.True(CBool(Wywolaj("DodajWezwaniaAutomatem", Date.Now, -1)), Bledy())
         Assert.Equal(0, DTDok.Rows.Count)
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub Reczne_InnySzablonOpisIPliki_TrafiajaDoWiadomosci()
+        PrzygotujWysylke()
+        Dim Inny As Integer = Wzorzec(Form1.IdWiadomosciEnum.InfoFS, "Inny {DokNr}", "<p>Inna treść</p>", Nazwa:="Inny szablon")
+        Wzorzec(Form1.IdWiadomosciEnum.InfoFS, "Faktury {DokNr}", "<p>Dokumenty {DokNr}</p>") ' the default one
+        Kontrahent(531, "KH531", "ola@klient.test")
+        Kontrahent(532, "KH532", "tom@klient.test")
+        Dokument(631, 2, "FS 31/2026", 531, Date.Today, 10D)
+        Dokument(632, 2, "FS 32/2026", 531, Date.Today, 20D)
+        Dokument(633, 2, "FS 33/2026", 532, Date.Today, 30D)
+        Assert.True(CBool(Wywolaj("DodajFakturyAutomatem", Date.Now)), Bledy())
+        Dim Plik As String = Path.Combine(Path.GetTempPath, "cennik_" & Guid.NewGuid.ToString("N") & ".txt")
+        File.WriteAllText(Plik, "cennik")
+        For Each Rw As DataRow In DTDok.Rows
+            Select Case CInt(Rw("dok_id"))
+                Case 631, 632 ' description of the payer (J18), a file on one row (J19)
+                    Rw("eml_Opis") = "<p>Opis indywidualny dla KH531</p>" : Rw("eml_OpisJest") = True
+                    If CInt(Rw("dok_id")) = 631 Then Rw("eml_Pliki") = Plik : Rw("eml_PlikiJest") = True
+                Case 633 ' another template (J17)
+                    Rw("eml_WzorzecId") = Inny : Rw("eml_WzorzecNazwa") = "Inny szablon"
+            End Select
+        Next
+        Assert.True(CBool(Wywolaj("WysylkaPowiadomien", True, Form1.IdWiadomosciEnum.InfoFS, Date.Now, -1)), Bledy())
+        File.Delete(Plik)
+        Dim M = Wiadomosci()
+        Assert.Equal(2, M.Length)
+        Dim DoOli As String = M.Single(Function(x) x.Contains("To: ola@klient.test"))
+        Assert.Contains("Subject: Faktury FS 31/2026, FS 32/2026", DoOli)
+        Assert.Contains("Opis indywidualny dla KH531", DoOli)
+        Assert.Contains("filename=" & Path.GetFileName(Plik), DoOli)
+        Assert.Contains("Subject: Inny FS 33/2026", M.Single(Function(x) x.Contains("To: tom@klient.test")))
+        Assert.Equal(Inny, CInt(Wartosc("SELECT eml_htmId FROM dbo.ralsaza_LogWysylkiEmailNal WHERE eml_DokId=633")))
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub Mailing_JednaWiadomoscNaKontrahenta()
+        PrzygotujWysylke()
+        Dim Id As Integer = Wzorzec(Form1.IdWiadomosciEnum.Mailing, "Informacja dla {FirmaNazwa}", "<p>Nowy cennik od {PodmiotNazwa}</p>", Nazwa:="Cennik")
+        Kontrahent(541, "KH541", "adam@klient.test")
+        Kontrahent(542, "KH542", "beata@klient.test;biuro@klient.test")
+        ' the rows that DodajKontrahentow adds: the contractor's id as dok_id, the town as Dokum
+        Assert.True(CBool(Wywolaj("DodajFakturyAutomatem", New Date(2000, 1, 1))), Bledy())
+        For Each Kh As Integer In {541, 542}
+            Dim Rw As DataRow = DTDok.NewRow
+            Rw("dok_id") = Kh : Rw("PlatnikId") = Kh : Rw("nzf_IdDokumentAuto") = Kh : Rw("Dokum") = "Kraków" : Rw("Symbol") = "KH" & Kh : Rw("Nazwa") = "Firma KH" & Kh
+            Rw("Email") = Wartosc("SELECT kh_Email FROM dbo.kh__Kontrahent WHERE kh_Id=@P1", Kh) : Rw("eml_WzorzecId") = Id : Rw("eml_Opis") = "" : Rw("eml_Pliki") = ""
+            DTDok.Rows.Add(Rw)
+        Next
+        Assert.True(CBool(Wywolaj("WysylkaPowiadomien", True, Form1.IdWiadomosciEnum.Mailing, Date.Now, Id)), Bledy())
+        Dim M = Wiadomosci()
+        Assert.Equal(2, M.Length)
+        Dim DoBeaty As String = M.Single(Function(x) x.Contains("beata@klient.test"))
+        Assert.Contains("biuro@klient.test", DoBeaty)
+        Assert.Contains("Subject: Informacja dla Firma KH542", DoBeaty)
+        Assert.Equal(2, CInt(Wartosc("SELECT COUNT(*) FROM dbo.ralsaza_LogWysylkiEmailNal WHERE eml_Status=1 AND eml_Rodzaj=5")))
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub Przerwanie_ZatrzymujeWysylkePoBiezacejGrupie()
+        PrzygotujWysylke(Automat:=False)
+        Ustawienia("konf").VInt9 = 0 ' one message at a time, as the abort is checked between groups
+        Wzorzec(Form1.IdWiadomosciEnum.InfoNal, "Należności", "<p>{TabelaNaleznosci}</p>")
+        For i As Integer = 0 To 2
+            Kontrahent(551 + i, "KH55" & (1 + i).ToString, "k" & i.ToString & "@klient.test")
+            Naleznosc(751 + i, 551 + i, "FS 5" & i.ToString & "/2026", Date.Today.AddDays(-2), 50D)
+        Next
+        GetType(Form1).GetField("pSynchAutomat", F).SetValue(Nothing, True)
+        Assert.True(CBool(Wywolaj("DodajNaleznosciAutomatem", Date.Now, True)), Bledy())
+        GetType(Form1).GetField("pSynchAutomat", F).SetValue(Nothing, False)
+        ' the user confirms "Przerwij wysyłkę E-mail" once the first message is sent (its row leaves the list)
+        Dim Przerwij As New DataRowChangeEventHandler(Sub() Okno.PrzerwijWysylke = True)
+        AddHandler DTDok.RowDeleted, Przerwij
+        Try
+            Assert.True(CBool(Wywolaj("WysylkaPowiadomien", False, Form1.IdWiadomosciEnum.InfoNal, Date.Now, -1)), Bledy())
+        Finally
+            RemoveHandler DTDok.RowDeleted, Przerwij
+        End Try
+        Assert.Single(Wiadomosci())
+        Assert.Equal(2, DTDok.Rows.Count)
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub LogWysylki_FiltryOkresuStatusuRodzajuIF8_OrazOpis()
+        PrzygotujWysylke()
+        Kontrahent(561, "KH561", "x@klient.test")
+        Kontrahent(562, "KH562", "y@klient.test")
+        Dim Wpis = Sub(Dok As Integer, Rodzaj As Integer, Kiedy As Date, Stan As Integer, Kh As Integer, Opis As Object)
+                       Sql("INSERT INTO dbo.ralsaza_LogWysylkiEmailNal (eml_DokId, eml_Rodzaj, eml_DateTime, eml_Status, eml_Info, eml_dokNrPelny, eml_dokPlatnikId, eml_htmId, eml_Email, eml_Opis) VALUES (@P1, @P2, @P3, @P4, '', @P5, @P6, NULL, @P7, @P8)",
+                           Dok, Rodzaj, Kiedy, Stan, "DOK " & Dok.ToString, Kh, If(Kh = 561, "x@klient.test", "y@klient.test"), Opis)
+                   End Sub
+        Dim Spakowany As Byte() = Form1.CompressOpisEmail("<p>Opis zapisany w logu</p>")
+        Wpis(661, 1, Date.Now, 1, 561, Spakowany)
+        Wpis(662, 2, Date.Now.AddDays(-1), 0, 562, DBNull.Value)
+        Wpis(663, 3, Date.Now.AddDays(-2), 1, 562, DBNull.Value)
+        Wpis(664, 1, Date.Now.AddDays(-40), 1, 561, DBNull.Value)
+        ' the window's filters as Form1_Load and Form1_Start set them up
+        Dim Pole = Function(Nazwa As String) Kontrolka(Nazwa)
+        Dim StanC As ComboMenuBox = Pole("CmbM_LogStatus"), RodzajC As ComboMenuBox = Pole("CmbM_RodzajWysylki"), Okres As GT_WyborDaty = Pole("GT_Okres")
+        If Not StanC.Zainicjowany Then
+            StanC.Init(CType(Pole("lk_LogStatus"), LinkLabel), True, "wszystkie", False, "", False)
+            StanC.Dodaj(New String() {"wysłane błednie", "wysłane poprawnie"}, 1, -2)
+            RodzajC.Init(CType(Pole("lk_LogRodzajWysylki"), LinkLabel), True, "wszystkie", False, "", False)
+            RodzajC.Dodaj(New String() {"Dokumenty sprzedaży", "Informacje o należnościach", "Wezwania do zapłaty"}, 1, -2)
+            Okres.Init(CType(Pole("lk_Okres"), LinkLabel), enumWyborDatyOkresy.Ostatnie30Dni)
+        End If
+        StanC.WybierzDowolny() : RodzajC.WybierzDowolny()
+        GetType(Form1).GetField("PrgInit", F).SetValue(Nothing, True)
+        Try
+            Dim Log As DataTable = CType(GetType(Form1).GetField("DTLog", F).GetValue(Nothing), DataTable)
+            Wywolaj("reload_log")
+            Assert.Equal(3, Log.Rows.Count) ' period: the last 30 days
+            StanC.WybierzOpcjeID(1) : Wywolaj("reload_log")
+            Assert.Equal("DOK 662", Log.Rows.Cast(Of DataRow).Single()("eml_dokNrPelny"))
+            StanC.WybierzDowolny() : RodzajC.WybierzOpcjeID(3) : Wywolaj("reload_log")
+            Assert.Equal("DOK 663", Log.Rows.Cast(Of DataRow).Single()("eml_dokNrPelny"))
+            RodzajC.WybierzDowolny() : Wywolaj("reload_log")
+            CType(Pole("tx_F8"), TextBox).Text = "KH561"
+            Wywolaj("bt_F8_OK_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(1, Log.DefaultView.Count)
+            ' J29: the description stored with the row
+            Dim Siatka As DataGridView = Pole("dgv_log")
+            Dim Wiersz As DataGridViewRow = Siatka.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("eml_dokNrPelny").Value) = "DOK 661")
+            Assert.Equal("<p>Opis zapisany w logu</p>", CStr(Wywolaj("PobierzOpisEmail", Wiersz)))
+            Wywolaj("bt_F8_Czysc_Click", Nothing, EventArgs.Empty)
+        Finally
+            GetType(Form1).GetField("PrgInit", F).SetValue(Nothing, False)
+        End Try
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
