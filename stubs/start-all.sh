@@ -14,13 +14,15 @@ export OBVIRIO_SMTP_PORT="${OBVIRIO_SMTP_PORT:-2525}" OBVIRIO_MAILDIR="${OBVIRIO
 # stop only the stand-ins on these ports (others may run on other ports); start.sh stops the listener
 SMTP_PID_FILE="/tmp/obvirio_smtp_$OBVIRIO_SMTP_PORT.pid"
 [ -f "$SMTP_PID_FILE" ] && kill "$(cat "$SMTP_PID_FILE")" 2>/dev/null || true
+# whatever still holds these ports (e.g. a listener that knew the database before it was made anew)
+fuser -k -n tcp "$TDS_PORT" "$OBVIRIO_SMTP_PORT" "${OAUTH_PORT:-14380}" >/dev/null 2>&1 || true
 TDS_DATABASES="" bash "$ALL_HERE/TdsServer/start.sh"
 PGBIN_ALL="$(ls -d /usr/lib/postgresql/*/bin | sort -V | tail -1)"
 runuser -u postgres -- "$PGBIN_ALL/dropdb" -h /tmp -p "$PG_PORT" --if-exists --force "$OBVIRIO_SQLDB"
 bash "$ALL_HERE/SubiektDb/create_db.sh" "$OBVIRIO_SQLDB"
 
-rm -rf "$OBVIRIO_MAILDIR"; mkdir -p "$OBVIRIO_MAILDIR"
-nohup python3 -m aiosmtpd -n -l "127.0.0.1:$OBVIRIO_SMTP_PORT" -c aiosmtpd.handlers.Mailbox "$OBVIRIO_MAILDIR" \
+rm -rf "$OBVIRIO_MAILDIR"
+nohup /usr/bin/python3 -m aiosmtpd -n -l "127.0.0.1:$OBVIRIO_SMTP_PORT" -c aiosmtpd.handlers.Mailbox "$OBVIRIO_MAILDIR" \
   >"/tmp/obvirio_smtp_$OBVIRIO_SMTP_PORT.log" 2>&1 &
 echo $! >"$SMTP_PID_FILE"
 for i in $(seq 1 50); do (echo > "/dev/tcp/127.0.0.1/$OBVIRIO_SMTP_PORT") 2>/dev/null && break; sleep 0.2; done
@@ -29,6 +31,8 @@ echo "SMTP stand-in on 127.0.0.1:$OBVIRIO_SMTP_PORT, messages in $OBVIRIO_MAILDI
 # Outside services the program names, pointed at this machine: the time servers of the licence
 # check (nothing answers there, so the time comes from SQL) and the sign-in stand-in.
 export OBVIRIO_NTP_SERVERS="127.0.0.1" OBVIRIO_TIME_URL="http://127.0.0.1:9/"
+# the new-version check at start (nothing answers there either: the status bar says so)
+export OBVIRIO_UPDATE_URL="http://127.0.0.1:9/AktualneWersje.xml"
 OAUTH_PORT="${OAUTH_PORT:-14380}"
 export OBVIRIO_OAUTH_GOOGLE_AUTH_URL="http://127.0.0.1:$OAUTH_PORT/o/oauth2/v2/auth" \
   OBVIRIO_OAUTH_GOOGLE_TOKEN_URL="http://127.0.0.1:$OAUTH_PORT/token" \
