@@ -180,6 +180,10 @@ Public Class SendTests
         Sql("INSERT INTO dbo.kh__Kontrahent (kh_Id, kh_Symbol, kh_Rodzaj, kh_Email, kh_ZgodaEMail, kh_EFakturyZgoda, kh_EFakturyData) VALUES (@P1, @P2, 0, @P3, @P4, 1, @P5)", Id, Symbol, Email, If(ZgodaEmail, 1, 0), New Date(2020, 1, 1))
         Sql("INSERT INTO dbo.adr__Ewid (adr_Id, adr_IdObiektu, adr_TypAdresu, adr_Symbol, adr_Nazwa, adr_NazwaPelna, adr_Adres, adr_Kod, adr_Miejscowosc, adr_NIP) VALUES (@P1, @P2, 1, @P3, @P4, @P5, 'ul. Testowa 5', '00-950', 'Kraków', '')",
             1000 + Id, Id, Symbol, "Firma " & Symbol, "Firma " & Symbol & " Sp. z o.o.")
+        ' the address as the host keeps it in its history (documents and collection events point at it)
+        Sql("DELETE FROM dbo.adr_Historia WHERE adrh_Id=@P1", 1000 + Id)
+        Sql("INSERT INTO dbo.adr_Historia (adrh_Id, adrh_IdAdresu, adrh_Symbol, adrh_Nazwa, adrh_NazwaPelna, adrh_Adres, adrh_Kod, adrh_Miejscowosc, adrh_Nip) VALUES (@P1, @P1, @P2, @P3, @P3, 'ul. Testowa 5', '00-950', 'Kraków', '')",
+            1000 + Id, Symbol, "Firma " & Symbol)
     End Sub
 
     ''' <summary>A sales document of the contractor, issued on the given day.</summary>
@@ -274,6 +278,8 @@ Public Class SendTests
         Assert.Contains("To: marek@klient.test", M(0))
         Assert.Contains("application/pdf", M(0))
         Assert.Equal(IdWz, CInt(Wartosc("SELECT eml_htmId FROM dbo.ralsaza_LogWysylkiEmailNal WHERE eml_Status=1 AND eml_Rodzaj=3 AND eml_DokId=711")))
+        Assert.Equal("", Bledy())
+        Assert.Equal(1, CInt(Wartosc("SELECT COUNT(*) FROM dbo.zw_Rozrachunek WHERE zwr_IdRoz=711")))
         ' sent once: the next run finds nothing
         Assert.True(CBool(Wywolaj("DodajWezwaniaAutomatem", Date.Now, -1)), Bledy())
         Assert.Equal(0, DTDok.Rows.Count)
