@@ -11,10 +11,8 @@ export OBVIRIO_SQLSRV="127.0.0.1,$TDS_PORT" OBVIRIO_SQLLOGIN="$SA_LOGIN" OBVIRIO
 export OBVIRIO_SQLDB="${OBVIRIO_SQLDB:-subiekt_test}"
 export OBVIRIO_SMTP_PORT="${OBVIRIO_SMTP_PORT:-2525}" OBVIRIO_MAILDIR="${OBVIRIO_MAILDIR:-/tmp/obvirio_maildir}"
 
-# stop only the stand-ins on these ports (others may run on other ports); start.sh stops the listener
-SMTP_PID_FILE="/tmp/obvirio_smtp_$OBVIRIO_SMTP_PORT.pid"
-[ -f "$SMTP_PID_FILE" ] && kill "$(cat "$SMTP_PID_FILE")" 2>/dev/null || true
-# whatever still holds these ports (e.g. a listener that knew the database before it was made anew)
+# stop whatever still holds these ports, and only these (others may run stand-ins on other ports),
+# e.g. a listener that knew the database before it was made anew
 fuser -k -n tcp "$TDS_PORT" "$OBVIRIO_SMTP_PORT" "${OAUTH_PORT:-14380}" >/dev/null 2>&1 || true
 TDS_DATABASES="" bash "$ALL_HERE/TdsServer/start.sh"
 PGBIN_ALL="$(ls -d /usr/lib/postgresql/*/bin | sort -V | tail -1)"
@@ -24,7 +22,6 @@ bash "$ALL_HERE/SubiektDb/create_db.sh" "$OBVIRIO_SQLDB"
 rm -rf "$OBVIRIO_MAILDIR"
 nohup /usr/bin/python3 -m aiosmtpd -n -l "127.0.0.1:$OBVIRIO_SMTP_PORT" -c aiosmtpd.handlers.Mailbox "$OBVIRIO_MAILDIR" \
   >"/tmp/obvirio_smtp_$OBVIRIO_SMTP_PORT.log" 2>&1 &
-echo $! >"$SMTP_PID_FILE"
 for i in $(seq 1 50); do (echo > "/dev/tcp/127.0.0.1/$OBVIRIO_SMTP_PORT") 2>/dev/null && break; sleep 0.2; done
 echo "SMTP stand-in on 127.0.0.1:$OBVIRIO_SMTP_PORT, messages in $OBVIRIO_MAILDIR"
 
@@ -40,7 +37,6 @@ export OBVIRIO_OAUTH_GOOGLE_AUTH_URL="http://127.0.0.1:$OAUTH_PORT/o/oauth2/v2/a
   OBVIRIO_OAUTH_M365_AUTHORITY="http://127.0.0.1:$OAUTH_PORT/common"
 OAUTH_EXE="$ALL_HERE/OAuthStandIn/bin/Debug/net48/OAuthStandIn.exe"
 if [ -f "$OAUTH_EXE" ]; then
-  pkill -f "OAuthStandIn.exe $OAUTH_PORT" 2>/dev/null || true
   nohup mono "$OAUTH_EXE" "$OAUTH_PORT" >/tmp/obvirio_oauth.log 2>&1 &
   echo "sign-in stand-in on 127.0.0.1:$OAUTH_PORT"
 fi
