@@ -7,6 +7,8 @@ Module Program
     Public PgPort As Integer = 5432
     Public DefaultDb As String = "postgres"
     Public SupportSqlPath As String
+    ' varchar data: the code page of the Polish collation that the listener announces
+    Public ReadOnly Cp1250 As Encoding = CodePagesEncodingProvider.Instance.GetEncoding(1250)
 
     Sub Main(args As String())
         Dim port = 14330

@@ -17,7 +17,7 @@ Public Class ResultWriter
         Str
     End Enum
 
-    Private Shared ReadOnly Collation As Byte() = {&H9, &H4, &HD0, &H0, &H34}
+    Private Shared ReadOnly Collation As Byte() = {&H15, &H4, &HD0, &H0, &H0} ' Polish_CI_AS: code page 1250
     Private Shared ReadOnly Epoch1900 As New DateTime(1900, 1, 1)
 
     Private Shared Function KindOf(pt As PostgresType) As K

@@ -34,7 +34,7 @@ Public Class TdsSession
     Private ReadOnly out As New TdsOut
     Private Shared txCounter As Long
     Private Shared ReadOnly supported As New HashSet(Of String)
-    Private Shared ReadOnly Collation As Byte() = {&H9, &H4, &HD0, &H0, &H34}
+    Private Shared ReadOnly Collation As Byte() = {&H15, &H4, &HD0, &H0, &H0} ' Polish_CI_AS: code page 1250
 
     Public Sub New(c As TcpClient)
         client = c
@@ -311,7 +311,7 @@ Public Class TdsSession
                 End If
                 If isText Then
                     v.Type = NpgsqlDbType.Unknown : v.PgType = "citext"
-                    If raw IsNot Nothing Then v.Value = If(t = &HE7 OrElse t = &HEF, Encoding.Unicode.GetString(raw), Encoding.Latin1.GetString(raw))
+                    If raw IsNot Nothing Then v.Value = If(t = &HE7 OrElse t = &HEF, Encoding.Unicode.GetString(raw), Program.Cp1250.GetString(raw))
                 Else
                     v.Type = NpgsqlDbType.Bytea : v.PgType = "bytea"
                     If raw IsNot Nothing Then v.Value = raw
@@ -326,7 +326,7 @@ Public Class TdsSession
                     If raw IsNot Nothing Then v.Value = raw
                 Else
                     v.Type = NpgsqlDbType.Unknown : v.PgType = "citext"
-                    If raw IsNot Nothing Then v.Value = If(t = &H63, Encoding.Unicode.GetString(raw), Encoding.Latin1.GetString(raw))
+                    If raw IsNot Nothing Then v.Value = If(t = &H63, Encoding.Unicode.GetString(raw), Program.Cp1250.GetString(raw))
                 End If
             Case &H1F ' NULL
             Case Else

@@ -392,7 +392,7 @@ Public Class TsqlTranslator
         For k = 0 To b.Length - 1
             b(k) = Convert.ToByte(hex.Substring(k * 2, 2), 16)
         Next
-        Return If(unicode, Encoding.Unicode.GetString(b), Encoding.Latin1.GetString(b))
+        Return If(unicode, Encoding.Unicode.GetString(b), Program.Cp1250.GetString(b))
     End Function
 
     ' the value conversion of CAST/CONVERT

@@ -73,4 +73,12 @@ Public Class SqlHelpersTests
         Assert.False(SprawdzNip(c, ""))
         Assert.True(SprawdzNip(c, "526-025-02-74", True))
     End Sub
+    <Fact>
+    Public Sub VarcharParameter_KeepsPolishLetters()
+        Dim c = TestDb.Polacz().SqlConn
+        Dim s As String = ""
+        Assert.True(sql_Select_Value(c, True, s, "SELECT @NAZWA AS n", "n", Nothing, Nothing, 1500,
+                                     {New SqlParameter("@NAZWA", SqlDbType.VarChar, 50) With {.Value = "Użytkownik żółć"}}))
+        Assert.Equal("Użytkownik żółć", s)
+    End Sub
 End Class

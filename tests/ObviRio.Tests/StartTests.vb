@@ -108,6 +108,24 @@ Public Class StartTests
         Assert.True(lic.WersjaDemo)
     End Sub
 
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub PierwszyStart_WgrywaWzorceZPolskimiLiterami()
+        Dim m = TestDb.Przygotuj()
+        Call New SqlClient.SqlCommand("DELETE FROM dbo.ralsaza_EmailHTMLNal WHERE htm_TypW=1", m.SqlConn).ExecuteNonQuery()
+        Form1.StartowyDir = AppDomain.CurrentDomain.BaseDirectory
+        Dim f1 As Type = GetType(Form1)
+        Const F As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance
+        ' the later one-time blocks (and the rules question) count as done
+        For Each Nazwa As String In {"konf", "konfFS", "konfMailing"}
+            CType(f1.GetField(Nazwa, F).GetValue(Nothing), Konfiguracja_RALSAZA).VBool5 = True
+        Next
+        Assert.True(CBool(f1.GetMethod("WgrajPlikiWzorcowEmail", F).Invoke(Runtime.Serialization.FormatterServices.GetUninitializedObject(f1), Nothing)))
+        Dim Tresc As String = ""
+        Assert.True(sql_Select_Value(m.SqlConn, True, Tresc, "SELECT htm_Dane FROM dbo.ralsaza_EmailHTMLNal WHERE htm_TypW=1", "htm_Dane"))
+        Assert.Equal(File.ReadAllText(Path.Combine(Form1.StartowyDir, "WzoryEmaili", "InformacjaFS.html")), Tresc)
+        Assert.Contains("Szanowni Państwo", Tresc)
+    End Sub
+
     ''' <summary>
     ''' Runs Pokaz, which opens a modal window of type T; when the window is up, Czytaj reads it
     ''' and the window is closed by its button named Przycisk.
