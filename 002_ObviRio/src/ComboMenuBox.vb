@@ -411,6 +411,9 @@ Public Class ComboMenuBox
         Llnk.MinimumSize = New System.Drawing.Size(0, 20)
         LMnu.SuspendLayout()
         LMnu.Items.Clear()
+        ' The items of an earlier menu are gone, so their ids may be added again.
+        LDodane.Clear()
+        LPoz.Clear()
         If CzyJestOpcjaDowolny Then
             LOpcjaDowolnyNazwa = NazwaOpcjiDowolny
             LCzyJestOpcjaDowolny = True

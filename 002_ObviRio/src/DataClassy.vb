@@ -376,8 +376,12 @@ Public Class SesjaProgramu
         Dim IloscInstancji As Integer = 0
         Dim SugestieZabite = False
         For Each pc As Process In Process.GetProcesses()
-            ' Process names are compared in upper case, so the match ignores case.
-            If String.Compare(pc.ProcessName.Trim.ToUpper, "SUGESTIE") = 0 Then IloscInstancji += 1
+            ' Process names are compared in upper case, so the match ignores case. A process that
+            ' ended while the list was read is not the one looked for.
+            Try
+                If String.Compare(pc.ProcessName.Trim.ToUpper, "SUGESTIE") = 0 Then IloscInstancji += 1
+            Catch ex As InvalidOperationException
+            End Try
         Next
         If IloscInstancji > 0 Then
             SugestieZabite = True
@@ -414,7 +418,10 @@ Public Class SesjaProgramu
                 Exit Sub
         End Select
         For Each pc As Process In Process.GetProcesses()
-            If String.Compare(pc.ProcessName.Trim.ToUpper, NazwaProgramu.ToUpper) = 0 Then IloscInstancji += 1
+            Try
+                If String.Compare(pc.ProcessName.Trim.ToUpper, NazwaProgramu.ToUpper) = 0 Then IloscInstancji += 1
+            Catch ex As InvalidOperationException ' the process ended while the list was read
+            End Try
         Next
 
         If IloscInstancji > 0 Then

@@ -739,7 +739,7 @@ Partial Public Class Form1
             End If
 
             If pSynchAutomatMailing Then
-                IdWz = IdWzorcaTyp(KodTSK, 2)
+                IdWz = IdWzorcaTyp(KodTSK, 5)
                 LogFL.ZapiszLog("Automatyczna wysyłka informacji do klientów/Mailing", False)
                 If IdWz > 0 Then
                     LogFL.ZapiszLog("   Wybrany wzorzec " & KodTSK, False)

@@ -2519,7 +2519,7 @@ Partial Class fm_konfiguracja
         Me.lk_Wez_FlagaPon3.Enabled = False
         Me.lk_Wez_FlagaPon3.LinkColor = System.Drawing.Color.Black
         Me.lk_Wez_FlagaPon3.Location = New System.Drawing.Point(749, 400)
-        Me.lk_Wez_FlagaPon3.MaximumSize = New System.Drawing.Size(261, 13)
+        Me.lk_Wez_FlagaPon3.MaximumSize = New System.Drawing.Size(261, 0)
         Me.lk_Wez_FlagaPon3.Name = "lk_Wez_FlagaPon3"
         Me.lk_Wez_FlagaPon3.Size = New System.Drawing.Size(178, 13)
         Me.lk_Wez_FlagaPon3.TabIndex = 47
@@ -2552,7 +2552,7 @@ Partial Class fm_konfiguracja
         Me.lk_Wez_FlagaPon2.Enabled = False
         Me.lk_Wez_FlagaPon2.LinkColor = System.Drawing.Color.Black
         Me.lk_Wez_FlagaPon2.Location = New System.Drawing.Point(749, 374)
-        Me.lk_Wez_FlagaPon2.MaximumSize = New System.Drawing.Size(261, 13)
+        Me.lk_Wez_FlagaPon2.MaximumSize = New System.Drawing.Size(261, 0)
         Me.lk_Wez_FlagaPon2.Name = "lk_Wez_FlagaPon2"
         Me.lk_Wez_FlagaPon2.Size = New System.Drawing.Size(178, 13)
         Me.lk_Wez_FlagaPon2.TabIndex = 44
@@ -2585,7 +2585,7 @@ Partial Class fm_konfiguracja
         Me.lk_Wez_FlagaPon1.Enabled = False
         Me.lk_Wez_FlagaPon1.LinkColor = System.Drawing.Color.Black
         Me.lk_Wez_FlagaPon1.Location = New System.Drawing.Point(749, 348)
-        Me.lk_Wez_FlagaPon1.MaximumSize = New System.Drawing.Size(261, 13)
+        Me.lk_Wez_FlagaPon1.MaximumSize = New System.Drawing.Size(261, 0)
         Me.lk_Wez_FlagaPon1.Name = "lk_Wez_FlagaPon1"
         Me.lk_Wez_FlagaPon1.Size = New System.Drawing.Size(178, 13)
         Me.lk_Wez_FlagaPon1.TabIndex = 41

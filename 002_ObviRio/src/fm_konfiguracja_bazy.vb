@@ -87,6 +87,11 @@ Partial Public Class fm_konfiguracja_bazy
             End If
             _com_dll = True
             _SQLWybranaBaza = pBaza
+            Dim opis As String = ""
+            If Not CzytajDanePodmiotu(opis) Then
+                blad("~Błąd połączenia z bazą danych " & pBaza & ": " & opis, Nothing, Nothing, Nothing)
+                Return False
+            End If
             _fmResult = True
             Return True
         End If

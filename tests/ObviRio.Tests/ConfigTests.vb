@@ -56,7 +56,7 @@ Public Class ConfigTests
     ''' Answers every message box the job shows (MsgBox, FlexibleMessageBox) with the button of
     ''' that text until the returned timer is stopped; the texts of the boxes go to Teksty.
     ''' </summary>
-    Private Shared Function Odpowiadaj(Przycisk As String, Teksty As List(Of String)) As Timer
+    Friend Shared Function Odpowiadaj(Przycisk As String, Teksty As List(Of String)) As Timer
         Dim tm As New Timer With {.Interval = 150}
         AddHandler tm.Tick, Sub()
                                 For Each okno As Form In Application.OpenForms.Cast(Of Form).ToList
@@ -442,6 +442,12 @@ Public Class ConfigTests
                                       End Sub)
         Wywolaj(fm, "bt_EmailPopraw_Click", Nothing, EventArgs.Empty)
         Assert.Equal("localhost", New Konfiguracja_RALSAZA(Form1.Myconn.SqlConn, Id, 42, Nothing).VStr4)
+        ' each tab's account link, its menu built anew at every change, offers the accounts that exist
+        Dim Istniejace = CType(Pole(fm, "DTEmailKonfg"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) r("Email").ToString)
+        For Each Link As String In {"CmbFSEmail", "CmbNalEmail", "CmbWezEmail", "CmbMailEmail"}
+            Dim Menu As ContextMenuStrip = Pole(Pole(fm, Link), "LMnu")
+            Assert.Equal(Istniejace, Menu.Items.OfType(Of ToolStripMenuItem).Skip(1).Select(Function(m) m.Text))
+        Next
         fm.Close()
     End Sub
 

@@ -17,10 +17,11 @@ Public Class StartTests
         Return Path.Combine(Path.GetTempPath(), "obvirio-bazy-" & Guid.NewGuid().ToString("N") & ".xml")
     End Function
 
-    <Fact>
+    <Fact, Trait("Baza", "Tak")>
     Public Sub Init_ZParametremDodatku_LogujeBezOkna()
         Dim fm As New fm_konfiguracja_bazy With {.PlikXML = NowaLista()}
-        Dim par As String = ParametrDodatku("3", "7", "Kowalski Jan", "004F005900200031", "0", "subiekt_test", "127.0.0.1,14330", "sa", PassCode("tajne"))
+        Dim Parametr = Function(Haslo As String) ParametrDodatku("3", "7", "Kowalski Jan", "004F005900200031", "0", TestDb.Baza, TestDb.Serwer, TestDb.Login, PassCode(Haslo))
+        Dim par As String = Parametr(TestDb.Haslo)
         Assert.True(fm.Init(Nothing, fm_konfiguracja_bazy.RodzajUzyciaEnum.Logowanie, "ObviRio", "WysylkaFSWezNal", fm_konfiguracja_bazy.RodzajBazLoginEnum.SqlServerLoginWpisywany,
                             "", "", "", False, fm_konfiguracja_bazy.ZapiszWybranaBazeEnum.ZapiszWybranaBazeIPokazKonfiguracjeJednejBazy, par))
         Assert.True(fm.com_dll)
@@ -31,6 +32,15 @@ Public Class StartTests
         Assert.Equal("Kowalski Jan", fm.com_GTUserNazwiskoImie)
         Assert.Equal("004F005900200031", fm.com_GTUserPasswd)
         Assert.False(File.Exists(fm.PlikXML))
+        ' a password that the server refuses: the connection error alone, and the start ends
+        Dim Teksty As New List(Of String)
+        Dim tm = ConfigTests.Odpowiadaj("OK", Teksty)
+        Dim fm2 As New fm_konfiguracja_bazy With {.PlikXML = NowaLista()}
+        Assert.False(fm2.Init(Nothing, fm_konfiguracja_bazy.RodzajUzyciaEnum.Logowanie, "ObviRio", "WysylkaFSWezNal", fm_konfiguracja_bazy.RodzajBazLoginEnum.SqlServerLoginWpisywany,
+                              "", "", "", False, fm_konfiguracja_bazy.ZapiszWybranaBazeEnum.ZapiszWybranaBazeIPokazKonfiguracjeJednejBazy, Parametr("zle")))
+        tm.Stop()
+        Assert.False(fm2.fmResult)
+        Assert.Contains("Błąd połączenia z bazą danych", Assert.Single(Teksty))
     End Sub
 
     <Fact>
