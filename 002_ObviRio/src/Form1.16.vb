@@ -232,8 +232,8 @@ Partial Public Class Form1
             End If
         End If
         If e.ColumnIndex = dgv_dok.Columns("ksST").Index Then
-            If Not IsDBNull(dgv_dok.Rows(e.RowIndex).Cells("KsefStatus").Value) Then
-                id = dgv_dok.Rows(e.RowIndex).Cells("KsefStatus").Value
+            If Not IsDBNull(dgv_dok.Rows(e.RowIndex).Cells("KSeFStatus").Value) Then
+                id = dgv_dok.Rows(e.RowIndex).Cells("KSeFStatus").Value
                 ' Values 0-8 index both bmKSeFStatus and KSeFStatus, so both arrays must hold at
                 ' least nine entries.
                 If id >= 0 AndAlso id < 9 Then

@@ -531,6 +531,8 @@ Public Class GT_TwList
             e.Value = TwRodzajImage(i)
             dgv_dok.Rows(e.RowIndex).Cells(e.ColumnIndex).ToolTipText = NazwaHint
         End If
+        ' An image cell with no picture is drawn empty (Mono cannot convert a null to an image).
+        If TypeOf dgv_dok.Columns(e.ColumnIndex) Is DataGridViewImageColumn AndAlso (e.Value Is Nothing OrElse IsDBNull(e.Value)) Then e.Value = Nothing : e.FormattingApplied = True
     End Sub
 
     ''' <summary>
@@ -652,7 +654,7 @@ Public Class GT_TwList
 
         sqlTw &= " ISNULL (T.tw_Nazwa,'') as Nazwa, ISNULL (T.tw_IdGrupa,0) as tw_IdGrupa, ISNULL (G.grt_Nazwa,'') as Grupa, ISNULL (T.tw_Opis,'') as Opis, " & Environment.NewLine
 
-        sqlTw &= "ISNULL (flg_Numer,-1) as flg_Numer , ISNULL (flg_Text,'') as flg_Text, CAST (null as image) as FLW, ISNULL (flw_Komentarz,'') as flg_Komentarz " & Environment.NewLine
+        sqlTw &= "ISNULL (flg_Numer,-1) as flg_Numer , ISNULL (flg_Text,'') as flg_Text, CAST (null as image) as flw, ISNULL (flw_Komentarz,'') as flg_Komentarz " & Environment.NewLine
 
         sqlTw &= "FROM dbo.tw__Towar T WITH (NOLOCK) " &
                  "LEFT JOIN dbo.pw_Dane P WITH (NOLOCK) ON (P.pwd_IdObiektu=T.tw_id AND P.pwd_TypObiektu=-14) " &
@@ -669,14 +671,14 @@ Public Class GT_TwList
                 ' must match sqlTw in count, order and type.
                 sqlTwUnion &= "UNION ALL SELECT CAST (0 As bit) As Zaznacz, CAST (null as image) as Status, CAST (null as image) as Typ, CAST (null as image) as Rodzaj, CAST (0 as int) as tw_Id, '(brak)' as Symbol,  " & Environment.NewLine
                 sqlTwUnion &= "CAST (-1 as int) as tw_Rodzaj, CAST (0 as bit) as tw_Zablokowany, '' as Nazwa, CAST (0 as int) as tw_IdGrupa, '' as Grupa, '' as Opis, " & Environment.NewLine
-                sqlTwUnion &= "CAST (-1 as int) as flg_Numer , '' as flg_Text, CAST (null as image) as FLW, '' as flg_Komentarz " & Environment.NewLine
+                sqlTwUnion &= "CAST (-1 as int) as flg_Numer , '' as flg_Text, CAST (null as image) as flw, '' as flg_Komentarz " & Environment.NewLine
             End If
             If OpcjaDowolny Then
                 ' The "(dowolny)" row has tw_Id -1 and tw_Rodzaj -2. Quotes in the caption are
                 ' doubled to keep the SQL literal valid, and Nothing becomes "()".
                 sqlTwUnion &= "UNION ALL SELECT CAST (0 As bit) As Zaznacz, CAST (null as image) as Status, CAST (null as image) as Typ, CAST (null as image) as Rodzaj, CAST (-1 as int) as tw_Id, '(" & If(OpcjaNazwaDowolny, "").Replace("'", "''") & ")' as Symbol,  " & Environment.NewLine
                 sqlTwUnion &= "CAST (-2 as int) as tw_Rodzaj, CAST (0 as bit) as tw_Zablokowany, '' as Nazwa, CAST (0 as int) as tw_IdGrupa, '' as Grupa, '' as Opis, " & Environment.NewLine
-                sqlTwUnion &= "CAST (-1 as int) as flg_Numer , '' as flg_Text, CAST (null as image) as FLW, '' as flg_Komentarz " & Environment.NewLine
+                sqlTwUnion &= "CAST (-1 as int) as flg_Numer , '' as flg_Text, CAST (null as image) as flw, '' as flg_Komentarz " & Environment.NewLine
 
             End If
             ' When sqlTwUnion is used the ORDER BY applies to the outer query, which only knows
@@ -1009,6 +1011,8 @@ Public Class GT_TwList
 
         ' The grid is detached before the table is emptied so it does not react to each change.
         dgv_dok.DataSource = Nothing
+        ' the image columns added for Byte() fields under Mono go with the data source, as the grid's own do
+        dgv_dok.Columns.Clear()
         DtTw.Clear()
 
         DtTw.Rows.Clear()
@@ -1038,6 +1042,8 @@ Public Class GT_TwList
             ' the kl counter. With multi-select and status on: Zaznacz 0, Status 1, Symbol 2,
             ' Nazwa 3.
             For Each tmpColumn As DataColumn In DtTw.Columns
+                ' Mono's grid makes no column for a Byte() field (.NET makes an image column)
+                If dgv_dok.Columns(tmpColumn.ColumnName) Is Nothing Then dgv_dok.Columns.Add(New DataGridViewImageColumn With {.Name = tmpColumn.ColumnName, .DataPropertyName = tmpColumn.ColumnName})
                 dgv_dok.Columns(tmpColumn.ColumnName).Visible = False
                 dgv_dok.Columns(tmpColumn.ColumnName).ReadOnly = True
             Next

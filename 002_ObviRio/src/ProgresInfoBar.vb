@@ -77,9 +77,10 @@ Public Class ProgresInfoBar
             Lffm.Size = New System.Drawing.Size(Lffm.Width, Lffm.lb_info.Height + Lffm.lb_info.Location.Y)
         End If
         Lffm.TopMost = True
-        ' ShowDialog runs a message loop on this worker thread. Every later change to the form
-        ' must therefore go through Lffm.Invoke.
-        Lffm.ShowDialog()
+        ' Application.Run runs a message loop on this worker thread. Every later change to the
+        ' form must therefore go through Lffm.Invoke. (A modal loop here would disable every other
+        ' open form under Mono.)
+        Application.Run(Lffm)
         Lffm.Close()
         Lffm.Dispose()
         Lffm = Nothing

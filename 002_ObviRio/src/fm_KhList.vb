@@ -585,6 +585,8 @@ Public Class fm_KhList
       e.Value = khRodzajImage(StatusId)
       dgv_dok.Rows(e.RowIndex).Cells(e.ColumnIndex).ToolTipText = TextTooltip
     End If
+    ' An image cell with no picture is drawn empty (Mono cannot convert a null to an image).
+    If TypeOf dgv_dok.Columns(e.ColumnIndex) Is DataGridViewImageColumn AndAlso (e.Value Is Nothing OrElse IsDBNull(e.Value)) Then e.Value = Nothing : e.FormattingApplied = True
 
 
 
@@ -757,7 +759,7 @@ Public Class fm_KhList
     sqlKh = "SELECT CAST (0 As bit) As Zaznacz, CAST (null as image) as Status, CAST (null as image) as Typ, CAST (null as image) as Rodzaj, K.kh_Id, K.kh_symbol as Symbol, K.kh_Rodzaj, CAST (K.kh_Osoba as int) as kh_Typ, K.kh_Zablokowany, " & Environment.NewLine
     sqlKh += " ISNULL (A.adr_Nazwa,'') as Nazwa, ISNULL (A.adr_NazwaPelna,'') as NazwaP, ISNULL (A.adr_Adres,'') as Adres, ISNULL (A.adr_Miejscowosc,'') as Miasto, ISNULL (A.adr_NIP,'') as NIP, ISNULL (K.kh_IdGrupa,0) as kh_IdGrupa, ISNULL (G.grk_Nazwa,'') as Grupa, ISNULL (K.kh_Uwagi,'') as Uwagi, " & Environment.NewLine
     ' A missing flag becomes -1, so CellFormatting's "> 0" test leaves those cells empty.
-    sqlKh += "ISNULL (flg_Numer,-1) as flg_Numer , ISNULL (flg_Text,'') as flg_Text, CAST (null as image) as FLW, ISNULL (flw_Komentarz,'') as flg_Komentarz, " & Environment.NewLine
+    sqlKh += "ISNULL (flg_Numer,-1) as flg_Numer , ISNULL (flg_Text,'') as flg_Text, CAST (null as image) as flw, ISNULL (flw_Komentarz,'') as flg_Komentarz, " & Environment.NewLine
 
     ' The custom e-mail field is inserted as an SQL expression and must resolve against the tables
     ' joined below. With KhCzyEmailGlowny set, it wins only when it is non-empty; otherwise
@@ -1157,6 +1159,8 @@ Public Class fm_KhList
     ' The grid is unbound before DtKh is cleared, so it does not react to the rows and columns
     ' being removed. Clearing the columns lets the next query rebuild the schema from scratch.
     dgv_dok.DataSource = Nothing
+    ' the image columns added for Byte() fields under Mono go with the data source, as the grid's own do
+    dgv_dok.Columns.Clear()
     DtKh.Clear()
     DtKh.Rows.Clear()
     DtKh.Columns.Clear()
@@ -1172,6 +1176,8 @@ Public Class fm_KhList
       ' Every column is hidden first. Only the ones listed below are then shown, in the order
       ' given by ColCount through DisplayIndex.
       For Each column As DataColumn In DtKh.Columns
+        ' Mono's grid makes no column for a Byte() field (.NET makes an image column)
+        If dgv_dok.Columns(column.ColumnName) Is Nothing Then dgv_dok.Columns.Add(New DataGridViewImageColumn With {.Name = column.ColumnName, .DataPropertyName = column.ColumnName})
         dgv_dok.Columns(column.ColumnName).Visible = False
         dgv_dok.Columns(column.ColumnName).ReadOnly = True
       Next

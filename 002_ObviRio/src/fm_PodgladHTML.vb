@@ -18,6 +18,8 @@ Public Class fm_PodgladHTML
     Public TylkoPliki As Boolean = False
     Friend LMnuTagPoz As New List(Of ToolStripMenuItem)
     Private ReadOnly DtFl As New DataTable
+    ''' <summary>Takes the browser's place when it has no HTML engine (Mono): the HTML as text.</summary>
+    Private txOpis As TextBox
     Private Sub LoadTagMnu()
         Dim iLp As Integer = 0
         For Each oTag As fm_konfiguracja.STag In fm_konfiguracja.TagLista
@@ -174,7 +176,8 @@ Public Class fm_PodgladHTML
         ' replace its content with sOpis.
         ie_web.DocumentText = "0"
         ' A WebBrowser without an HTML engine (Mono) gives no document: doc stays Nothing, the
-        ' editing commands find nothing to act on and sOpis is kept as it came.
+        ' editing commands find nothing to act on, and a text box in the browser's place shows
+        ' sOpis as text (read-only in preview).
         If ie_web.Document IsNot Nothing Then
             ie_web.Document.OpenNew(True)
             ie_web.Document.Write(sOpis)
@@ -182,6 +185,10 @@ Public Class fm_PodgladHTML
             ' Every state query and ReadyState uses doc, so none of them can work before this
             ' assignment.
             doc = CType(ie_web.Document.DomDocument, mshtml.IHTMLDocument2)
+        Else
+            txOpis = New TextBox With {.Multiline = True, .ScrollBars = ScrollBars.Both, .Text = sOpis, .ReadOnly = Not Edit, .Bounds = ie_web.Bounds, .Anchor = ie_web.Anchor, .Dock = ie_web.Dock}
+            ie_web.Parent.Controls.Add(txOpis)
+            txOpis.BringToFront()
         End If
         If Edit Then
             Me.lb_txt.Visible = True
@@ -582,8 +589,12 @@ Public Class fm_PodgladHTML
             ' Unchecking the box discards the list, even though the rows stay in the grid.
             sFileList = ""
         End If
-        ' Takes the full DocumentText, including the html and body markup.
-        If doc IsNot Nothing Then sOpis = ie_web.DocumentText
+        ' Takes the full DocumentText, including the html and body markup, or the text box's text.
+        If doc IsNot Nothing Then
+            sOpis = ie_web.DocumentText
+        ElseIf txOpis IsNot Nothing Then
+            sOpis = txOpis.Text
+        End If
         ' Callers should read OKWynik, not the dialog result. bt_OK carries DialogResult.Cancel
         ' from the designer, and OKWynik is set to True only here.
         OKWynik = True

@@ -841,13 +841,15 @@ Public Class fm_WyborPozycjiDodanie
             End If
         End If
 
-        If e.ColumnIndex = dgv_dok.Columns("ksST").Index AndAlso Not IsDBNull(dgv_dok.Rows(e.RowIndex).Cells("KsefStatus").Value) Then
-            idoks = CInt(dgv_dok.Rows(e.RowIndex).Cells("KsefStatus").Value)
+        If e.ColumnIndex = dgv_dok.Columns("ksST").Index AndAlso Not IsDBNull(dgv_dok.Rows(e.RowIndex).Cells("KSeFStatus").Value) Then
+            idoks = CInt(dgv_dok.Rows(e.RowIndex).Cells("KSeFStatus").Value)
             If idoks >= 0 AndAlso idoks < 9 Then
                 e.Value = Form1.bmKSeFStatus(idoks)
                 dgv_dok.Rows(e.RowIndex).Cells(e.ColumnIndex).ToolTipText = Form1.KSeFStatus(idoks)
             End If
         End If
+        ' An image cell with no picture is drawn empty (Mono cannot convert a null to an image).
+        If TypeOf dgv_dok.Columns(e.ColumnIndex) Is DataGridViewImageColumn AndAlso (e.Value Is Nothing OrElse IsDBNull(e.Value)) Then e.Value = Nothing : e.FormattingApplied = True
     End Sub
 
     Private Sub lk_Odswiez_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lk_Odswiez.LinkClicked
@@ -1036,6 +1038,8 @@ Public Class fm_WyborPozycjiDodanie
         ' handlers ignore the events raised while DataSource changes.
         PrgInit = False
         dgv_dok.DataSource = Nothing
+        ' the image columns added for Byte() fields under Mono go with the data source, as the grid's own do
+        dgv_dok.Columns.Clear()
         dgv_kh.DataSource = Nothing
         ' Both tables are emptied down to no columns, so the next select supplies the full schema.
         DtDok.Clear()
@@ -1145,6 +1149,8 @@ Public Class fm_WyborPozycjiDodanie
                     dgv_kh.Columns(cp.ColumnName).ReadOnly = True
                 Next
                 For Each cp As DataColumn In DtDok.Columns
+                    ' Mono's grid makes no column for a Byte() field (.NET makes an image column)
+                    If dgv_dok.Columns(cp.ColumnName) Is Nothing Then dgv_dok.Columns.Add(New DataGridViewImageColumn With {.Name = cp.ColumnName, .DataPropertyName = cp.ColumnName})
                     dgv_dok.Columns(cp.ColumnName).Visible = False
                     dgv_dok.Columns(cp.ColumnName).ReadOnly = True
                 Next
@@ -1209,11 +1215,11 @@ Public Class fm_WyborPozycjiDodanie
                 dgv_dok.Columns("flw").DisplayIndex = 13
                 dgv_dok.Columns("flw").Width = 30
 
-                dgv_dok.Columns("ksSt").Visible = True : dgv_dok.Columns("ksSt").HeaderText = "KSeF Status"
-                dgv_dok.Columns("ksSt").AutoSizeMode = DataGridViewAutoSizeColumnMode.None : dgv_dok.Columns("ksSt").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-                dgv_dok.Columns("ksSt").DefaultCellStyle.NullValue = Nothing : dgv_dok.Columns("ksSt").Resizable = DataGridViewTriState.NotSet
-                dgv_dok.Columns("ksSt").DisplayIndex = 14
-                dgv_dok.Columns("ksSt").Width = 40
+                dgv_dok.Columns("ksST").Visible = True : dgv_dok.Columns("ksST").HeaderText = "KSeF Status"
+                dgv_dok.Columns("ksST").AutoSizeMode = DataGridViewAutoSizeColumnMode.None : dgv_dok.Columns("ksST").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgv_dok.Columns("ksST").DefaultCellStyle.NullValue = Nothing : dgv_dok.Columns("ksST").Resizable = DataGridViewTriState.NotSet
+                dgv_dok.Columns("ksST").DisplayIndex = 14
+                dgv_dok.Columns("ksST").Width = 40
 
                 dgv_dok.Columns("ksFD").Visible = True : dgv_dok.Columns("ksFD").HeaderText = "Forma dok."
                 dgv_dok.Columns("ksFD").AutoSizeMode = DataGridViewAutoSizeColumnMode.None : dgv_dok.Columns("ksFD").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
