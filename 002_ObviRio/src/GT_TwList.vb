@@ -1033,6 +1033,9 @@ Public Class GT_TwList
         If sql_Select(Form1.Myconn.SqlConn, True, DtTw, zapytanie, "Błąd przygotowania tabeli towarów", Nothing, 1500, Nothing) Then
 
 
+            ' Mono binds anew, remaking the columns, when the grid's handle is made (the list is filled
+            ' before it is shown), so the handle is made first
+            Dim UchwytSiatki As IntPtr = dgv_dok.Handle
             dgv_dok.DataSource = DtTw
             ' The format groups thousands with spaces: 12345 shows as "12 345", and an empty list
             ' shows "0".

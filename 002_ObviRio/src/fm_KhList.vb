@@ -177,7 +177,9 @@ Public Class fm_KhList
     ZaznaczoneKh.Clear()
     If KhMultiWybor Then
       ' This goes through the table rather than the grid. Every ticked row is returned, whether or
-      ' not it passes the current RowFilter.
+      ' not it passes the current RowFilter. A tick set in code on the current row (the wizard's)
+      ' is an open edit of that row under Mono until the edit is ended.
+      Me.BindingContext(DtKh).EndCurrentEdit()
       Dim SelectedRows = DtKh.Select("Zaznacz=1")
       For Each RowKh As DataRow In SelectedRows
 
@@ -1168,6 +1170,9 @@ Public Class fm_KhList
     Application.DoEvents()
 
     If sql_Select(Form1.Myconn.SqlConn, True, DtKh, sqlKh + Environment.NewLine + sqlWhere + Environment.NewLine + sqlKhOrder, "Błąd przygotowania tabeli kontrahentów", Nothing, 1500, Nothing) Then
+      ' Mono binds anew, remaking the columns, when the grid's handle is made (the list is filled
+      ' before it is shown), so the handle is made first
+      Dim UchwytSiatki As IntPtr = dgv_dok.Handle
       dgv_dok.DataSource = DtKh
       ' The spaces in the format are literal, so 12345 gives "12 345". The unused placeholders
       ' leave leading spaces, which Trim removes.

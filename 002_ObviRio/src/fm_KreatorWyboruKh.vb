@@ -157,7 +157,7 @@ Public Class fm_KreatorWyboruKh
       dgv_dok.DataSource = DtDane
       dgv_dok.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
       ' These names must match the column aliases in sSql.
-      dgv_dok.Columns.Item("kh_id").Visible = False
+      dgv_dok.Columns.Item("kh_Id").Visible = False
       dgv_dok.Columns.Item("Symbol").Visible = True
       dgv_dok.Columns.Item("Symbol").FillWeight = 80
       dgv_dok.Columns.Item("Nazwa").Visible = True

@@ -150,7 +150,7 @@ CREATE TABLE kh__Kontrahent (
   kh_Id            integer NOT NULL PRIMARY KEY,
   kh_Symbol        citext  NULL,
   kh_Rodzaj        integer NULL,
-  kh_Osoba         mssql_bit NULL,
+  kh_Osoba         mssql_bit NULL DEFAULT 0,
   kh_Zablokowany   mssql_bit NULL DEFAULT 0,
   kh_Jednorazowy   mssql_bit NULL DEFAULT 0,
   kh_Potencjalny   mssql_bit NULL DEFAULT 0,
