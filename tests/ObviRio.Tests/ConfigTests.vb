@@ -39,7 +39,7 @@ Public Class ConfigTests
     ''' Drives a dialog that a job shows modally: once an open form of type T has been seen shown
     ''' on two ticks of a timer (its Load is over), Akcja runs on it inside the dialog's loop.
     ''' </summary>
-    Private Shared Sub GdyOtwarty(Of T As Form)(Akcja As Action(Of T))
+    Friend Shared Sub GdyOtwarty(Of T As Form)(Akcja As Action(Of T))
         Dim Widziany As Integer = 0
         Dim tm As New Timer With {.Interval = 150}
         AddHandler tm.Tick, Sub()
@@ -267,14 +267,6 @@ Public Class ConfigTests
         Assert.False(mc.WszystkieEmaileFirmy)
     End Sub
 
-    <Fact>
-    Public Sub PodgladHTML_OtwieraSieBezWyjatku()
-        Dim fm As New fm_PodgladHTML With {.sOpis = "<p>Podgląd</p>"}
-        fm.Show()
-        Application.DoEvents()
-        Assert.True(fm.Visible)
-        fm.Close()
-    End Sub
     <Fact, Trait("Baza", "Tak")>
     Public Sub WzorceWydruku_RegulyDodajPoprawPrzesunUsun()
         Przygotuj()

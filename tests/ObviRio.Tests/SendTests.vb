@@ -414,6 +414,99 @@ Public Class SendTests
         End Try
     End Sub
 
+    ' ---- Adding by hand in the main window ("Dodaj") and the individual description ----
+
+    ''' <summary>The window's mode as the user picks it (its radio button), with the template
+    ''' combo set up as Form1_Start does; PrgInit stays on until the test ends.</summary>
+    Private Sub Tryb(Przycisk As String)
+        Dim Wzorce As ComboMenuBox = Kontrolka("CmbMFS_Wys")
+        If Not Wzorce.Zainicjowany Then Wzorce.Init(CType(Kontrolka("lk_wzorzec_wysylki"), LinkLabel), True, "Wzorzec domyślny dla wysyłki", False, "(brak)", False)
+        GetType(Form1).GetField("PrgInit", F).SetValue(Nothing, True)
+        CType(Kontrolka(Przycisk), RadioButton).Checked = True
+    End Sub
+
+    ''' <summary>In the list window T, once shown: the rows whose column Kolumna holds one of
+    ''' Wartosci are selected and ticked through its menu, then OK.</summary>
+    Private Shared Sub ZaznaczWOknie(Of T As Form)(Kolumna As String, ParamArray Wartosci As String())
+        ConfigTests.GdyOtwarty(Of T)(Sub(w)
+                                         Dim Siatka As DataGridView = CType(w.Controls.Find("dgv_dok", True)(0), DataGridView)
+                                         Siatka.ClearSelection()
+                                         For Each r As DataGridViewRow In Siatka.Rows
+                                             r.Selected = Wartosci.Contains(CStr(r.Cells(Kolumna).Value))
+                                         Next
+                                         GetType(T).GetMethod("WybierzZaznaczoneToolStripMenuItem_Click", F).Invoke(w, {Nothing, EventArgs.Empty})
+                                         CType(w.Controls.Find("bt_Ok", True)(0), Button).PerformClick()
+                                     End Sub)
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub Dodaj_OknoWyboruDodajeDwaZaznaczoneDokumenty()
+        PrzygotujWysylke(Automat:=False)
+        Kontrahent(571, "KH571", "ala@klient.test")
+        Kontrahent(572, "KH572", "ela@klient.test")
+        Dokument(671, 2, "FS 71/2026", 571, Date.Today, 123D)
+        Dokument(672, 2, "FS 72/2026", 572, Date.Today, 246D)
+        Dokument(673, 2, "FS 73/2026", 571, Date.Today, 10D)
+        Try
+            Tryb("rb_fs_kfs")
+            ZaznaczWOknie(Of fm_WyborPozycjiDodanie)("Dokum", "FS 71/2026", "FS 72/2026")
+            Wywolaj("bt_dodaj_dok_Click", Nothing, EventArgs.Empty)
+        Finally
+            GetType(Form1).GetField("PrgInit", F).SetValue(Nothing, False)
+        End Try
+        Assert.Equal({"FS 71/2026", "FS 72/2026"}, DTDok.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Dokum"))).OrderBy(Function(s) s))
+        Dim Wiersz As DataRow = DTDok.Select("dok_id=672")(0)
+        Assert.Equal("Firma KH572", Wiersz("Nazwa"))
+        Assert.Equal(246D, CDec(Wiersz("WartB")))
+        Assert.Equal("ela@klient.test", Wiersz("Email"))
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub Dodaj_MailingListaKontrahentowDodajeDwochKontrahentow()
+        PrzygotujWysylke(Automat:=False)
+        Dim Id As Integer = Wzorzec(Form1.IdWiadomosciEnum.Mailing, "Cennik", "<p>Nowy cennik</p>", Nazwa:="Cennik")
+        Kontrahent(581, "KH581", "jan@klient.test")
+        Kontrahent(582, "KH582", "iza@klient.test")
+        Try
+            Tryb("rb_Mailing")
+            CType(Kontrolka("CmbMFS_Wys"), ComboMenuBox).WybierzOpcjeID(Id)
+            ZaznaczWOknie(Of fm_KhList)("Symbol", "KH581", "KH582")
+            Wywolaj("bt_dodaj_dok_Click", Nothing, EventArgs.Empty)
+        Finally
+            GetType(Form1).GetField("PrgInit", F).SetValue(Nothing, False)
+        End Try
+        Assert.Equal({581, 582}, DTDok.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("dok_id"))).OrderBy(Function(i) i))
+        Assert.Equal("iza@klient.test", DTDok.Select("dok_id=582")(0)("Email"))
+        Assert.Equal(Id, CInt(DTDok.Select("dok_id=582")(0)("eml_WzorzecId")))
+    End Sub
+
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub OpisIndywidualny_WpisanyWEdytorzeDochodziZWiadomoscia()
+        PrzygotujWysylke(Automat:=False)
+        Wzorzec(Form1.IdWiadomosciEnum.InfoFS, "Faktury {DokNr}", "<p>Dokumenty {DokNr}</p>")
+        Kontrahent(591, "KH591", "olek@klient.test")
+        Dokument(691, 2, "FS 91/2026", 591, Date.Today, 50D)
+        Try
+            Tryb("rb_fs_kfs")
+            Assert.True(CBool(Wywolaj("DodajFakturyAutomatem", Date.Now)), Bledy())
+            Dim Siatka As DataGridView = Kontrolka("dgv_dok")
+            Siatka.ClearSelection()
+            Siatka.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("dok_id").Value) = 691).Selected = True
+            ConfigTests.GdyOtwarty(Of fm_PodgladHTML)(Sub(p)
+                                                        CType(GetType(fm_PodgladHTML).GetField("txOpis", F).GetValue(p), TextBox).Text = "<p>Opis dla Olka: zażółć</p>"
+                                                        CType(p.Controls.Find("bt_OK", True)(0), Button).PerformClick()
+                                                    End Sub)
+            Wywolaj("mnu_dgv_dok_UstawOpis_Click", Nothing, EventArgs.Empty)
+        Finally
+            GetType(Form1).GetField("PrgInit", F).SetValue(Nothing, False)
+        End Try
+        Assert.True(CBool(DTDok.Select("dok_id=691")(0)("eml_OpisJest")))
+        Assert.True(CBool(Wywolaj("WysylkaPowiadomien", False, Form1.IdWiadomosciEnum.InfoFS, Date.Now, -1)), Bledy())
+        Dim M = Wiadomosci()
+        Assert.Single(M)
+        Assert.Contains("Opis dla Olka: zażółć", M(0))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If Serwer IsNot Nothing AndAlso Not Serwer.HasExited Then Serwer.Kill()
         Try

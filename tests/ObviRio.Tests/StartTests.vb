@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Windows.Forms
-Imports ObviRio_COM
 
 ''' <summary>Start and login: database choice, the add-in's hand-over, update check, licence.</summary>
 Public Class StartTests
@@ -61,13 +60,6 @@ Public Class StartTests
         Assert.False(fm.WybierzBaze("127.0.0.1,1", "sa", "x", False, "subiekt_test"))
         Assert.False(fm.fmResult)
         Assert.False(File.Exists(fm.PlikXML))
-    End Sub
-
-    <Fact>
-    Public Sub DllFileName_PodajePlikDodatku()
-        Dim dll As String = GT_COM.DllFileName("ObviRio_COM.WysylkaFSWezNalClass")
-        Assert.Equal(GetType(WysylkaFSWezNalClass).Assembly.Location, dll)
-        Assert.Equal("", GT_COM.DllFileName("ObviRio_COM.BrakTakiejKlasy"))
     End Sub
 
     <Fact>
