@@ -156,8 +156,8 @@ Public Class ProgresInfoBar
         If LbgwLogResult_work = True Then
             Dim ds As New DelegateClose(AddressOf SetClose_TS)
             If Lffm IsNot Nothing Then
-                ' Closing the form ends ShowDialog on the worker thread, which then disposes the
-                ' form and clears the work flag.
+                ' Closing the form ends Application.Run on the worker thread, which then disposes
+                ' the form and clears the work flag.
                 Lffm.Invoke(ds)
             End If
 

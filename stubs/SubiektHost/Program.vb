@@ -5,6 +5,7 @@
 ' OBVIRIO_GTHASLO (the operator password as pd_Uzytkownik.uz_Haslo stores it). Without COM
 ' registration the add-in is loaded from OBVIRIO_COM_DLL, by default the add-in's build folder
 ' (001_ObviRioCOM/src/bin/<configuration>/net48), where ObviRio.exe and its libraries sit beside it.
+' Like the host, it stays open until the program that the add-in started has ended.
 Imports ZestManLib
 
 Module Program
@@ -42,6 +43,15 @@ Module Program
         End If
         Dim zest As IZestawienieWlasne = CType(Activator.CreateInstance(t), IZestawienieWlasne)
         Console.WriteLine(zest.Nazwa)
+        Dim przed As New HashSet(Of Integer)(Process.GetProcesses().Select(Function(p) p.Id))
         zest.Wykonaj(New DaneHosta())
+        ' The host stays open while the program the add-in started runs (ObviRio.exe, which under
+        ' Mono bears the runtime's name, so it is known as a process new since the call).
+        For Each p As Process In Process.GetProcesses().Where(Function(x) Not przed.Contains(x.Id))
+            Try
+                p.WaitForExit()
+            Catch ex As Exception ' the process ended before it was awaited
+            End Try
+        Next
     End Sub
 End Module
