@@ -20,7 +20,7 @@ Public Class ProgresInfoBar
 
     ''' <summary>
     ''' The progress form is created and run on the worker thread. This call blocks, polling every
-    ''' 500 ms, until that thread has assigned Lffm.
+    ''' 500 ms, until that thread has assigned Lffm and its window exists (PgStop invokes on it).
     ''' </summary>
     Public Sub PgStart(ByVal ProgressBarVisible As Boolean, ByVal TextInfoVisible As Boolean, ByVal MeForm As Form, Optional ByVal TextInfo As String = "")
         LPGVisible = ProgressBarVisible
@@ -37,7 +37,7 @@ Public Class ProgresInfoBar
 
         Application.DoEvents()
 
-        While Lffm Is Nothing
+        While Lffm Is Nothing OrElse Not Lffm.IsHandleCreated
             Threading.Thread.Sleep(500)
         End While
 
