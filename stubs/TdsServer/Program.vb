@@ -7,7 +7,8 @@ Module Program
     Public PgPort As Integer = 5432
     Public DefaultDb As String = "postgres"
     Public SupportSqlPath As String
-    ' varchar data: the code page of the Polish collation that the listener announces
+    ' the collation that the listener announces (Polish_CI_AS) and its code page for varchar data
+    Public ReadOnly Collation As Byte() = {&H15, &H4, &HD0, &H0, &H0}
     Public ReadOnly Cp1250 As Encoding = CodePagesEncodingProvider.Instance.GetEncoding(1250)
 
     Sub Main(args As String())

@@ -17,7 +17,6 @@ Public Class ResultWriter
         Str
     End Enum
 
-    Private Shared ReadOnly Collation As Byte() = {&H15, &H4, &HD0, &H0, &H0} ' Polish_CI_AS: code page 1250
     Private Shared ReadOnly Epoch1900 As New DateTime(1900, 1, 1)
 
     Private Shared Function KindOf(pt As PostgresType) As K
@@ -131,7 +130,7 @@ Public Class ResultWriter
                 Case K.Dt : o.B(&H6F) : o.B(8)
                 Case K.Dat : o.B(&H28)
                 Case K.Bin : o.B(&HA5) : o.U16(&HFFFF)
-                Case K.Str : o.B(&HE7) : o.U16(&HFFFF) : o.Bytes(Collation)
+                Case K.Str : o.B(&HE7) : o.U16(&HFFFF) : o.Bytes(Program.Collation)
             End Select
             Dim nm = colNames(i)
             Dim orig As String = Nothing

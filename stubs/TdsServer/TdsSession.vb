@@ -34,7 +34,6 @@ Public Class TdsSession
     Private ReadOnly out As New TdsOut
     Private Shared txCounter As Long
     Private Shared ReadOnly supported As New HashSet(Of String)
-    Private Shared ReadOnly Collation As Byte() = {&H15, &H4, &HD0, &H0, &H0} ' Polish_CI_AS: code page 1250
 
     Public Sub New(c As TcpClient)
         client = c
@@ -135,7 +134,7 @@ Public Class TdsSession
         Log($"login {user} db={pgDb} app={app} host={host} pid={pg.ProcessID}")
         out.EnvChange(1, dbName, "master")
         out.Message(False, 5701, 0, $"Changed database context to '{dbName}'.", 2)
-        out.EnvChangeBytes(7, Collation, New Byte() {})
+        out.EnvChangeBytes(7, Program.Collation, New Byte() {})
         out.EnvChange(2, "us_english", "")
         out.Message(False, 5703, 0, "Changed language setting to us_english.")
         out.LoginAck(If(tdsVersion >= &H74000004UI, &H74000004UI, tdsVersion))
