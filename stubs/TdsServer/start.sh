@@ -17,6 +17,12 @@ if [ ! -f "$PGDATA_DIR/PG_VERSION" ]; then
   mkdir -p "$PGDATA_DIR"; [ -n "$AS_PG" ] && chown postgres "$PGDATA_DIR"
   $AS_PG "$PGBIN/initdb" -D "$PGDATA_DIR" -A trust -U postgres -E UTF8 --locale=C.UTF-8 >"$PGDATA_DIR.initdb.log"
 fi
+# a lock file left by a server that is gone (the machine restarted; its number may now be another
+# process's) makes the cluster look running, or keeps it from starting: drop it
+for lock in "$PGDATA_DIR/postmaster.pid" "/tmp/.s.PGSQL.$PG_PORT.lock"; do
+  pid="$(head -1 "$lock" 2>/dev/null)" || continue
+  grep -aqs -- "$PGDATA_DIR" "/proc/$pid/cmdline" || rm -f "$lock"
+done
 if ! $AS_PG "$PGBIN/pg_ctl" -D "$PGDATA_DIR" status >/dev/null 2>&1; then
   $AS_PG "$PGBIN/pg_ctl" -D "$PGDATA_DIR" -l "$PGDATA_DIR.log" -w \
     -o "-c listen_addresses=127.0.0.1 -p $PG_PORT -k /tmp -c max_connections=200" start
