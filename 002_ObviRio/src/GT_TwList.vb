@@ -114,6 +114,8 @@ Public Class GT_TwList
         ZaznaczoneTw.Clear()
         Dim tmpId As StrTwResult
         If TwMultiWybor Then
+            ' A tick set in code on the current row is an open edit of that row under Mono until the edit is ended.
+            Me.BindingContext(DtTw).EndCurrentEdit()
             For Each tmpDataRow As DataRow In DtTw.Select("Zaznacz=1")
                 tmpId = New StrTwResult With {
                     .twId = CInt(tmpDataRow("tw_id")),

@@ -31,7 +31,9 @@ Public Class fm_WyborPozycjiDodanie
 
     Private Sub bt_Ok_Click(sender As Object, e As EventArgs) Handles bt_Ok.Click
         ' Select reads the whole table, not the filtered view. Ticked rows hidden by a filter or
-        ' by the payer choice are returned as well.
+        ' by the payer choice are returned as well. A tick set in code on the current row is an open
+        ' edit of that row under Mono until the edit is ended.
+        Me.BindingContext(DtDok).EndCurrentEdit()
         RowResult = DtDok.Select("Zaznacz=1")
         WynikOK = True
         Me.Close()

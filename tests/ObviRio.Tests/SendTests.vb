@@ -449,12 +449,13 @@ Public Class SendTests
         Dokument(673, 2, "FS 73/2026", 571, Date.Today, 10D)
         Try
             Tryb("rb_fs_kfs")
-            ZaznaczWOknie(Of fm_WyborPozycjiDodanie)("Dokum", "FS 71/2026", "FS 72/2026")
+            ' FS 73/2026 (the highest number) is the first row, current when the window opens.
+            ZaznaczWOknie(Of fm_WyborPozycjiDodanie)("Dokum", "FS 73/2026", "FS 72/2026")
             Wywolaj("bt_dodaj_dok_Click", Nothing, EventArgs.Empty)
         Finally
             GetType(Form1).GetField("PrgInit", F).SetValue(Nothing, False)
         End Try
-        Assert.Equal({"FS 71/2026", "FS 72/2026"}, DTDok.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Dokum"))).OrderBy(Function(s) s))
+        Assert.Equal({"FS 72/2026", "FS 73/2026"}, DTDok.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Dokum"))).OrderBy(Function(s) s))
         Dim Wiersz As DataRow = DTDok.Select("dok_id=672")(0)
         Assert.Equal("Firma KH572", Wiersz("Nazwa"))
         Assert.Equal(246D, CDec(Wiersz("WartB")))
