@@ -400,6 +400,7 @@ Public Class ComboMenuBox
         If CzcionkaLinku Then
             LCzcionkaLinku = LinkLabelWinForm.Font.Size
         End If
+        If LMnu IsNot Nothing Then LMnu.Dispose()
         LMnu = New System.Windows.Forms.ContextMenuStrip
         Llnk = LinkLabelWinForm
         LPierwotnyTekstLinka = Llnk.Text
@@ -522,7 +523,7 @@ Public Class ComboMenuBox
                 RemoveHandler MnuDowolny.Click, AddressOf MnuDowolny_Click
             End If
             If LCzyJestOpcjaBrak Then
-                RemoveHandler MnuBrak.Click, AddressOf MnuDowolny_Click
+                RemoveHandler MnuBrak.Click, AddressOf MnuBrak_Click
             End If
             RemoveHandler Llnk.LinkClicked, AddressOf lnk_click
             LInited = False
