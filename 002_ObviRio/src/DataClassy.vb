@@ -102,26 +102,39 @@ Public Class LogResult
     ''' </summary>
     Public Sub aj(ByVal opis As String)
         Dim DS As DelegateSetLog = New DelegateSetLog(AddressOf SetLog_TS)
-        If Not Lffm Is Nothing Then Lffm.Invoke(DS, New Object() {opis, LToFront})
+        WywolajNaFormie(DS, opis, LToFront)
+    End Sub
+
+    ''' <summary>
+    ''' Runs DS on the form's thread. A form that is gone, or closes meanwhile, ignores the call.
+    ''' </summary>
+    Private Sub WywolajNaFormie(DS As [Delegate], ParamArray Argumenty() As Object)
+        Dim f As LogResult_fm = Lffm
+        If f Is Nothing OrElse f.IsDisposed Then Exit Sub
+        Try
+            f.Invoke(DS, Argumenty)
+        Catch ex As ObjectDisposedException
+        Catch ex As InvalidOperationException When f.IsDisposed OrElse Not f.IsHandleCreated
+        End Try
     End Sub
 
     Public Sub LogResultRTF(ByVal Opis As String)
         Dim DS As DelegateSetLogRTF = New DelegateSetLogRTF(AddressOf SetLog_TS_RTF)
-        If Not Lffm Is Nothing Then Lffm.Invoke(DS, New Object() {Opis, LToFront})
+        WywolajNaFormie(DS, Opis, LToFront)
     End Sub
     Public Sub LogInfoStatus(ByVal opis As String)
         Dim DS As DelegateSetInfoStatus = New DelegateSetInfoStatus(AddressOf SetInfoStatus_TS)
-        If Not Lffm Is Nothing Then Lffm.Invoke(DS, New Object() {opis})
+        WywolajNaFormie(DS, opis)
     End Sub
 
     Public Sub LogPrzyciski()
         Dim DS As DelegateSetPrzyciski = New DelegateSetPrzyciski(AddressOf SetPrzyciski_TS)
-        If Not Lffm Is Nothing Then Lffm.Invoke(DS)
+        WywolajNaFormie(DS)
     End Sub
 
     Public Sub LogToFront()
         Dim DS As DelegateToFront = New DelegateToFront(AddressOf SetLog_ToFront)
-        If Not Lffm Is Nothing Then Lffm.Invoke(DS)
+        WywolajNaFormie(DS)
     End Sub
 
     ''' <summary>
@@ -131,7 +144,7 @@ Public Class LogResult
     Public Sub LogProcent(ByVal prc As Integer)
         If prc > 100 Then prc = 100
         Dim DS As DelegateSetProcent = New DelegateSetProcent(AddressOf SetProcent_TS)
-        If Not Lffm Is Nothing Then Lffm.Invoke(DS, New Object() {prc})
+        WywolajNaFormie(DS, prc)
     End Sub
 
     Private Sub SetClose_TS()
