@@ -261,6 +261,13 @@ Partial Public Class Form1
       If WzorzecDomyslny.IdWzorcaWysylki >= 0 Then
         WzorzecHtmlId = WzorzecDomyslny.IdWzorcaWysylki
         EmailHtml = WzorzecDomyslny.NazwaWzorcaWysylki
+        drw = Nothing
+        For Each rw As DataRow In DTWzorceEmail.Rows
+          If rw.Item("htm_id") = WzorzecHtmlId Then
+            drw = rw
+            Exit For
+          End If
+        Next
       Else
         blad("Nie znaleziono wybranego wzorca wysyłki, a brak jest domyślnego", Nothing, Nothing, Nothing)
         Exit Sub
@@ -271,8 +278,8 @@ Partial Public Class Form1
 
     SzukajPominKlientow = False
     ' The template type decides whether all of a company's emails are gathered. A null type leaves
-    ' that off.
-    If IsDBNull(drw.Item("htm_WezwanieTyp")) Then
+    ' that off, as does a missing template row.
+    If drw Is Nothing OrElse IsDBNull(drw.Item("htm_WezwanieTyp")) Then
       ' poprzedni wzorzec domyślny 
     Else
       mc.Init(CType(drw.Item("htm_WezwanieTyp"), Integer))
@@ -413,7 +420,7 @@ Partial Public Class Form1
   Private Function CzyZawartyEmail(ListaMail As List(Of String), Email As String) As Boolean
     Dim rv As Boolean = False
     For Each emt As String In ListaMail
-      If emt.Contains(Email.Trim) Then
+      If String.Equals(emt, Email.Trim) Then
         rv = True
         Exit For
       End If
