@@ -155,6 +155,8 @@ Partial Public Class Form1
                 PoleRozni = PodajNazwePola(konfNal.VInt2)
                 If PoleRozni.IDPola > -1000 Then
                     Zapytanie.sSelect &= "CASE WHEN LEN (ISNULL (" & PoleRozni.PoleSQL & ",''))>0 THEN ISNULL (" & PoleRozni.PoleSQL & ",'') ELSE " & If(konfNal.VBool2, "ISNULL (K.kh_Email,'')", "''") & " END"
+                Else
+                    Zapytanie.sSelect &= If(konfNal.VBool2, "ISNULL (K.kh_Email,'')", "''")
                 End If
             Else
                 Zapytanie.sSelect &= "ISNULL (K.kh_Email,'')"
@@ -289,6 +291,8 @@ Partial Public Class Form1
                 PoleRozni = PodajNazwePola(konfNal.VInt2)
                 If PoleRozni.IDPola > -1000 Then
                     Zapytanie.sWhere &= If(konfNal.VBool2, " OR ", "") & "LEN (ISNULL (" & PoleRozni.PoleSQL & ",''))>0"
+                ElseIf Not konfNal.VBool2 Then
+                    Zapytanie.sWhere &= "1=0"
                 End If
             End If
             Zapytanie.sWhere &= ")" & Environment.NewLine
