@@ -30,6 +30,8 @@ Partial Public Class Form1
         bPolaEmail = PodajNazwePola (konfNal.VInt6)
         If bPolaEmail.IDPola > -1000 Then
           oZapSQL.sSelect &= "CASE WHEN LEN (ISNULL (" & bPolaEmail.PoleSQL & ",''))>0 THEN ISNULL (" & bPolaEmail.PoleSQL & ",'') ELSE " & If (konfNal.VBool1, "ISNULL (K.kh_Email,'')", "''") & " END"
+        Else
+          oZapSQL.sSelect &= If (konfNal.VBool1, "ISNULL (K.kh_Email,'')", "''")
         End If
       Else
         oZapSQL.sSelect &= "ISNULL (K.kh_Email,'')"
@@ -111,7 +113,7 @@ Partial Public Class Form1
 
       If konfNal.VInt6 > -1000 Then
         bPolaEmail = PodajNazwePola (konfNal.VInt6)
-        If bPolaEmail.IDPola > -1000 Then oZapSQL.sWhere &= If (konfNal.VBool1, " OR ", "") & "LEN (ISNULL (" & bPolaEmail.PoleSQL & ",''))>0"
+        If bPolaEmail.IDPola > -1000 Then oZapSQL.sWhere &= If (konfNal.VBool1, " OR ", "") & "LEN (ISNULL (" & bPolaEmail.PoleSQL & ",''))>0" Else oZapSQL.sWhere &= If (konfNal.VBool1, "", "1=0")
       End If
       oZapSQL.sWhere &= ")" & NewLine (1)
     End If
@@ -176,7 +178,7 @@ Partial Public Class Form1
     If konfFS.VBool1 Or konfFS.VInt6 > -1000 Then
       If konfFS.VInt6 > -1000 Then
         bPolaEmail = PodajNazwePola (konfFS.VInt6)
-        If bPolaEmail.IDPola > -1000 Then oZapSQL.sSelect &= "CASE WHEN LEN (ISNULL (" & bPolaEmail.PoleSQL & ",''))>0 THEN ISNULL (" & bPolaEmail.PoleSQL & ",'') ELSE " & If (konfFS.VBool1, "ISNULL (K.kh_Email,'')", "''") & " END"
+        If bPolaEmail.IDPola > -1000 Then oZapSQL.sSelect &= "CASE WHEN LEN (ISNULL (" & bPolaEmail.PoleSQL & ",''))>0 THEN ISNULL (" & bPolaEmail.PoleSQL & ",'') ELSE " & If (konfFS.VBool1, "ISNULL (K.kh_Email,'')", "''") & " END" Else oZapSQL.sSelect &= If (konfFS.VBool1, "ISNULL (K.kh_Email,'')", "''")
       Else
         oZapSQL.sSelect &= "ISNULL (K.kh_Email,'')"
       End If
@@ -307,7 +309,7 @@ Partial Public Class Form1
 
         If konfFS.VInt6 > -1000 Then
           bPolaEmail = PodajNazwePola (konfFS.VInt6)
-          If bPolaEmail.IDPola > -1000 Then oZapSQL.sWhere &= If (konfFS.VBool1, " OR ", "") & "LEN (ISNULL (" & bPolaEmail.PoleSQL & ",''))>0"
+          If bPolaEmail.IDPola > -1000 Then oZapSQL.sWhere &= If (konfFS.VBool1, " OR ", "") & "LEN (ISNULL (" & bPolaEmail.PoleSQL & ",''))>0" Else oZapSQL.sWhere &= If (konfFS.VBool1, "", "1=0")
         End If
         oZapSQL.sWhere &= ")" & NewLine (1)
 
@@ -327,6 +329,8 @@ Partial Public Class Form1
                 bPolaEmail = PodajNazwePola (konfFS.VInt6)
                 If bPolaEmail.IDPola > -1000 Then
                   oZapSQL.sWhere &= If (konfFS.VBool1, " OR ", "") & "ISNULL (" & bPolaEmail.PoleSQL & ",'') LIKE " & str2sqlQuot ("%@" & limit, False)
+                ElseIf Not konfFS.VBool1 Then
+                  oZapSQL.sWhere &= "1=0"
                 End If
               End If
               oZapSQL.sWhere &= ") " & NewLine (1)
