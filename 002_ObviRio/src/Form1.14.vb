@@ -81,9 +81,9 @@ Partial Public Class Form1
             'Dane z treści wzorca 
             If Not sql_Select(Myconn.SqlConn, True, dWzD, "SELECT N.wngl_Tresc FROM dbo.wy_Wzorzec W LEFT JOIN dbo.wy_Naglowek N ON W.wzw_NaglowekRaportuId=N.wngl_id WHERE wzw_Typ=143 AND wzw_id IN (SELECT wzd_WzorzecId FROM dbo.wy_WzDomyslny WHERE wzd_Typ=143)", "Błąd odczytu danych z bazy SQL.", Nothing, 1500, Nothing) Then Return "Błąd odczytu danych nagłówka kompensaty"
 
-            ' The standard header is only a fallback, but an empty result here still aborts, even
-            ' when the default template supplies a header.
-            If Not sql_Select(Myconn.SqlConn, True, dznaki, "SELECT wngl_Tresc FROM dbo.wy_Naglowek WHERE wngl_Standardowy=1 AND wngl_TypNaglowka=1 ORDER BY wngl_id", Nothing, Nothing, 1500, Nothing) OrElse dznaki.Rows.Count = 0 Then Return "Błąd odczytu danych domyślnego nagłówka"
+            ' The standard header is only a fallback. An empty result here aborts only when the
+            ' default template supplies no header either.
+            If Not sql_Select(Myconn.SqlConn, True, dznaki, "SELECT wngl_Tresc FROM dbo.wy_Naglowek WHERE wngl_Standardowy=1 AND wngl_TypNaglowka=1 ORDER BY wngl_id", Nothing, Nothing, 1500, Nothing) OrElse (dznaki.Rows.Count = 0 AndAlso Not (dWzD.Rows.Count > 0 AndAlso Not IsDBNull(dWzD.Rows(0).Item("wngl_Tresc")))) Then Return "Błąd odczytu danych domyślnego nagłówka"
 
             'Odczyt danych Kompensata
             sqlTxt = "SELECT nzk_id*-1 as Id, nzk_DataWystawienia, ISNULL (nzk_DataRealizacji,nzk_DataWystawienia) as nzk_DataRealizacji, nzk_NrPelny, nzk_WartoscWaluta, nzk_Waluta, A.adrh_Nazwa as adr_Nazwa, A.adrh_NazwaPelna as adr_nazwaPelna, adrh_Adres as adr_Adres, adrh_Kod as adr_Kod, adrh_Miejscowosc as adr_Miejscowosc, " & NewLine(1)
@@ -176,9 +176,9 @@ Partial Public Class Form1
                 DataStr = dt2str(dateTmp, Daty2StrEnum.Dt2StrPolska)
             End If
             If Not IsDBNull(dp.Rows(0).Item("nzk_Waluta")) Then WalKod = CStr(dp.Rows(0).Item("nzk_Waluta"))
-            ' The date placed in the text comes from dateTmp, not from DataStr. dateTmp is only
-            ' assigned when the date check above passes.
-            HTML &= Tytul(JedenDruk).Replace("{nzk_WartoscWaluta}", SumaStr).Replace("{nzk_Waluta}", WalKod).Replace("{nzk_DataRealizacji}", dateTmp) & "<br><br>" & NewLine(1)
+            ' The date placed in the text comes from DataStr. DataStr keeps the default unless the
+            ' date check above passes.
+            HTML &= Tytul(JedenDruk).Replace("{nzk_WartoscWaluta}", SumaStr).Replace("{nzk_Waluta}", WalKod).Replace("{nzk_DataRealizacji}", DataStr) & "<br><br>" & NewLine(1)
             HTML &= "<TABLE id=HTMLTable1 cellSpacing=1 cols=3 cellPadding=1 width=1024 border=0><TBODY>" & NewLine(1)
             HTML &= "<tr><th width=""45%""><B>" & NalTitle(JedenDruk) & ":</B></th><th width=""10%""></th><th width=""45%""><B>" & ZobTitle(JedenDruk) & ":</B></th></tr>" & NewLine(1)
             HTML &= "<tr><td width=""45%"" style=""vertical-align:top"">"
@@ -298,13 +298,16 @@ Partial Public Class Form1
             Dim doc1 As PdfDocument = HTMLConverter1.ConvertHtmlString(HTML)
 
             ' save pdf document
-            If HTMLConverter1.ConversionResult.PdfPageCount > 0 Then
-                ' When conversion yields no pages, no file is written and the function still
-                ' returns an empty message.
-                doc1.Save(FNazwaPliku)
-            End If
-            ' The document is closed whether or not it was saved.
-            doc1.Close()
+            Try
+                If HTMLConverter1.ConversionResult.PdfPageCount > 0 Then
+                    ' When conversion yields no pages, no file is written and the function still
+                    ' returns an empty message.
+                    doc1.Save(FNazwaPliku)
+                End If
+            Finally
+                ' The document is closed whether or not it was saved.
+                doc1.Close()
+            End Try
 
 
         Catch ex As Exception
