@@ -353,11 +353,14 @@ Partial Public Class Form1
                 ms = New MemoryStream(CType(dv.Cells("eml_Opis").Value, Byte()))
                 zpms = New System.IO.Compression.DeflateStream(ms, CompressionMode.Decompress, True)
                 Dim readCount As Integer
+                Dim wynik As New MemoryStream
                 readCount = zpms.Read(buffer, 0, buffer.Length)
                 Do While readCount <> 0
-                    Opis &= System.Text.Encoding.UTF8.GetString(buffer, 0, readCount)
+                    wynik.Write(buffer, 0, readCount)
                     readCount = zpms.Read(buffer, 0, buffer.Length)
                 Loop
+                Opis = System.Text.Encoding.UTF8.GetString(wynik.ToArray)
+                wynik.Close()
                 zpms.Close()
                 ms.Close()
             Catch ex As Exception
@@ -403,6 +406,7 @@ Partial Public Class Form1
                     ' When an invoice with no description yet is opened for editing and SprawdzNip
                     ' accepts the fixed value, a heading is filled in.
                     If DoEdycji AndAlso Opis.Length = 0 AndAlso SprawdzNip(Myconn.SqlConn, "1234567890", False, Nothing) Then
+                        PodgladOpisuHTML = ""
                         Opis = "<strong>Opis faktury:</strong><BR>"
                     End If
                 End If
@@ -419,7 +423,7 @@ Partial Public Class Form1
             Case Else
                 fHtml.Name = If(DoEdycji, "Edycja", "Podgląd") & " opisu/plików wiadomości"
         End Select
-        PodgladOpisuHTML = Opis
+        If PodgladOpisuHTML Is Nothing Then PodgladOpisuHTML = Opis
         fHtml.sOpis = Opis
         fHtml.DodajTagi = False
         fHtml.Edit = DoEdycji
