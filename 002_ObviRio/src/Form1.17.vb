@@ -78,6 +78,7 @@ Partial Public Class Form1
         Else
             MsgBox("Błąd uruchomienia programu z podwyższonymi uprawnieniami: " + Environment.NewLine + Application.ExecutablePath + Environment.NewLine + "Parametr: " + Opcje2, MsgBoxStyle.Critical, "Błąd")
         End If
+        Proc.Dispose()
     End Sub
     Private Sub mnu_dgv_dok_ZmienSzablon_Click(sender As Object, e As EventArgs) Handles mnu_dgv_dok_ZmienSzablon.Click
         Dim fm As fm_WzorzecEmail
