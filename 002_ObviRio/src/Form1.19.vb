@@ -221,8 +221,8 @@ Partial Public Class Form1
                 Application.DoEvents()
             End If
 
-            ' This result replaces WynikBool, and the sending block below runs only if it is True.
-            WynikBool = SferaStart()
+            ' Sfera is started only if WynikBool is still True, and the sending block below runs only if both succeeded.
+            WynikBool = WynikBool AndAlso SferaStart()
 
             If Not CzyAutomat Then
                 Application.DoEvents()
@@ -413,6 +413,7 @@ Partial Public Class Form1
         Dim offset As Single = 0
         Dim pageCount As Integer = 0
         Dim tempFile As String = ""
+        Dim fs As FileStream = Nothing
 
         ' The temporary file is created in the source file's folder, so the final Move puts the
         ' stamped file back under the original name.
@@ -423,7 +424,8 @@ Partial Public Class Form1
             ' The size of page 1 positions the watermark on every page, so pages of another size
             ' get the same coordinates.
             rect = reader.GetPageSizeWithRotation(1)
-            stamper = New iTextSharp.text.pdf.PdfStamper(reader, New FileStream(tempFile, FileMode.Create))
+            fs = New FileStream(tempFile, FileMode.Create)
+            stamper = New iTextSharp.text.pdf.PdfStamper(reader, fs)
 
             If watermarkFont Is Nothing Then
                 ' Cp1250 encoding lets the default font show Central European letters.
@@ -489,6 +491,16 @@ Partial Public Class Form1
         Catch ex As Exception
             ' An empty result means success; otherwise it holds the exception message.
             Wynik = ex.Message
+            Try
+                If stamper IsNot Nothing Then stamper.Close()
+            Catch
+            End Try
+            Try
+                If reader IsNot Nothing Then reader.Close()
+                If fs IsNot Nothing Then fs.Dispose()
+                If File.Exists(sourceFile) AndAlso File.Exists(tempFile) Then File.Delete(tempFile)
+            Catch
+            End Try
         End Try
 
         Return Wynik
@@ -631,7 +643,7 @@ Partial Public Class Form1
 
                             Dim Txt As String = match.Groups(1).Value
 
-                            Txt = Txt.Trim(Chr(34))
+                            Txt = Txt.Trim(Chr(34), "'"c)
 
                             bodypart = Nothing
 
@@ -746,6 +758,7 @@ Partial Public Class Form1
             Client.Dispose()
         Catch ex As Exception
             WynikOperacji = "Błąd wysłania Emaila. Opis błędu: " & ex.Message()
+            Client.Dispose()
             Return Nothing
         End Try
 
