@@ -233,7 +233,7 @@ Partial Public Class Form1
 
             bmFlagaImage(0) = New Bitmap(20, 15)
             Dim gr As Graphics = Graphics.FromImage(bmFlagaImage(0))
-            gr.FillRectangle(New SolidBrush(Color.White), 0, 0, 20, 15)
+            gr.FillRectangle(Brushes.White, 0, 0, 20, 15)
             gr.Dispose()
 
             ' Flag i is cut from x = i*20 of the strip (flag 3 from pixels 60-79), so the strip's
@@ -245,6 +245,7 @@ Partial Public Class Form1
                 gr.DrawImage(bmp, 0, 0, SrcRect, GraphicsUnit.Pixel)
                 gr.Dispose()
             Next
+            bmp.Dispose()
 
         End If
 
@@ -281,6 +282,7 @@ Partial Public Class Form1
                 ' and overwrite it.
                 idx = 100
             Next
+            bmpKSeFFormaZapl.Dispose()
         End If
 
         Dim bmpKSeFFormaDok As Bitmap = BitmapFromResource("ObviRio.sgt_ksefRodzaj.bmp")
@@ -304,6 +306,7 @@ Partial Public Class Form1
                 gr.Dispose()
 
             Next
+            bmpKSeFFormaDok.Dispose()
         End If
 
 
@@ -318,10 +321,13 @@ Partial Public Class Form1
             ' Names are full manifest resource names, including the namespace. A missing resource
             ' or an image that cannot be decoded returns Nothing, and the caller then skips that
             ' image set.
-            Dim s As Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(nazwa)
-            If s IsNot Nothing Then
-                RetVal = CType(Image.FromStream(s), Bitmap)
-            End If
+            Using s As Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(nazwa)
+                If s IsNot Nothing Then
+                    Using img As Image = Image.FromStream(s)
+                        RetVal = New Bitmap(img)
+                    End Using
+                End If
+            End Using
         Catch ex As Exception
             RetVal = Nothing
         End Try
