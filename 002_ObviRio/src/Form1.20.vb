@@ -94,24 +94,25 @@ Partial Public Class Form1
                                     ' row comes back.
                                     FlagaFSId = IdFlagaFS
                                     FlagaNumer = DRFlagi("flg_Numer")
-                                    FlagaFSNazwa = DRFlagi("flg_Text")
+                                    FlagaFSNazwa = DRFlagi("flg_Text").ToString
                                 Case 5   'Korekta faktury sprzedaży
                                     FlagaKFSId = DRFlagi("flg_id")
-                                    FlagaKFSNazwa = DRFlagi("flg_Text")
+                                    FlagaKFSNazwa = DRFlagi("flg_Text").ToString
                                 Case 6   'Paragon, rachunek
                                     FlagaPAiId = DRFlagi("flg_id")
-                                    FlagaPAiNazwa = DRFlagi("flg_Text")
+                                    FlagaPAiNazwa = DRFlagi("flg_Text").ToString
                                 Case 12 'Wezwanie
                                     FlagaWZId = DRFlagi("flg_id")
-                                    FlagaWZNazwa = DRFlagi("flg_Text")
+                                    FlagaWZNazwa = DRFlagi("flg_Text").ToString
                                 Case 16 'KM
                                     FlagaKMId = DRFlagi("flg_id")
-                                    FlagaKMNazwa = DRFlagi("flg_Text")
+                                    FlagaKMNazwa = DRFlagi("flg_Text").ToString
                             End Select
                         Next
                     End If
                 End If
             Catch ex As Exception
+                Throw
             End Try
 
         End Sub
