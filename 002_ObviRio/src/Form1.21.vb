@@ -273,6 +273,14 @@ Partial Public Class Form1
                 End If
                 LogFL.ZapiszLog("Wystąpił nieprzewidziany bład podczas wysyłki emaili: " & ex.Message, True)
                 bWysylkaWystapilyBledy = True
+                If konf.VInt9 > 0 AndAlso LSQLConn IsNot Nothing Then
+                    Try
+                        LSQLConn.Close()
+                        LSQLConn.Dispose()
+                        SqlClient.SqlConnection.ClearAllPools()
+                    Catch ex2 As Exception
+                    End Try
+                End If
             Finally
                 Interlocked.Decrement(IloscWatkowEmail)
             End Try
@@ -346,7 +354,7 @@ Partial Public Class Form1
                         If Not String.IsNullOrEmpty(LFilename) Then
                             Email.WriteTo(MimeKit.FormatOptions.Default, LFilename) 'zapisuje treść wiadomości
                         Else
-                            Return "Błąd ustalenia unikalnej nazwy pliku do zapisu treści wiadomości"
+                            LOpisBledu = "Błąd ustalenia unikalnej nazwy pliku do zapisu treści wiadomości"
                         End If
                     Else
                         'plik spakowany ZIP
@@ -410,7 +418,7 @@ Partial Public Class Form1
         ''' unknown type or when the SQL command fails.
         ''' </summary>
         Private Function UstawFlage(DokTyp As Integer, DokId As Integer, FlagaId As Integer, Email As String, LSqlConn As SqlClient.SqlConnection) As Boolean
-            Dim LImport = -1
+            Dim LImport = 0
             Dim LFlagaGrupa = 0
 
             Select Case DokTyp
@@ -438,9 +446,9 @@ Partial Public Class Form1
                 Return False
             End If
 
-            ' If the lookup fails or finds no row, LImport stays -1 and the INSERT path is taken.
+            ' If the lookup fails or finds no row, LImport stays 0 and the INSERT path is taken.
             If Not sql_Select_Value(LSqlConn, True, LImport, "SELECT flw_IdObiektu FROM dbo.fl_Wartosc WHERE flw_IdGrupyFlag=" & LFlagaGrupa.ToString & " AND flw_IdObiektu=" & DokId.ToString, "flw_IdObiektu", Nothing, Nothing, 1500, Nothing) Then
-                LImport = -1
+                LImport = 0
             End If
 
             Dim LCmdText As String
@@ -448,7 +456,7 @@ Partial Public Class Form1
             ' This is an upsert on (group, object). An existing row gets its flag replaced and the
             ' comment is always written. A new row gets the comment only when konfFS.VBool3 is
             ' set, and an empty string otherwise.
-            If LImport > 0 Then
+            If LImport <> 0 Then
                 LCmdText = "UPDATE dbo.fl_Wartosc SET flw_IdFlagi=" & FlagaId.ToString & ", flw_IdUzytkownika=" & Myconn.GTUserId.ToString & ", flw_CzasOstatniejZmiany=GETDATE(), flw_Komentarz=@KOM"
                 LCmdText &= " WHERE flw_IdGrupyFlag=" & LFlagaGrupa.ToString & " AND flw_IdObiektu=" & DokId.ToString
                 sqlParams(0) = New SqlClient.SqlParameter("@KOM", "Wysłano: " & dt2str(Date.Now, Daty2StrEnum.DT2StrPolskaCzas) & " Email: " & Email) With {.SqlDbType = SqlDbType.NVarChar}
