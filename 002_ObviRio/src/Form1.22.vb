@@ -256,7 +256,7 @@ Partial Public Class Form1
             ' zwz_IdHistAdr.
             NewId = CType(DtRozr.Rows(0).Item("adr_id"), Integer)
             AdresId = CType(DtRozr.Rows(0).Item("mAdrhid"), Integer)
-            BankId = DtRozr.Rows(0).Item("rb_id")
+            If Not IsDBNull(DtRozr.Rows(0).Item("rb_id")) Then BankId = DtRozr.Rows(0).Item("rb_id")
             If Not IsDBNull(DtRozr.Rows(0).Item("adr_nazwa")) Then NazwaKontrahenta = DtRozr.Rows(0).Item("adr_nazwa").ToString Else NazwaKontrahenta = ""
 
             ' The configured account replaces the one read above only when it is listed in
@@ -269,6 +269,7 @@ Partial Public Class Form1
                     End If
                 Next
             End If
+            If BankId = 0 Then Return "Bład odczytu rachunku bankowego"
 
             If Not sql_Select(LSqlConn, True, DtRozr, "SELECT TOP 1 * FROM [dbo].[zd__Zadanie]", "Błąd odczytu danych z bazy SQL.") Then Return "Bład odczytu struktury tabeli zadań"
 
@@ -292,7 +293,7 @@ Partial Public Class Form1
                 NewHisId = tbl_insIdent_max_id(LSqlConn, "zd_Historia", 1, sqlTran)
                 NewRozrchId = tbl_insIdent_max_id(LSqlConn, "zd_Rozrachunek", NalPoz.Length, sqlTran)
 
-                If NewWerId < 0 Or NewRozrchId < 0 Or NewZadId < 0 Or NewUczId < 0 Or NewOpisId < 0 Or NewHisId < 0 Or NewRozrchId < 0 Then Ret = False
+                If NewWerId < 0 Or NewWerDokRozId < 0 Or NewZadId < 0 Or NewUczId < 0 Or NewOpisId < 0 Or NewHisId < 0 Or NewRozrchId < 0 Then Ret = False
 
                 If Ret Then
                     'dodawanie zdarzenia windykacyjnego
