@@ -239,6 +239,14 @@ Public Class KontoEmailKonfiguracja
             End If
         End If
 
+        If transSQL Is Nothing AndAlso trans IsNot Nothing AndAlso trans.Connection IsNot Nothing Then
+            Try
+                trans.Rollback()
+            Catch ex As Exception
+                ret = False
+            End Try
+        End If
+
         DodajPowrawKonfiguracjeEmail = ret
     End Function
 
