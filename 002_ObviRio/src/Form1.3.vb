@@ -87,8 +87,8 @@ Partial Public Class Form1
         Else
             Me.Size = New Size(If(Me.Size.Width < ScreenWidth, ScreenWidth, Me.Size.Width), If(Me.Size.Height < ScreenHeight, ScreenHeight, Me.Size.Height))
             ' For example, a 1920×1040 working area gives a size of 1536×832 at position (192,
-            ' 104). Only the width and height of the area are used.
-            Me.Location = New Point(CInt(Int((RecScreen.Width - Me.Size.Width) / 2)), CInt(Int((RecScreen.Height - Me.Size.Height) / 2))) 'ustawia po środku ekranu
+            ' 104). The origin of the area is added to that position.
+            Me.Location = New Point(RecScreen.X + CInt(Int((RecScreen.Width - Me.Size.Width) / 2)), RecScreen.Y + CInt(Int((RecScreen.Height - Me.Size.Height) / 2))) 'ustawia po środku ekranu
         End If
 
         If CmbM_LogStatus.Init(lk_LogStatus, True, "wszystkie", False, "", False) Then
@@ -169,7 +169,7 @@ Partial Public Class Form1
         End If
 
         If Not wynik OrElse DtKh_Pola.Rows.Count = 0 Then
-            blad("Błąd ustawienia odczytu danych pól własnych kontrahentów.", Nothing, Nothing, Nothing)
+            If Not pSynchAutomat AndAlso wynik Then blad("Błąd ustawienia odczytu danych pól własnych kontrahentów.", Nothing, Nothing, Nothing)
             wynik = False
         Else
             For a As Integer = 1 To 8
@@ -213,7 +213,7 @@ Partial Public Class Form1
         If wynik Then
             wynik = sql_Select(Myconn.SqlConn, True, DTFlagiFS, "SELECT flg_Id, flg_Numer, flg_Text FROM dbo.fl__Flagi WHERE flg_IdGrupy=4 ORDER BY flg_Text", Nothing, Nothing, 1500, Nothing)
             If Not wynik Then
-                If pSynchAutomat Then blad("Błąd odczytu flag FS", Nothing, Nothing, Nothing)
+                If Not pSynchAutomat Then blad("Błąd odczytu flag FS", Nothing, Nothing, Nothing)
                 LogFL.ZapiszLog("Błąd odczytu flag FS", True)
             End If
         End If
@@ -221,7 +221,7 @@ Partial Public Class Form1
         If wynik Then
             wynik = sql_Select(Myconn.SqlConn, True, DTFlagiRoz, "SELECT flg_Id, flg_Numer, flg_Text FROM dbo.fl__Flagi WHERE flg_IdGrupy=1 ORDER BY flg_Text", Nothing, Nothing, 1500, Nothing)
             If Not wynik Then
-                If pSynchAutomat Then blad("Błąd odczytu flag rozrachunków", Nothing, Nothing, Nothing)
+                If Not pSynchAutomat Then blad("Błąd odczytu flag rozrachunków", Nothing, Nothing, Nothing)
                 LogFL.ZapiszLog("Błąd odczytu flag rozrachunków", True)
             End If
         End If
@@ -229,7 +229,7 @@ Partial Public Class Form1
         If wynik Then
             wynik = sql_Select(Myconn.SqlConn, True, DTRachBank, "SELECT rb_id, rb_Nazwa+' ('+rb_IdWaluty+' nr: '+rb_Numer+')' as rb_nazwa , rb_Numer, rb_Bank FROM dbo.rb__RachBankowy WHERE rb_TypObiektu=0 ORDER BY rb_Nazwa", Nothing, Nothing, 1500, Nothing)
             If Not wynik Then
-                If pSynchAutomat Then blad("Błąd odczytu Rachunków Bankowych", Nothing, Nothing, Nothing)
+                If Not pSynchAutomat Then blad("Błąd odczytu Rachunków Bankowych", Nothing, Nothing, Nothing)
                 LogFL.ZapiszLog("Błąd odczytu flag Rachunków Bankowych", True)
             End If
         End If
@@ -237,7 +237,7 @@ Partial Public Class Form1
         If wynik Then
             wynik = sql_Select(Myconn.SqlConn, True, DtKhCecha, "SELECT ckh_id, ckh_nazwa FROM dbo.sl_CechaKh ORDER BY ckh_nazwa", Nothing, Nothing, 1500, Nothing)
             If Not wynik Then
-                If pSynchAutomat Then blad("Błąd odczytu cech kontrahentów", Nothing, Nothing, Nothing)
+                If Not pSynchAutomat Then blad("Błąd odczytu cech kontrahentów", Nothing, Nothing, Nothing)
                 LogFL.ZapiszLog("Błąd odczytu cech kontrahentów", True)
             End If
         End If
@@ -252,7 +252,7 @@ Partial Public Class Form1
             SQLStr &= "ORDER BY wtp_ID"
             wynik = sql_Select(Myconn.SqlConn, True, DTTypWydruku, SQLStr, Nothing, Nothing, 1500, Nothing)
             If Not wynik Then
-                If pSynchAutomat Then blad("Bład odczytu typów wzorców wydruku", Nothing, Nothing, Nothing)
+                If Not pSynchAutomat Then blad("Bład odczytu typów wzorców wydruku", Nothing, Nothing, Nothing)
                 LogFL.ZapiszLog("Bład odczytu typów wzorców wydruku", True)
             End If
         End If
@@ -260,7 +260,7 @@ Partial Public Class Form1
         If wynik Then
             wynik = sql_Select(Myconn.SqlConn, True, DtWaluty, "Select wl_Id, wl_Symbol, wl_nazwa, wl_LiczbaJednostek FROM dbo.sl_Waluta WHERE wl_aktywna=1 ORDER BY wl_Symbol", Nothing, Nothing, 1500, Nothing)
             If Not wynik Then
-                If pSynchAutomat Then blad("Błąd odczytu walut", Nothing, Nothing, Nothing)
+                If Not pSynchAutomat Then blad("Błąd odczytu walut", Nothing, Nothing, Nothing)
                 LogFL.ZapiszLog("Błąd odczytu odczytu walut", True)
             End If
         End If
