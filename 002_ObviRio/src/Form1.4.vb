@@ -71,7 +71,7 @@ Partial Public Class Form1
                                 MySql = MySql + "INSERT INTO [dbo].[ralsaza_EmailFSWzr] (wze_TypW, wze_IdWz, wze_MagId, wze_KhCecha, wze_KatId, wze_Waluta, wze_htmId, wze_KrajId, wze_DokDefiniowalnyId) VALUES (101,-1,-1,-1,-1,''," & MyKrotka("htm_id").ToString() & ",0,0) " & NewLine(1)
                                 WgrajRegFSEN = 1
                             Else
-                                Nagtyt = "Występują już reguły wyboru wzorców dla Faktur Sprzedaży.<cr>" & _
+                                Nagtyt = Nagtyt & "Występują już reguły wyboru wzorców dla Faktur Sprzedaży.<cr>" & _
                                               "       Nie można zainstalować reguł domyślnych dla FS EN" & NewLine(1)
                                 WgrajRegFSEN = 2
                             End If
@@ -89,7 +89,7 @@ Partial Public Class Form1
                                 MySql = MySql + "INSERT INTO [dbo].[ralsaza_EmailFSWzr] (wze_TypW, wze_IdWz, wze_MagId, wze_KhCecha, wze_KatId, wze_Waluta, wze_htmId, wze_KrajId, wze_DokDefiniowalnyId) VALUES (107,-1,-1,-1,-1,''," & MyKrotka("htm_id").ToString() & ",1,0) " & NewLine(1)
                                 WgrajRegKFSPL = 1
                             Else
-                                Nagtyt = "Występują już reguły wyboru wzorców dla Korekt Sprzedaży.<cr>" & _
+                                Nagtyt = Nagtyt & "Występują już reguły wyboru wzorców dla Korekt Sprzedaży.<cr>" & _
                                               "       Nie można zainstalować reguł domyślnych dla KFS PL" & NewLine(1)
                                 WgrajRegKFSPL = 2
                             End If
@@ -103,7 +103,7 @@ Partial Public Class Form1
                                 MySql = MySql + "INSERT INTO [dbo].[ralsaza_EmailFSWzr] (wze_TypW, wze_IdWz, wze_MagId, wze_KhCecha, wze_KatId, wze_Waluta, wze_htmId, wze_KrajId, wze_DokDefiniowalnyId) VALUES (107,-1,-1,-1,-1,''," & MyKrotka("htm_id").ToString() & ",0,0) " & NewLine(1)
                                 WgrajRegKFSEN = 1
                             Else
-                                Nagtyt = "Występują już reguły wyboru wzorców dla Korekt Sprzedaży.<cr>" & _
+                                Nagtyt = Nagtyt & "Występują już reguły wyboru wzorców dla Korekt Sprzedaży.<cr>" & _
                                               "       Nie można zainstalować reguł domyślnych dla KFS Angielskie" & NewLine(1)
                                 WgrajRegKFSEN = 2
                             End If
@@ -117,7 +117,7 @@ Partial Public Class Form1
                                 MySql = MySql + "INSERT INTO [dbo].[ralsaza_EmailFSWzr] (wze_TypW, wze_IdWz, wze_MagId, wze_KhCecha, wze_KatId, wze_Waluta, wze_htmId, wze_KrajId, wze_DokDefiniowalnyId) VALUES (-2,-1,-1,-1,-1,''," & MyKrotka("htm_id").ToString() & ",0,0) " & NewLine(1)
                                 WgrajRegINEN = 1
                             Else
-                                Nagtyt = "Występują już reguły wyboru wzorców dla Wysyłki Informacji o Należnościach.<cr>" & _
+                                Nagtyt = Nagtyt & "Występują już reguły wyboru wzorców dla Wysyłki Informacji o Należnościach.<cr>" & _
                                              "       Nie można zainstalować reguł domyślnych dla wysyłki informacji o należnościach po angliesku" & NewLine(1)
                                 WgrajRegINEN = 2
                             End If
@@ -131,7 +131,7 @@ Partial Public Class Form1
                                 MySql = MySql + "INSERT INTO [dbo].[ralsaza_EmailFSWzr] (wze_TypW, wze_IdWz, wze_MagId, wze_KhCecha, wze_KatId, wze_Waluta, wze_htmId, wze_KrajId, wze_DokDefiniowalnyId) VALUES (-3,-1,-1,-1,-1,''," & MyKrotka("htm_id").ToString() & ",0,0) " & NewLine(1)
                                 WgrajRegWEN = 1
                             Else
-                                Nagtyt = "Występują już reguły wyboru wzorców dla Wezwań do zapłaty.<cr>" & _
+                                Nagtyt = Nagtyt & "Występują już reguły wyboru wzorców dla Wezwań do zapłaty.<cr>" & _
                                              "       Nie można zainstalować reguł domyślnych dla wysyłki wezwań do zapłaty po angliesku" & NewLine(1)
                                 WgrajRegWEN = 2
                             End If
@@ -357,7 +357,7 @@ Partial Public Class Form1
             If Not konfMailing.VBool5 Then
                 'Dodanie Przypomnień o nadchodzących płatnościach
                 sciezka = Combine(Combine(StartowyDir, "WzoryEmaili"), "InformacjaNalPrzypomnienie.html")
-                If sql_Select(Myconn.SqlConn, True, Rekordy, "SELECT * FROM dbo.ralsaza_EmailHTMLNal WHERE [htm_TypW]=" & 1.ToString & " AND [htm_Nazwa]=" & str2sqlQuot("Informacja o nadchodzących płatnościach", False), Nothing, Nothing, 1500, Nothing) Then
+                If sql_Select(Myconn.SqlConn, True, Rekordy, "SELECT * FROM dbo.ralsaza_EmailHTMLNal WHERE [htm_TypW]=" & 2.ToString & " AND [htm_Nazwa]=" & str2sqlQuot("Informacja o nadchodzących płatnościach", False), Nothing, Nothing, 1500, Nothing) Then
                     If Rekordy.Rows.Count = 0 AndAlso File.Exists(sciezka) Then
                         PlikTresci = ReadFiletxt(sciezka)
                         If Not String.IsNullOrEmpty(PlikTresci) Then
