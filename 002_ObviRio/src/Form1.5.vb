@@ -258,7 +258,6 @@ Partial Public Class Form1
             ' Created after the argument loop so that a /L directory is used for the log.
             LogFL = New GTLogFile(TMPWzorzec, xml_konfig_dir, False)
 
-            [call] = ""
             ' Any mode flag switches to unattended mode, where most failures below send the log by
             ' e-mail.
             If pSynchAutomatWez Or pSynchAutomatLem Or pSynchAutomatNal Or pSynchAutomatFS Or pSynchAutomatMailing Or pSynchAutomatKSeF Then
@@ -395,7 +394,7 @@ Partial Public Class Form1
         ' address row. uz_Login is surname then first name, trimmed, and the unattended login
         ' below uses it as the display name.
         If Not Wspolne_RALSAZA.sql_Select(Myconn.SqlConn, True, DTPersonel, "SELECT uz_id, uz_Imie, uz_Nazwisko, LTRIM (RTRIM (uz_Nazwisko+' '+uz_Imie)) as uz_Login, uz_Haslo, adr_Id FROM dbo.pd_Uzytkownik U LEFT JOIN dbo.adr__Ewid A ON (A.adr_TypAdresu=15 AND A.adr_IdObiektu=U.uz_Id) WHERE uz_Status=1 ORDER BY uz_Nazwisko, uz_Imie", Nothing, Nothing, 1500, Nothing) Then
-            If pSynchAutomat Then
+            If Not pSynchAutomat Then
                 blad("Błąd odczytu danych personelu", Nothing, Nothing, Nothing)
             End If
             LogFL.ZapiszLog("Błąd odczytu danych personelu", True)
@@ -422,6 +421,7 @@ Partial Public Class Form1
                     LoginfmLogin.UstawUzytkownikGT(Myconn)
                     LogFL.ZapiszLog("Zalogowano do programu jako: " _
                                         & Myconn.GTUserNazwiskoImie, False)
+                    LoginfmLogin.Dispose()
                 Else
 
                     LogFL.ZapiszLog("Błąd logowania do bazy GT", True)
@@ -652,6 +652,7 @@ Partial Public Class Form1
                         _regKey.SetValue(_valueNameRegistry1, Int(konf.VMoney5), Microsoft.Win32.RegistryValueKind.DWord)
                         _regKey.SetValue(_valueNameRegistry2, 1, Microsoft.Win32.RegistryValueKind.DWord) ' Flaga
                     End If
+                    _regKey.Close()
                 Else
                     LogFL.ZapiszLog("Nie udało się ustawić wpisu do rejestru do poprawnej jakości eksportu PDF. Brak odpowiednich wpisów w rejestrze. Prawdopodobnie nie było na tym stanowisku nigdy eksportu plików PDF lub próby drukowania z Insert GT", False)
                 End If
@@ -667,6 +668,7 @@ Partial Public Class Form1
         ' sending runs only when adding the documents succeeded.
         If pSynchAutomat Then
             TMPWzorzec = True
+            Dim WynikAutomatu As Boolean = True
             ' Same check as the interactive start, but here a failure ends the run instead of only
             ' warning.
             If Not CzyKonfiguracjaOK() Then
@@ -683,6 +685,7 @@ Partial Public Class Form1
                 If TMPWzorzec Then
                     TMPWzorzec = WysylkaKSeF(True)
                 End If
+                If Not TMPWzorzec Then WynikAutomatu = False
                 LogFL.ZapiszLog("Zakończono wysyłka dokumentów sprzedaży FS/KFS do KSeF", False)
             End If
 
@@ -697,6 +700,7 @@ Partial Public Class Form1
                 If TMPWzorzec Then
                     TMPWzorzec = WysylkaPowiadomien(True, IdWiadomosciEnum.InfoFS, Date.Now, IdWz)
                 End If
+                If Not TMPWzorzec Then WynikAutomatu = False
                 LogFL.ZapiszLog("Zakończono wysyłka dokumentów sprzedaży FS/KFS", False)
             End If
 
@@ -722,6 +726,7 @@ Partial Public Class Form1
                     ' today plus Dnidaty.
                     TMPWzorzec = WysylkaPowiadomien(True, IdWiadomosciEnum.InfoNal, If(Dnidaty > -1000, Date.Now.AddDays(Dnidaty), Date.Now), IdWz)
                 End If
+                If Not TMPWzorzec Then WynikAutomatu = False
                 LogFL.ZapiszLog("Zakończono wysyłka informacji o należnościach", False)
             End If
 
@@ -735,6 +740,7 @@ Partial Public Class Form1
                 If TMPWzorzec Then
                     TMPWzorzec = WysylkaPowiadomien(True, IdWiadomosciEnum.WezwanieEmail, Date.Now, IdWz)
                 End If
+                If Not TMPWzorzec Then WynikAutomatu = False
                 LogFL.ZapiszLog("Zakończono wysyłka wysyłka wezwań do zapłaty", False)
             End If
 
@@ -753,8 +759,8 @@ Partial Public Class Form1
                 SqlConnection.ClearAllPools()
             Catch ex As Exception
             End Try
-            ' The log e-mail is sent only when TMPWzorzec is false after the branches above.
-            If Not TMPWzorzec Then
+            ' The log e-mail is sent only when any of the branches above failed.
+            If Not WynikAutomatu Then
                 WyslijLogEmail()
             End If
             Application.DoEvents()
