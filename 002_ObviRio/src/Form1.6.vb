@@ -223,6 +223,7 @@ Partial Public Class Form1
         Dim transakcja As SqlTransaction = Nothing
         Dim trzeba As Boolean = True
         Dim info As String = ""
+        Dim konfVStr7 As String = konf.VStr7
 
         Try
             sqlLis(0) = "ALTER TABLE dbo.ralsaza_EmailFSWzr ADD wze_KrajId int NULL"
@@ -291,7 +292,7 @@ Partial Public Class Form1
                 ' switched on. Otherwise, or when creation fails, VInt1 is set to -1.
                 If konfMailing.VBool3 Then
                     Dim kx As New KontoEmailKonfiguracja(Myconn.SqlConn, Wspolne_RALSAZA.TypKontaEmail.Systemowy, 0, Nothing)
-                    If kx.DodajPowrawKonfiguracjeEmail(-1, False, konfMailing.VStr2, konfMailing.VStr5, konfMailing.VStr3, konfMailing.VStr4, konfMailing.VInt1, CType(konfMailing.VBool1, KontoEmailKonfiguracja.RodzajSzyfrowania), konfMailing.VBool4, konf.VStr7, transakcja, 0) Then
+                    If kx.DodajPowrawKonfiguracjeEmail(-1, False, konfMailing.VStr2, konfMailing.VStr5, konfMailing.VStr3, konfMailing.VStr4, konfMailing.VInt1, CType(If(konfMailing.VBool1, 1, 0), KontoEmailKonfiguracja.RodzajSzyfrowania), konfMailing.VBool4, konfVStr7, transakcja, 0) Then
                         konfMailing.VInt1 = kx.EmailIdKonfiguracji
                     Else
                         info &= "Błąd dodawnia konfiguracji konta Email Mailingu. " & Wspolne_RALSAZA.NewLine(1)
@@ -365,8 +366,8 @@ Partial Public Class Form1
             sqlLis(1) &= " [htm_WezwanieDni] [int] NOT NULL DEFAULT ((0))," & Wspolne_RALSAZA.NewLine(1)
             sqlLis(1) &= " [htm_KontoId] [int] NULL," & Wspolne_RALSAZA.NewLine(1)
             sqlLis(1) &= " [htm_NieLaczDokumentow] [int] NULL," & Wspolne_RALSAZA.NewLine(1)
-            sqlLis(1) &= " [htm_NieWysylajZalDane] [int] NULL," & Wspolne_RALSAZA.NewLine(1)
-            sqlLis(1) &= " [htm_NieWysylajEmail] [int] NULL," & Wspolne_RALSAZA.NewLine(1)
+            sqlLis(1) &= " [htm_NieWysylajZalDane] [bit] NULL," & Wspolne_RALSAZA.NewLine(1)
+            sqlLis(1) &= " [htm_NieWysylajEmail] [bit] NULL," & Wspolne_RALSAZA.NewLine(1)
             sqlLis(1) &= " [htm_SzablonSMSid] [int] NULL) ON [PRIMARY]" & Wspolne_RALSAZA.NewLine(1)
 
             ' When creation fails, the connection and all pooled connections are released before
