@@ -262,8 +262,13 @@ Partial Public Class Form1
                 ' A conversion with no pages counts as failure. The document is closed before
                 ' throwing so it is not left open.
                 If LConv.ConversionResult.PdfPageCount > 0 Then
-                    LSelPDF.Save(LNazwaPliku)
-                    ListaFs.Add(LNazwaPliku)
+                    Try
+                        LSelPDF.Save(LNazwaPliku)
+                        ListaFs.Add(LNazwaPliku)
+                    Catch
+                        LSelPDF.Close()
+                        Throw
+                    End Try
                 Else
                     Try
                         If LSelPDF IsNot Nothing Then LSelPDF.Close()
@@ -332,7 +337,7 @@ Partial Public Class Form1
                   "LEFT JOIN dbo.ralsaza_EmailHTMLNal E ON E.htm_Id=W.wze_htmId " & NewLine(1)
 
         If DokTyp = 44 Then
-            Sql_Str += "LEFT JOIN (SELECT '' as dok_Podtytul, '' as dok_Uwagi) as A ON 1=1" & NewLine(1)
+            Sql_Str += "LEFT JOIN (SELECT '' as dok_Podtytul, '' as dok_Uwagi) as D ON 1=1" & NewLine(1)
         Else
             Sql_Str += "LEFT JOIN dbo.dok__dokument D ON D.dok_id=" & DokId.ToString & NewLine(1)
         End If
@@ -434,6 +439,7 @@ Partial Public Class Form1
         If sNazwa1.Length > 110 Then
             s1 = "" : s2 = ""
             PodzielStringSlowazTrim(sNazwa1, s1, s2, 110)
+            sNazwa1 = s1 : sNazwa2 = s2 & sNazwa2
         End If
     End Sub
 
