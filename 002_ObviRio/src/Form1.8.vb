@@ -380,7 +380,7 @@ Partial Public Class Form1
                 oXmlElemPozycja.AppendChild(xmlDoc.CreateElement("JM_SAP"))
                 sNazwa = If(IsDBNull(oPoz.Jm), "", oPoz.Jm)
                 oXmlElemPozycja.AppendChild(xmlDoc.CreateElement("JM_AX")).AppendChild(xmlDoc.CreateTextNode(Strings.Left(sNazwa, 10)))
-                oXmlElemPozycja.AppendChild(xmlDoc.CreateElement("JM_OPIS")).AppendChild(xmlDoc.CreateTextNode(Strings.Left(sNazwa, 15)))
+                oXmlElemPozycja.AppendChild(xmlDoc.CreateElement("JM_OPIS")).AppendChild(xmlDoc.CreateTextNode(Strings.Left(If(String.IsNullOrEmpty(sOpisJM), sNazwa, sOpisJM), 15)))
                 ' A missing quantity is written as 1.
                 decTmp = If(IsDBNull(oPoz.IloscJm), 1, oPoz.IloscJm)
                 ' The "0.0000" pattern follows the current culture, so a comma separator is turned
