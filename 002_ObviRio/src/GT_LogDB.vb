@@ -238,7 +238,7 @@ Public Class GTLogDB
     Public Shared Function DeCompressOpisInfo(DgvRow As DataGridViewRow) As String
         DeCompressOpisInfo = ""
 
-        If Not IsDBNull(DgvRow.Cells("glg_Opis").Value) AndAlso Not IsNothing(DgvRow.Cells("glg_Opis").Value) AndAlso Not String.IsNullOrEmpty(DgvRow.Cells("glg_Opis").Value) Then
+        If Not IsDBNull(DgvRow.Cells("glg_Opis").Value) AndAlso Not IsNothing(DgvRow.Cells("glg_Opis").Value) AndAlso DirectCast(DgvRow.Cells("glg_Opis").Value, Byte()).Length > 0 Then
             ' The grid must have a column named glg_Opis that holds the byte array.
             DeCompressOpisInfo = DeCompressOpisInfo(DirectCast(DgvRow.Cells("glg_Opis").Value, Byte()))
         End If
@@ -247,7 +247,7 @@ Public Class GTLogDB
     Public Shared Function DeCompressOpisInfo(DtRow As DataRow) As String
         DeCompressOpisInfo = ""
 
-        If Not IsDBNull(DtRow("glg_Opis")) AndAlso Not IsNothing(DtRow("glg_Opis")) AndAlso Not String.IsNullOrEmpty(DtRow("glg_Opis")) Then
+        If Not IsDBNull(DtRow("glg_Opis")) AndAlso Not IsNothing(DtRow("glg_Opis")) AndAlso DirectCast(DtRow("glg_Opis"), Byte()).Length > 0 Then
             DeCompressOpisInfo = DeCompressOpisInfo(DirectCast(DtRow("glg_Opis"), Byte()))
         End If
     End Function
@@ -267,9 +267,12 @@ Public Class GTLogDB
             ms = New IO.MemoryStream(DaneOpis)
             ds = New DeflateStream(ms, CompressionMode.Decompress, True)
 
+            Dim dec As Decoder = Encoding.UTF8.GetDecoder()
+            Dim chars(Encoding.UTF8.GetMaxCharCount(buffer.Length)) As Char
             Dim bytes As Integer = ds.Read(buffer, 0, buffer.Length)
             While (bytes <> 0)
-                DeCompressOpisInfo += Encoding.UTF8.GetString(buffer, 0, bytes)
+                Dim n As Integer = dec.GetChars(buffer, 0, bytes, chars, 0)
+                DeCompressOpisInfo += New String(chars, 0, n)
                 bytes = ds.Read(buffer, 0, buffer.Length)
             End While
 
@@ -308,7 +311,7 @@ Public Class GTLogDB
 
                 For Each dr As DataRow In DaneLogKomunikacji.Rows
                     ' Zdekoduj opis
-                    If Not IsDBNull(dr("glg_Opis")) AndAlso Not IsNothing(dr("glg_Opis")) AndAlso Not String.IsNullOrEmpty(dr("glg_Opis")) Then
+                    If Not IsDBNull(dr("glg_Opis")) AndAlso Not IsNothing(dr("glg_Opis")) AndAlso DirectCast(dr("glg_Opis"), Byte()).Length > 0 Then
                         dr("glg_OpisDec") = DeCompressOpisInfo(DirectCast(dr("glg_Opis"), Byte()))
                     End If
                 Next
