@@ -364,7 +364,8 @@ Public Class GT_Login
                 .WindowStyle = ProcessWindowStyle.Hidden
             }
             Using proc As Process = Process.Start(psi)
-                Dim cipherResp As String = proc.StandardOutput.ReadToEnd()
+                Dim outTask As System.Threading.Tasks.Task(Of String) = proc.StandardOutput.ReadToEndAsync()
+                Dim errTask As System.Threading.Tasks.Task(Of String) = proc.StandardError.ReadToEndAsync()
                 If Not proc.WaitForExit(WrapperTimeoutMs) Then
                     Try
                         proc.Kill()
@@ -373,6 +374,7 @@ Public Class GT_Login
                     Call Wspolne_RALSAZA.blad("NXLogin nie zakończył się w 30 s", Nothing, Nothing, Nothing)
                     Return False
                 End If
+                Dim cipherResp As String = outTask.Result
                 If String.IsNullOrWhiteSpace(cipherResp) Then
                     Call Wspolne_RALSAZA.blad("NXLogin zwrócił pustą odpowiedź — sprawdź deployment / SQL / wersję NEXO", Nothing, Nothing, Nothing)
                     Return False
