@@ -261,7 +261,7 @@ Public Class GT_TwList
     Public Shared Sub ObsluzKlawiszKeyDown(ByRef e As KeyEventArgs, ByRef SzukajTekst As String)
         If ((e.KeyCode >= Keys.A And e.KeyCode <= Keys.Z) Or (e.KeyCode >= Keys.D0 And e.KeyCode <= Keys.D9) _
         Or (e.KeyCode = Keys.Space) Or (e.KeyCode = Keys.Back) Or (e.KeyCode >= Keys.OemSemicolon And e.KeyCode <= Keys.Oemtilde) _
-        Or e.KeyCode = Keys.ShiftKey Or e.KeyCode = Keys.Alt) OrElse (e.KeyCode >= Keys.OemOpenBrackets AndAlso e.KeyCode <= Keys.Oem7) Then
+        Or e.KeyCode = Keys.ShiftKey Or e.KeyCode = Keys.Alt Or e.KeyCode = Keys.Menu) OrElse (e.KeyCode >= Keys.OemOpenBrackets AndAlso e.KeyCode <= Keys.Oem7) Then
 
             'czyszczenie na Backspace
             Select Case e.KeyCode
@@ -324,7 +324,7 @@ Public Class GT_TwList
                         SzukajTekst &= "X"
                     End If
                 Case Keys.ShiftKey
-                Case Keys.Alt
+                Case Keys.Alt, Keys.Menu
                 Case Else
                     SzukajTekst &= GetAsciiCharacter(e.KeyCode).ToString.ToUpper
             End Select
@@ -762,7 +762,7 @@ Public Class GT_TwList
         Dim H As Integer = Int(r.Height * 0.8)
 
         Me.Size = New Size(If(Me.Size.Width < W, W, Me.Size.Width), If(Me.Size.Height < H, H, Me.Size.Height))
-        Me.Location = New Point(Int((r.Width - Me.Size.Width) / 2), Int((r.Height - Me.Size.Height) / 2))
+        Me.Location = New Point(r.X + Int((r.Width - Me.Size.Width) / 2), r.Y + Int((r.Height - Me.Size.Height) / 2))
     End Sub
 
     Private Sub OdwróćZaznacznieToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OdwrocZaznacznieToolStripMenuItem.Click
@@ -850,7 +850,7 @@ Public Class GT_TwList
 
                 ' 3. Przerysowanie do nowego obiektu System.Drawing.Bitmap,
                 '    ponieważ nie istnieje żaden bieżący obiekt (flaga 100)
-                g.FillRectangle(New SolidBrush(Color.White), 0, 0, 20, 15)
+                g.FillRectangle(Brushes.White, 0, 0, 20, 15)
                 g.Dispose()
 
                 For x As Integer = 1 To FlagaImage.Length - 1
@@ -861,6 +861,7 @@ Public Class GT_TwList
                     g.DrawImage(zrodloImage, 0, 0, cutRect, GraphicsUnit.Pixel)
                     g.Dispose()
                 Next
+                zrodloImage.Dispose()
             Else
                 blad("Błąd ładowania obrazków flagi.bmp", Nothing, Nothing, Nothing)
             End If
@@ -877,7 +878,7 @@ Public Class GT_TwList
 
                 ' 3. Przerysowanie do nowego obiektu System.Drawing.Bitmap,
                 '    ponieważ nie istnieje żaden bieżący obiekt (flaga 100)
-                g.FillRectangle(New SolidBrush(Color.White), 0, 0, 15, 15)
+                g.FillRectangle(Brushes.White, 0, 0, 15, 15)
                 g.Dispose()
 
                 For x As Integer = 0 To TwStatusImage.Length - 1
@@ -887,6 +888,7 @@ Public Class GT_TwList
                     g.DrawImage(zrodloImage, 0, 0, cutRect, GraphicsUnit.Pixel)
                     g.Dispose()
                 Next
+                zrodloImage.Dispose()
             Else
                 blad("Błąd ładowania obrazków sgt_dokStatus.bmp", Nothing, Nothing, Nothing)
             End If
@@ -903,7 +905,7 @@ Public Class GT_TwList
 
                 ' 3. Przerysowanie do nowego obiektu System.Drawing.Bitmap,
                 '    ponieważ nie istnieje żaden bieżący obiekt (flaga 100)
-                g.FillRectangle(New SolidBrush(Color.White), 0, 0, 15, 15)
+                g.FillRectangle(Brushes.White, 0, 0, 15, 15)
                 g.Dispose()
 
                 For x As Integer = 0 To TwRodzajImage.Length - 1
@@ -913,6 +915,7 @@ Public Class GT_TwList
                     g.DrawImage(zrodloImage, 0, 0, cutRect, GraphicsUnit.Pixel)
                     g.Dispose()
                 Next
+                zrodloImage.Dispose()
             Else
                 blad("Błąd ładowania obrazków sgt_twRodzaj.bmp", Nothing, Nothing, Nothing)
             End If
