@@ -94,6 +94,7 @@ Public Class GT_WyborDaty
 
     Public Function Init(ByVal LinkLabelWinForm As LinkLabel, ByVal OkresStartowy As enumWyborDatyOkresy) As Boolean
         Dim OK As Boolean = True
+        If LMnu IsNot Nothing Then LMnu.Dispose()
         LMnu = New ContextMenuStrip
         Llnk = LinkLabelWinForm
         ' Captured before any period is shown, so Zakoncz can put back the caller's text.
@@ -360,13 +361,13 @@ Public Class GT_WyborDaty
                 LDataOd = New DateTime(DataOd.Year, DataOd.Month, DataOd.Day, 0, 0, 0)
                 LDataDo = LDataOd
                 LDataNieokreslona = False
-                MenuCheck(MnuDownOkres, dt2str(DataOd, Daty2StrEnum.Dt2StrPolska))
+                MenuCheck(MnuDownDz, dt2str(DataOd, Daty2StrEnum.Dt2StrPolska))
             Case enumWyborDatyOkresy.DowolnyMiesiac
                 ' An omitted or pre-1900 date makes this choice return False. The error text is
                 ' shown only when WyswietlBlad is True.
                 If DataOd >= New Date(1900, 1, 1) Then
                     LDataOd = New Date(DataOd.Year, DataOd.Month, 1, 0, 0, 0)
-                    LDataDo = (New Date(DataDo.Year, DataDo.Month, 1, 23, 59, 59)).AddMonths(1).AddDays(-1)
+                    LDataDo = (New Date(DataOd.Year, DataOd.Month, 1, 23, 59, 59)).AddMonths(1).AddDays(-1)
                     LDataNieokreslona = False
                     MenuCheck(MnuDownMc, DateTimeFormat.GetMonthName(LDataOd.Month) & " " & LDataOd.Year.ToString)
                 Else
@@ -395,7 +396,7 @@ Public Class GT_WyborDaty
                     LDataOd = New Date(DataOd.Year, 1, 1, 0, 0, 0)
                     LDataDo = LDataOd.AddYears(1).AddDays(-1)
                     LDataNieokreslona = False
-                    MenuCheck(MnuBiezRok, "Rok: " & LDataOd.Year.ToString)
+                    MenuCheck(MnuDownRok, "Rok: " & LDataOd.Year.ToString)
                 Else
                     If WyswietlBlad Then
                         blad("Błędne daty okresu: " & dt2str(DataOd, Daty2StrEnum.Dt2StrPolska) & " - " & dt2str(DataDo, Daty2StrEnum.Dt2StrPolska), Nothing, Nothing, Nothing)
