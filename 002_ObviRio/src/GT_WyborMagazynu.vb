@@ -99,6 +99,9 @@ Public Class GT_WyborMagazynu
                 Throw New Exception("Brak magazynów w Subiekcie GT")
             End If
 
+            If LMnu IsNot Nothing Then
+                LMnu.Dispose()
+            End If
             LMnu = New ContextMenuStrip
             Llnk = LinkLabelWinForm
             LPierwotnyTekstLinka = Llnk.Text
@@ -240,6 +243,7 @@ Public Class GT_WyborMagazynu
                 RemoveHandler MnuDowolny.Click, AddressOf MnuDowolny_Click
             End If
             RemoveHandler Llnk.LinkClicked, AddressOf lnk_click
+            LMnu.Dispose()
         End If
     End Sub
 
@@ -285,10 +289,9 @@ Public Class GT_WyborMagazynu
         LMagazynId = -1
         LMagazynNazwa = "(dowolny)"
         LMagazynDowolny = True
-        MenuCheck(MnuDowolny, Nothing)
-        ' Cleared only after MenuCheck, so handlers run from it still read the previous
-        ' MagazynGlowny.
+        ' Cleared before MenuCheck, so handlers run from it read the new MagazynGlowny.
         LMagazynGlowny = False
+        MenuCheck(MnuDowolny, Nothing)
     End Sub
 
     Private Sub MnuMag_Click(ByVal sender As Object, ByVal e As System.EventArgs)
