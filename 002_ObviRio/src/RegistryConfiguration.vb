@@ -133,7 +133,8 @@ Public Class RegistryConfiguration
                 End If
 
             Catch ex As Exception
-
+                If Not RegistrySub Is Nothing Then RegistrySub.Close()
+                FuncResult = DefaultValue
             End Try
 
         End If
@@ -171,8 +172,7 @@ Public Class RegistryConfiguration
                 End If
 
             Catch ex As Exception
-                ' Only this overload falls back to DefaultValue on error. The string overload
-                ' returns whatever FuncResult held when the exception occurred.
+                ' Like the string overload, this one falls back to DefaultValue on error.
                 FuncResult = DefaultValue
             End Try
 
