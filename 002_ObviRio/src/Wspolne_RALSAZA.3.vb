@@ -221,10 +221,11 @@ Partial Public Class Wspolne_RALSAZA
                 Next
                 Transakcja = True
                 ' Each column kind has slots 01 to 10. A slot is free when no field of this type
-                ' on any of the given object types uses it. SQL and Slownik share pwd_Fk.
+                ' on any of the given object types uses it. SQL and Slownik share pwd_Fk, so both
+                ' types are checked for it.
                 For i As Integer = 1 To 10
                     Dim PoleTStdNr As String = PoleTStd & i.ToString("00")
-                    Transakcja = sql_Select(SQLConnection, Transakcja, d, "SELECT * FROM dbo.pw_Pole WHERE pwp_Pole=" & str2sqlQuot(PoleTStdNr, False) & " AND pwp_TypObiektu IN (" & TypyObiektu & ") AND pwp_Typ=" & Typ.ToString, "Błąd odczytu danych pola własnego", trans)
+                    Transakcja = sql_Select(SQLConnection, Transakcja, d, "SELECT * FROM dbo.pw_Pole WHERE pwp_Pole=" & str2sqlQuot(PoleTStdNr, False) & " AND pwp_TypObiektu IN (" & TypyObiektu & ") AND pwp_Typ IN (" & If(PoleTStd = "pwd_Fk", CInt(PolaWlasneTypEnum.SQL).ToString & "," & CInt(PolaWlasneTypEnum.Slownik).ToString, Typ.ToString) & ")", "Błąd odczytu danych pola własnego", trans)
                     ' A failed query never counts as a free slot.
                     If Transakcja AndAlso d.Rows.Count = 0 Then
                         Return PoleTStdNr
@@ -276,9 +277,13 @@ Partial Public Class Wspolne_RALSAZA
                         If WartoscDomyslna = Nothing Then
                             WartoscDomyslnaSQL = "NULL"
                         Else
-                            ' Non-text defaults go in unquoted as their ToString text. That text
-                            ' must already be a valid SQL literal.
-                            WartoscDomyslnaSQL = WartoscDomyslna.ToString
+                            ' Non-text defaults go in unquoted: flags as 1 or 0, other values as
+                            ' invariant-culture text.
+                            If TypeOf WartoscDomyslna Is Boolean Then
+                                WartoscDomyslnaSQL = If(CBool(WartoscDomyslna), "1", "0")
+                            Else
+                                WartoscDomyslnaSQL = Convert.ToString(WartoscDomyslna, System.Globalization.CultureInfo.InvariantCulture)
+                            End If
                         End If
 
                         ' Every kind except Slownik replaces the caller's IdSlownika. Only Slownik
@@ -333,7 +338,7 @@ Partial Public Class Wspolne_RALSAZA
                                 FormatPola = 255
                                 PoleWlasneTypNazwaSqlParam = "pwp_DefTekst"
                                 ' Text defaults are quoted as SQL string literals.
-                                If Not WartoscDomyslna Is Nothing Then WartoscDomyslnaSQL = str2sqlQuot(WartoscDomyslnaSQL, False)
+                                If Not WartoscDomyslna Is Nothing Then WartoscDomyslnaSQL = str2sqlQuot(WartoscDomyslna.ToString, False)
                             Case PolaWlasneTypEnum.StandardoweKontrahenci
                                 ' For standard fields PwSQLSelect holds the parameter table name
                                 ' used by the UPDATE below.
