@@ -509,8 +509,8 @@ Public Class Wybor_Opcji
 
         For i = 0 To ArrIDWyboru.Length - 1
             If Integer.TryParse(ArrIDWyboru(i), IntC) Then
-                ReDim Preserve ArIDWyboru(i)
-                ArIDWyboru(i) = IntC
+                ReDim Preserve ArIDWyboru(ArIDWyboru.Length)
+                ArIDWyboru(ArIDWyboru.Length - 1) = IntC
             End If
         Next
         Return ArIDWyboru
