@@ -58,7 +58,7 @@ Public Class fm_FormFiltrDowolnyMiesiacRok
 
     Private Sub bt_OK_Click(sender As Object, e As EventArgs) Handles bt_OK.Click
         ' When this check fails the dialog still closes, but with CzyOK False and NazwaLink empty.
-        If (Me.LCzyMiesiac = True AndAlso Me.cmb_mc.SelectedIndex >= 0 AndAlso Me.num_rok.Value >= 1970 AndAlso Me.num_rok.Value < 2099) OrElse (Me.LCzyMiesiac = False AndAlso Me.num_rok.Value >= 1970 AndAlso Me.num_rok.Value < 2099) Then
+        If (Me.LCzyMiesiac = True AndAlso Me.cmb_mc.SelectedIndex >= 0 AndAlso Me.num_rok.Value >= 1970 AndAlso Me.num_rok.Value <= 2099) OrElse (Me.LCzyMiesiac = False AndAlso Me.num_rok.Value >= 1970 AndAlso Me.num_rok.Value <= 2099) Then
             Me.CzyOK = True
             If Me.LCzyMiesiac Then
                 Me.NazwaLink = Me.cmb_mc.Text & " " & Me.num_rok.Value.ToString
