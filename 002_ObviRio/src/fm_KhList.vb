@@ -326,7 +326,7 @@ Public Class fm_KhList
              e.KeyCode = Keys.Back Or
             (e.KeyCode >= 186 And e.KeyCode <= 192) Or
              e.KeyCode = Keys.ShiftKey Or
-             e.KeyCode = Keys.Alt) OrElse
+             e.KeyCode = Keys.Menu) OrElse
             (e.KeyCode >= 219 AndAlso e.KeyCode <= 222)) Then
       SzukajTekst = ""
       Exit Sub
@@ -393,7 +393,7 @@ Public Class fm_KhList
         End If
       '=== OBSŁUGA NIEPOZĄDANYCH MODYFIKATORÓW
       Case Keys.ShiftKey
-      Case Keys.Alt
+      Case Keys.Menu
       '=== POZOSTAŁE ZNAKI NIENARODOWE - KONWERSJA
       Case Else
         ' ToAscii uses the current keyboard state, so Shift produces the shifted character, which
@@ -434,7 +434,7 @@ Public Class fm_KhList
       DoBreak = True
     End If
     If e.KeyCode = Keys.End AndAlso dgv_dok.Rows.Count > 0 Then
-      dgv_dok.CurrentCell = dgv_dok.Rows(dgv_dok.Rows.Count - 1).Cells(1)
+      dgv_dok.CurrentCell = dgv_dok.Rows(dgv_dok.Rows.Count - 1).Cells("Symbol")
       DoBreak = True
     End If
 
@@ -877,7 +877,7 @@ Public Class fm_KhList
     LFormHeight = CInt(Int(Workingrectangle.Height * 0.8))
 
     Me.Size = New Size(If(Me.Size.Width < LFormWidth, LFormWidth, Me.Size.Width), If(Me.Size.Height < LFormHeight, LFormHeight, Me.Size.Height))
-    Me.Location = New Point(CInt(Int((Workingrectangle.Width - Me.Size.Width) / 2)), CInt(Int((Workingrectangle.Height - Me.Size.Height) / 2)))
+    Me.Location = New Point(Workingrectangle.X + CInt(Int((Workingrectangle.Width - Me.Size.Width) / 2)), Workingrectangle.Y + CInt(Int((Workingrectangle.Height - Me.Size.Height) / 2)))
   End Sub
 
 
@@ -958,7 +958,7 @@ Public Class fm_KhList
         Img.MakeTransparent(Color.Magenta)
         FlagaImage(0) = New Bitmap(20, 15)
         ImgGraph = Graphics.FromImage(FlagaImage(0))
-        ImgGraph.FillRectangle(New SolidBrush(Color.White), 0, 0, 20, 15)
+        ImgGraph.FillRectangle(Brushes.White, 0, 0, 20, 15)
         ImgGraph.Dispose()
         For ilosc = 1 To 100
           FlagaImage(ilosc) = New Bitmap(20, 15)
@@ -967,6 +967,7 @@ Public Class fm_KhList
           ImgGraph.DrawImage(Img, 0, 0, RectSrc, GraphicsUnit.Pixel)
           ImgGraph.Dispose()
         Next
+        Img.Dispose()
       Else
         blad("Błąd ładowania obrazków flagi.bmp")
       End If
@@ -976,7 +977,7 @@ Public Class fm_KhList
         Img.MakeTransparent(Color.Magenta)
         khStatusImage(0) = New Bitmap(15, 15)
         ImgGraph = Graphics.FromImage(khStatusImage(0))
-        ImgGraph.FillRectangle(New SolidBrush(Color.White), 0, 0, 15, 15)
+        ImgGraph.FillRectangle(Brushes.White, 0, 0, 15, 15)
         ImgGraph.Dispose()
         For ilosc = 0 To khStatusImage.Length - 1
           khStatusImage(ilosc) = New Bitmap(15, 15)
@@ -985,6 +986,7 @@ Public Class fm_KhList
           ImgGraph.DrawImage(Img, 0, 0, RectSrc, GraphicsUnit.Pixel)
           ImgGraph.Dispose()
         Next
+        Img.Dispose()
       Else
         blad("Błąd ładowania obrazków sgt_dokStatus.bmp")
       End If
@@ -994,7 +996,7 @@ Public Class fm_KhList
         Img.MakeTransparent(Color.Magenta)
         khTypImage(0) = New Bitmap(15, 15)
         ImgGraph = Graphics.FromImage(khTypImage(0))
-        ImgGraph.FillRectangle(New SolidBrush(Color.White), 0, 0, 15, 15)
+        ImgGraph.FillRectangle(Brushes.White, 0, 0, 15, 15)
         ImgGraph.Dispose()
         For ilosc = 0 To khTypImage.Length - 1
           khTypImage(ilosc) = New Bitmap(15, 15)
@@ -1003,6 +1005,7 @@ Public Class fm_KhList
           ImgGraph.DrawImage(Img, 0, 0, RectSrc, GraphicsUnit.Pixel)
           ImgGraph.Dispose()
         Next
+        Img.Dispose()
       Else
         blad("Błąd ładowania obrazków sgt_khTyp.bmp")
       End If
@@ -1012,7 +1015,7 @@ Public Class fm_KhList
         Img.MakeTransparent(Color.Magenta)
         khRodzajImage(0) = New Bitmap(15, 15)
         ImgGraph = Graphics.FromImage(khRodzajImage(0))
-        ImgGraph.FillRectangle(New SolidBrush(Color.White), 0, 0, 15, 15)
+        ImgGraph.FillRectangle(Brushes.White, 0, 0, 15, 15)
         ImgGraph.Dispose()
         For ilosc = 0 To khRodzajImage.Length - 1
           khRodzajImage(ilosc) = New Bitmap(15, 15)
@@ -1021,6 +1024,7 @@ Public Class fm_KhList
           ImgGraph.DrawImage(Img, 0, 0, RectSrc, GraphicsUnit.Pixel)
           ImgGraph.Dispose()
         Next
+        Img.Dispose()
       Else
         blad("Błąd ładowania obrazków sgt_khRodzaj.bmp")
       End If
