@@ -509,9 +509,9 @@ Public Class fm_PodgladHTML
             Dim newFonName As String
             newFonName = If(doc.queryCommandValue("FontName") Is Nothing, "", doc.queryCommandValue("FontName").ToString)
             If Not String.IsNullOrEmpty(newFonName) AndAlso newFonName <> cmb_FontName.Text Then
-                updatingFontSize = True
+                updatingFontName = True
                 cmb_FontName.Text = newFonName
-                updatingFontSize = False
+                updatingFontName = False
             End If
 
         Catch ex As Exception
@@ -591,7 +591,7 @@ Public Class fm_PodgladHTML
         End If
         ' Takes the full DocumentText, including the html and body markup, or the text box's text.
         If doc IsNot Nothing Then
-            sOpis = ie_web.DocumentText
+            If Not TylkoPliki Then sOpis = ie_web.DocumentText
         ElseIf txOpis IsNot Nothing Then
             sOpis = txOpis.Text
         End If
@@ -666,9 +666,11 @@ Public Class fm_PodgladHTML
             If Not String.IsNullOrEmpty(openFileDialog1.FileName.Trim) Then
                 For Each s As String In openFileDialog1.FileNames
                     s = s.Trim
+                    Dim jest As Boolean = False
                     For Each nr As DataRow In DtFl.Rows
                         If Not IsDBNull(nr.Item("File")) AndAlso Not String.IsNullOrEmpty(CStr(nr.Item("File"))) AndAlso String.Compare(CStr(nr.Item("File")), s) = 0 Then
                             blad("Wybrany plik jest już dodany: " & s, Nothing, Nothing, Nothing)
+                            jest = True
                         End If
                         ' The new row gets the highest existing ID plus one; for IDs 1, 2 and 5 it
                         ' gets 6. Deletion finds rows by this ID.
@@ -676,6 +678,7 @@ Public Class fm_PodgladHTML
                             ID = CInt(nr.Item("ID"))
                         End If
                     Next
+                    If jest Then Continue For
                     nrow = DtFl.NewRow
                     nrow.Item("File") = s
                     nrow.Item("ID") = ID + 1
