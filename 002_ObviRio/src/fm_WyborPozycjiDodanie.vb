@@ -188,7 +188,7 @@ Public Class fm_WyborPozycjiDodanie
         ScW = Int(ScR.Width * 0.8)
         ScH = Int(ScR.Height * 0.8)
         Me.Size = New Size(If(Me.Size.Width < ScW, ScW, Me.Size.Width), If(Me.Size.Height < ScH, ScH, Me.Size.Height))
-        Me.Location = New Point(Int((ScR.Width - Me.Size.Width) / 2), Int((ScR.Height - Me.Size.Height) / 2))
+        Me.Location = New Point(ScR.X + Int((ScR.Width - Me.Size.Width) / 2), ScR.Y + Int((ScR.Height - Me.Size.Height) / 2))
 
         dgv_dok.EnableHeadersVisualStyles = False
         dgv_dok.ColumnHeadersDefaultCellStyle.SelectionBackColor = dgv_dok.ColumnHeadersDefaultCellStyle.BackColor
@@ -254,8 +254,8 @@ Public Class fm_WyborPozycjiDodanie
                 ksFormat = Form1.GetRegData("DokDodajKSeFFS")
                 MagId = Form1.GetRegData("DokDodajMgFS")
                 TypDok = Form1.GetRegDataStr("DokDodajTpFS")
-                ' The KSeF filter link is hidden for GTWersja below 1710.
-                If Form1.Myconn.GTWersja < 1710 Then
+                ' The KSeF filter link is hidden for GTWersja below 7100.
+                If Form1.Myconn.GTWersja < 7100 Then
                     lk_KSeF.Visible = False
                     lb_KSeF.Visible = False
                 End If
