@@ -71,7 +71,7 @@ Partial Public Class fm_WzorceWydruku
             Me.Size = New Size(If(Me.Size.Width < i_SzerFormy, i_SzerFormy, Me.Size.Width), If(Me.Size.Height < i_WysokFormy, i_WysokFormy, Me.Size.Height))
             ' With the example above, the form is placed at ((1920-1824)/2, (1040-832)/2) = (48,
             ' 104).
-            Me.Location = New Point(Int((ekranDst.Width - Me.Size.Width) / 2), Int((ekranDst.Height - Me.Size.Height) / 2))
+            Me.Location = New Point(ekranDst.X + Int((ekranDst.Width - Me.Size.Width) / 2), ekranDst.Y + Int((ekranDst.Height - Me.Size.Height) / 2))
         End If
         ' In other modes the type filter is hidden, and UstawDGV skips its condition.
         If RodzajWzorca = 1 Then
@@ -137,6 +137,7 @@ Partial Public Class fm_WzorceWydruku
                     TypWsad = CInt(rowX.Cells("wze_TypW").Value)
                     dokId = CInt(If(IsDBNull(rowX.Cells("wze_DokDefiniowalnyId").Value), 0, rowX.Cells("wze_DokDefiniowalnyId").Value))
                     OKa = Wspolne_RALSAZA.sql_Exec(Form1.Myconn.SqlConn, True, "DELETE FROM dbo.ralsaza_EmailFSWzr WHERE wze_Id=" + i_Id.ToString, "Bład usunięcia Schematu Wydruku/Wysyłki", transakcja, Nothing, 1500)
+                    If Not OKa Then Exit For
                 Next
                 If OKa Then OKa = Form1.PrzeliczKolejnosc(True, transakcja)
                 If OKa Then transakcja.Commit() Else transakcja.Rollback()
