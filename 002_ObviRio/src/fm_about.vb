@@ -13,7 +13,7 @@ Public Class fm_about
         Dim tip As ToolTip = New ToolTip
         Dim Wersja_Invariant As String
         If SplashScreen Then
-            InitializeComponent()
+            If Not InitOK Then InitializeComponent()
             Dim font As Single = 9.75
             ' With AutoSize on, Width follows the text, so the font shrinks 0.25 pt at a time
             ' until the name fits 295 px or reaches 5 pt.
@@ -72,7 +72,7 @@ Public Class fm_about
             font = 8.25
             If Not String.IsNullOrEmpty(Wersja_Invariant) Then
                 lb_nip.Text = Wersja_Invariant
-                lb_nip.Visible = True
+                lb_nip.Visible = Form1.okNip.Trim.Length > 0
                 Application.DoEvents()
                 Do While (lb_nip.Width > 295) And (font > 5)
                     font = font - 0.25
@@ -120,6 +120,7 @@ Public Class fm_about
         ' drop the border.
         Me.SplashScreen = FormSplashScreen
         InitializeComponent()
+        InitOK = True
         LPokazWersjaUprawnien = PokazWersjeUprawnien
         If Form1.okNip.Trim.Length = 0 Then Me.lb_nip.Visible = False
         ' Without a close box, only OK or the splash timer closes the window.
