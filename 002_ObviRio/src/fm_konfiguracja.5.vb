@@ -25,6 +25,8 @@ Partial Public Class fm_konfiguracja
                 If (znak >= "0"c AndAlso znak <= "9"c) OrElse znak = ","c OrElse znak = "-"c OrElse znak = " "c Then UsrIdBezpieczne.Append(znak)
             Next
         End If
+        ' An empty list is replaced by user 1, who is already never blocked, so NOT IN stays valid.
+        If UsrIdBezpieczne.ToString().Trim().Length = 0 Then UsrIdBezpieczne.Append("1")
         ' The old trigger is dropped first so that CREATE does not fail when the trigger already
         ' exists. CREATE TRIGGER must be the first statement in its batch, so it is kept as a
         ' separate string.
