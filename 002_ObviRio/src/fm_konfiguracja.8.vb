@@ -139,6 +139,7 @@ Partial Public Class fm_konfiguracja
 
         If ch_KSEF_Flaga_Wyslij.Checked = True AndAlso DicKsefFlagaWys.SelectedId > 0 Then
             Try
+                Transakacja = Nothing
                 Dim zapSQL As String = ""
 
                 Dim FlagaNR As New cIdFlag()
@@ -181,6 +182,7 @@ Partial Public Class fm_konfiguracja
 
         If ch_FS_Flaga.Checked = True AndAlso DicFSFlaga.SelectedId > 0 Then
             Try
+                Transakacja = Nothing
                 Dim zapSQL As String = ""
 
                 Dim FlagaNR As New cIdFlag()
@@ -414,9 +416,11 @@ Partial Public Class fm_konfiguracja
                         DicFSFlaga.Add(DTFlagiFS, "flg_Id", "flg_Text", "")
                         DicFSFlaga.SetSelectedID(IDFlaga)
                         ' DicFSFlagaWys shares DTFlagiFS, so it is refilled to list the new flag.
-                        ' No id is selected in it here.
+                        ' Its previous selection is restored.
+                        Dim FSWysFlag As Integer = DicFSFlagaWys.SelectedId
                         DicFSFlagaWys.Clear()
                         DicFSFlagaWys.Add(DTFlagiFS, "flg_Id", "flg_Text", "")
+                        DicFSFlagaWys.SetSelectedID(FSWysFlag)
                         TipShowUni(bt_FlagiWlasne, ToolTip1, "Gotowe", True, 1.5)
                     Else
                         Transakcja.Rollback()
@@ -471,6 +475,7 @@ Partial Public Class fm_konfiguracja
 
             frEW.ShowDialog()
             frEW.Close()
+            frEW.Dispose()
         End If
 
     End Sub
@@ -487,6 +492,7 @@ Partial Public Class fm_konfiguracja
 
             frEW.ShowDialog()
             frEW.Close()
+            frEW.Dispose()
         End If
 
     End Sub
@@ -501,6 +507,7 @@ Partial Public Class fm_konfiguracja
 
         frEW.ShowDialog()
         frEW.Close()
+        frEW.Dispose()
     End Sub
 
     Private Sub DodajWzorzecGridWez()
@@ -511,6 +518,7 @@ Partial Public Class fm_konfiguracja
 
         frEW.ShowDialog()
         frEW.Close()
+        frEW.Dispose()
     End Sub
 
     ''' <summary>
