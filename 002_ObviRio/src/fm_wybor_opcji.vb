@@ -33,8 +33,8 @@ Public Class fm_wybor_opcji
 
     Private Sub bt_F8_OK_Click(sender As Object, e As EventArgs) Handles bt_F8_OK.Click
         ' Checked rows are saved by ID, not index, because rebuilding from the filtered table
-        ' changes the indexes. Only rows now in DTDane are read.
-        Dim il_LI As List(Of Integer) = New List(Of Integer)
+        ' changes the indexes. IDs checked on rows not in DTDane are kept from LZaznaczone.
+        Dim il_LI As List(Of Integer) = ZrobListeZaznaczonych()
 
         Dim i As Integer
         For i = 0 To DTDane.Rows.Count - 1
@@ -42,6 +42,8 @@ Public Class fm_wybor_opcji
                 il_LI.Add(DTDane.Rows(i)(IDPole))
             End If
         Next
+
+        LZaznaczone = il_LI
 
         ' While InitOK is false, the check marks set by ZrobOpcjeZDanych skip the -1 rule in
         ' ItemCheck.
@@ -62,12 +64,14 @@ Public Class fm_wybor_opcji
         For i = 0 To DTDane.Rows.Count - 1
             If il_LI.Contains(DTDane.Rows(i)(IDPole)) = True Then
                 chl_opcje.SetItemChecked(i, True)
+            Else
+                chl_opcje.SetItemChecked(i, False)
             End If
         Next
     End Sub
 
     Private Sub bt_F8_Zamknij_Click(sender As Object, e As EventArgs) Handles bt_F8_Zamknij.Click
-        Dim il_LI As List(Of Integer) = New List(Of Integer)
+        Dim il_LI As List(Of Integer) = ZrobListeZaznaczonych()
 
         Dim i As Integer
         For i = 0 To DTDane.Rows.Count - 1
@@ -75,6 +79,8 @@ Public Class fm_wybor_opcji
                 il_LI.Add(DTDane.Rows(i)(IDPole))
             End If
         Next
+
+        LZaznaczone = il_LI
 
         InitOK = False
 
@@ -94,9 +100,23 @@ Public Class fm_wybor_opcji
         For i = 0 To DTDane.Rows.Count - 1
             If il_LI.Contains(DTDane.Rows(i)(IDPole)) = True Then
                 chl_opcje.SetItemChecked(i, True)
+            Else
+                chl_opcje.SetItemChecked(i, False)
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' Copy of LZaznaczone without the IDs of rows now in DTDane, whose state is read from the list.
+    ''' </summary>
+    Private Function ZrobListeZaznaczonych() As List(Of Integer)
+        Dim il_LI As List(Of Integer) = New List(Of Integer)(LZaznaczone)
+        For Each row As DataRow In DTDane.Rows
+            Dim id As Integer = row(IDPole)
+            il_LI.RemoveAll(Function(x) x = id)
+        Next
+        Return il_LI
+    End Function
 
     Private Sub lk_Zaznaczenie_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lk_Zaznaczenie.LinkClicked
         Dim lb_Wsk As LinkLabel = sender
@@ -162,8 +182,9 @@ Public Class fm_wybor_opcji
     End Sub
 
     Private Sub bt_ok_Click(sender As Object, e As EventArgs) Handles bt_OK.Click
-        ' Starting from an empty array means nothing checked gives zero length, not Nothing.
-        ReDim ArPolaWybrane(-1)
+        ' Starting from the IDs checked on rows hidden by the filter, an array that is empty when
+        ' there are none, means nothing checked gives zero length, not Nothing.
+        ArPolaWybrane = ZrobListeZaznaczonych().ToArray
         Dim i, ii As Integer
         For i = 0 To DTDane.Rows.Count - 1
             If chl_opcje.GetItemChecked(i) = True Then
@@ -180,7 +201,7 @@ Public Class fm_wybor_opcji
     End Sub
 
     ''' <summary>
-    ''' Names are looked up in the current DTDane, so an ID with no row there adds no name, and an
+    ''' Names are looked up in the full DTDaneOrg, so an ID with no row there adds no name, and an
     ''' ID on two rows adds its name twice. An empty result gives "Wybierz".
     ''' </summary>
     Private Function ZrobString() As String
@@ -188,7 +209,7 @@ Public Class fm_wybor_opcji
         'Tworzenie danych do wyświetlenia
         Dim i As Integer
         For i = 0 To ArPolaWybrane.Length - 1
-            For Each row As DataRow In DTDane.Rows
+            For Each row As DataRow In DTDaneOrg.Rows
                 If row(IDPole) = ArPolaWybrane(i) Then
                     sl += If(sl.Length > 0, ", ", "") + row(NazwaPole)
                 End If
@@ -244,6 +265,7 @@ Public Class fm_wybor_opcji
     Public NazwaPole As String
     Public ArPolaWybrane() As Integer
     Public PolaTMP() As Integer
+    Private LZaznaczone As List(Of Integer)
     Public InitOK As Boolean = False
     Public CloseOK As Boolean = False
     Public StrPolaWybrane As String
@@ -351,6 +373,7 @@ Public Class fm_wybor_opcji
         IDPole = DT_NazwaPolaID
         NazwaPole = DT_NazwaPolaName
         ArPolaWybrane = AR_TabelaZaznaczonychID
+        LZaznaczone = New List(Of Integer)(If(ArPolaWybrane, New Integer() {}))
 
         ZrobOpcjeZDanych()
 
