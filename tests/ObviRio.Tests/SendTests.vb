@@ -231,6 +231,23 @@ Public Class SendTests
         Assert.Equal(0, DTDok.Rows.Count)
     End Sub
 
+    <Fact, Trait("Baza", "Tak")>
+    Public Sub AutomatFS_PoleEmailBrakujaceWBazie_DodajeZEmailemKontrahenta()
+        PrzygotujWysylke()
+        Kontrahent(506, "KH506", "jola@klient.test")
+        Dokument(606, 2, "FS 6/2026", 506, Date.Today, 60D)
+        Dim KonfFS As Konfiguracja_RALSAZA = Ustawienia("konfFS")
+        Dim Pole As Integer = KonfFS.VInt6, ZKontrahenta As Boolean = KonfFS.VBool1
+        ' a custom field that the settings name and the database no longer has
+        KonfFS.VInt6 = 999 : KonfFS.VBool1 = True
+        Try
+            Assert.True(CBool(Wywolaj("DodajFakturyAutomatem", Date.Now)), Bledy())
+        Finally
+            KonfFS.VInt6 = Pole : KonfFS.VBool1 = ZKontrahenta
+        End Try
+        Assert.Equal("jola@klient.test", DTDok.Rows.Cast(Of DataRow).Single()("Email"))
+    End Sub
+
     ''' <summary>An open receivable (nzf_Typ 39) of the contractor, due on the given day.</summary>
     Private Shared Sub Naleznosc(Id As Integer, KhId As Integer, Numer As String, Termin As Date, Kwota As Decimal)
         Sql("DELETE FROM dbo.nz__Finanse WHERE nzf_Id=@P1", Id)
@@ -408,6 +425,10 @@ Public Class SendTests
             Dim Siatka As DataGridView = Pole("dgv_log")
             Dim Wiersz As DataGridViewRow = Siatka.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("eml_dokNrPelny").Value) = "DOK 661")
             Assert.Equal("<p>Opis zapisany w logu</p>", CStr(Wywolaj("PobierzOpisEmail", Wiersz)))
+            ' a long one, whose two-byte Polish letters cross the chunks it is read in
+            Dim Dlugi As String = String.Concat(Enumerable.Repeat("łódź ", 2000))
+            Wiersz.Cells("eml_Opis").Value = Form1.CompressOpisEmail(Dlugi)
+            Assert.Equal(Dlugi, CStr(Wywolaj("PobierzOpisEmail", Wiersz)))
             Wywolaj("bt_F8_Czysc_Click", Nothing, EventArgs.Empty)
         Finally
             GetType(Form1).GetField("PrgInit", F).SetValue(Nothing, False)
@@ -468,16 +489,19 @@ Public Class SendTests
         Dim Id As Integer = Wzorzec(Form1.IdWiadomosciEnum.Mailing, "Cennik", "<p>Nowy cennik</p>", Nazwa:="Cennik")
         Kontrahent(581, "KH581", "jan@klient.test")
         Kontrahent(582, "KH582", "iza@klient.test")
+        ' two addresses, the second one the end of the first
+        Kontrahent(583, "KH583", "ewa.nowak@klient.test;nowak@klient.test")
         Try
             Tryb("rb_Mailing")
             CType(Kontrolka("CmbMFS_Wys"), ComboMenuBox).WybierzOpcjeID(Id)
-            ZaznaczWOknie(Of fm_KhList)("Symbol", "KH581", "KH582")
+            ZaznaczWOknie(Of fm_KhList)("Symbol", "KH581", "KH582", "KH583")
             Wywolaj("bt_dodaj_dok_Click", Nothing, EventArgs.Empty)
         Finally
             GetType(Form1).GetField("PrgInit", F).SetValue(Nothing, False)
         End Try
-        Assert.Equal({581, 582}, DTDok.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("dok_id"))).OrderBy(Function(i) i))
+        Assert.Equal({581, 582, 583}, DTDok.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("dok_id"))).OrderBy(Function(i) i))
         Assert.Equal("iza@klient.test", DTDok.Select("dok_id=582")(0)("Email"))
+        Assert.Equal("ewa.nowak@klient.test;nowak@klient.test", DTDok.Select("dok_id=583")(0)("Email"))
         Assert.Equal(Id, CInt(DTDok.Select("dok_id=582")(0)("eml_WzorzecId")))
     End Sub
 
