@@ -125,7 +125,7 @@ Partial Public Class Form1
                 Zalaczniki = My.Forms.Form1.WezDokGen(sPDF, LTempDir, "Wezwanie_" & PoleTekst(Rw0, "Symbol"), Zalaczniki)
                 If Zalaczniki Is Nothing Then Throw New Exception("Błąd generowania pliku PDF wezwania do zapłaty")
             End If
-            ' Files added by hand to the rows (J19), each once.
+            ' Files added by hand to the rows, each once.
             For Each Rw As DataRow In Dokumenty
                 For Each Plik As String In PoleTekst(Rw, "eml_Pliki").Split(Chr(253))
                     If Plik.Trim.Length = 0 OrElse Zalaczniki.Contains(Plik.Trim) Then Continue For
@@ -190,7 +190,7 @@ Partial Public Class Form1
         Return Rw(Kolumna).ToString
     End Function
 
-    ''' <summary>The payer's individual description (J18); the same for every row of the payer.</summary>
+    ''' <summary>The payer's individual description; the same for every row of the payer.</summary>
     Private Shared Function OpisIndywidualny(Dokumenty As DataRow()) As String
         For Each Rw As DataRow In Dokumenty
             If PoleTekst(Rw, "eml_Opis").Trim.Length > 0 Then Return PoleTekst(Rw, "eml_Opis")

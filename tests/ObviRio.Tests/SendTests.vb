@@ -317,10 +317,10 @@ Public Class SendTests
         File.WriteAllText(Plik, "cennik")
         For Each Rw As DataRow In DTDok.Rows
             Select Case CInt(Rw("dok_id"))
-                Case 631, 632 ' description of the payer (J18), a file on one row (J19)
+                Case 631, 632 ' description of the payer, a file on one row
                     Rw("eml_Opis") = "<p>Opis indywidualny dla KH531</p>" : Rw("eml_OpisJest") = True
                     If CInt(Rw("dok_id")) = 631 Then Rw("eml_Pliki") = Plik : Rw("eml_PlikiJest") = True
-                Case 633 ' another template (J17)
+                Case 633 ' another template
                     Rw("eml_WzorzecId") = Inny : Rw("eml_WzorzecNazwa") = "Inny szablon"
             End Select
         Next
@@ -421,7 +421,7 @@ Public Class SendTests
             CType(Pole("tx_F8"), TextBox).Text = "KH561"
             Wywolaj("bt_F8_OK_Click", Nothing, EventArgs.Empty)
             Assert.Equal(1, Log.DefaultView.Count)
-            ' J29: the description stored with the row
+            ' the description stored with the row
             Dim Siatka As DataGridView = Pole("dgv_log")
             Dim Wiersz As DataGridViewRow = Siatka.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("eml_dokNrPelny").Value) = "DOK 661")
             Assert.Equal("<p>Opis zapisany w logu</p>", CStr(Wywolaj("PobierzOpisEmail", Wiersz)))
