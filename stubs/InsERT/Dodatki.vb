@@ -1,6 +1,6 @@
 ' Stand-in for InsERT.Dodatki of Sfera (the host's automation), which the operator login uses to
 ' check a typed password against pd_Uzytkownik.uz_Haslo (GT_Login.vb SprawdzHasloGTNX).
-' Contract shared with GT_DekodujHaslo (002_ObviRio/src) and the database stand-in
+' Contract shared with GT_DekodujHaslo (ObviRio) and the database stand-in
 ' (stubs/SubiektDb stores "demo" as 004F005900200031): the stored form of a password is, for each
 ' UTF-16 code unit c at position i (from 0), c Xor ((&H2B + 17 * i) And &HFF) as four upper-case
 ' hex digits; "" stays "".

@@ -1,5 +1,5 @@
 -- Stand-in database schema for tries and tests: a subset of the Subiekt GT host database,
--- written from the program's own SQL (002_ObviRio/src), not from the host product.
+-- written from the program's own SQL (ObviRio), not from the host product.
 -- Plain PostgreSQL 15. Apply to an empty database AFTER ../TdsServer/mssql_support.sql
 -- (citext, the mssql_bit and mssql_money domains, mssql_extended_properties). create_db.sh
 -- does both.

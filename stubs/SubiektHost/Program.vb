@@ -4,7 +4,7 @@
 ' OBVIRIO_SQLPASS, OBVIRIO_SQLDB, OBVIRIO_MAGAZYN, OBVIRIO_GTUSERID, OBVIRIO_GTUSER and
 ' OBVIRIO_GTHASLO (the operator password as pd_Uzytkownik.uz_Haslo stores it). Without COM
 ' registration the add-in is loaded from OBVIRIO_COM_DLL, by default the add-in's build folder
-' (001_ObviRioCOM/src/bin/<configuration>/net48), where ObviRio.exe and its libraries sit beside it.
+' (ObviRio_COM/bin/<configuration>/net48), where ObviRio.exe and its libraries sit beside it.
 ' Like the host, it stays open until the program that the add-in started has ended.
 Imports ZestManLib
 
@@ -38,7 +38,7 @@ Module Program
             Dim bin As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c)
             Dim konfiguracja As String = IO.Path.GetFileName(IO.Path.GetDirectoryName(bin))
             Dim dll As String = If(Environment.GetEnvironmentVariable("OBVIRIO_COM_DLL"),
-                IO.Path.Combine(bin, "..", "..", "..", "..", "..", "001_ObviRioCOM", "src", "bin", konfiguracja, "net48", "ObviRio_COM.dll"))
+                IO.Path.Combine(bin, "..", "..", "..", "..", "..", "ObviRio_COM", "bin", konfiguracja, "net48", "ObviRio_COM.dll"))
             t = Reflection.Assembly.LoadFrom(IO.Path.GetFullPath(dll)).GetType(ProgId, True)
         End If
         Dim zest As IZestawienieWlasne = CType(Activator.CreateInstance(t), IZestawienieWlasne)
