@@ -257,7 +257,13 @@ Partial Public Class Form1
                     End If
                     LogFL.ZapiszLog("Wystąpił błąd podczas wysyłki " & InfoBlad & ". Opis błędu: " & LOpisBledu, True)
                 End If
-
+            Catch ex As Exception
+                If Not CzyAutomat Then
+                    blad("Wystąpił nieprzewidziany bład podczas wysyłki emaili: " & ex.Message, Nothing, Nothing, Nothing)
+                End If
+                LogFL.ZapiszLog("Wystąpił nieprzewidziany bład podczas wysyłki emaili: " & ex.Message, True)
+                bWysylkaWystapilyBledy = True
+            Finally
                 'Połączenie do SQLa dla automatu
                 If konf.VInt9 > 0 Then
                     Try
@@ -267,21 +273,6 @@ Partial Public Class Form1
                     Catch ex As Exception
                     End Try
                 End If
-            Catch ex As Exception
-                If Not CzyAutomat Then
-                    blad("Wystąpił nieprzewidziany bład podczas wysyłki emaili: " & ex.Message, Nothing, Nothing, Nothing)
-                End If
-                LogFL.ZapiszLog("Wystąpił nieprzewidziany bład podczas wysyłki emaili: " & ex.Message, True)
-                bWysylkaWystapilyBledy = True
-                If konf.VInt9 > 0 AndAlso LSQLConn IsNot Nothing Then
-                    Try
-                        LSQLConn.Close()
-                        LSQLConn.Dispose()
-                        SqlClient.SqlConnection.ClearAllPools()
-                    Catch ex2 As Exception
-                    End Try
-                End If
-            Finally
                 Interlocked.Decrement(IloscWatkowEmail)
             End Try
 
