@@ -73,47 +73,43 @@ Partial Public Class Form1
 
             Dim LDTFlagi As New DataTable
 
-            Try
-                ' An id of zero or less leaves every field at -1.
-                If (IdFlagaFS > 0) Then
-                    ' Loads every flag sharing the flg_Numer of the given flag id, limited to the
-                    ' document groups handled below. TylkoKSeF narrows this to groups 4 and 5, as
-                    ' FlagiDoUzupelnienia does.
-                    If sql_Select(SqlConn, True, LDTFlagi, "SELECT flg_id, flg_Numer, flg_IdGrupy, flg_Text FROM dbo.fl__Flagi F " &
-                                                "WHERE F.flg_numer IN (" &
-                                                        "SELECT flg_Numer " &
-                                                        "FROM dbo.fl__Flagi " &
-                                                        "WHERE flg_id=" & IdFlagaFS.ToString & ")" &
-                                                            " AND F.flg_IdGrupy IN " & If(TylkoKSeF, "(4,5)", "(4,5,6,12,16)"), Nothing, Nothing, 1500, Nothing) Then
+            ' An id of zero or less leaves every field at -1.
+            If (IdFlagaFS > 0) Then
+                ' Loads every flag sharing the flg_Numer of the given flag id, limited to the
+                ' document groups handled below. TylkoKSeF narrows this to groups 4 and 5, as
+                ' FlagiDoUzupelnienia does.
+                If sql_Select(SqlConn, True, LDTFlagi, "SELECT flg_id, flg_Numer, flg_IdGrupy, flg_Text FROM dbo.fl__Flagi F " &
+                                            "WHERE F.flg_numer IN (" &
+                                                    "SELECT flg_Numer " &
+                                                    "FROM dbo.fl__Flagi " &
+                                                    "WHERE flg_id=" & IdFlagaFS.ToString & ")" &
+                                                        " AND F.flg_IdGrupy IN " & If(TylkoKSeF, "(4,5)", "(4,5,6,12,16)"), Nothing, Nothing, 1500, Nothing) Then
 
-                        For Each DRFlagi As DataRow In LDTFlagi.Rows
-                            Select Case DRFlagi("flg_IdGrupy")
-                                Case 4   'Faktura sprzedaży
-                                    ' The sales invoice id comes from the argument, not the row.
-                                    ' FlagaNumer is set only here, so it stays -1 when no group 4
-                                    ' row comes back.
-                                    FlagaFSId = IdFlagaFS
-                                    FlagaNumer = DRFlagi("flg_Numer")
-                                    FlagaFSNazwa = DRFlagi("flg_Text").ToString
-                                Case 5   'Korekta faktury sprzedaży
-                                    FlagaKFSId = DRFlagi("flg_id")
-                                    FlagaKFSNazwa = DRFlagi("flg_Text").ToString
-                                Case 6   'Paragon, rachunek
-                                    FlagaPAiId = DRFlagi("flg_id")
-                                    FlagaPAiNazwa = DRFlagi("flg_Text").ToString
-                                Case 12 'Wezwanie
-                                    FlagaWZId = DRFlagi("flg_id")
-                                    FlagaWZNazwa = DRFlagi("flg_Text").ToString
-                                Case 16 'KM
-                                    FlagaKMId = DRFlagi("flg_id")
-                                    FlagaKMNazwa = DRFlagi("flg_Text").ToString
-                            End Select
-                        Next
-                    End If
+                    For Each DRFlagi As DataRow In LDTFlagi.Rows
+                        Select Case DRFlagi("flg_IdGrupy")
+                            Case 4   'Faktura sprzedaży
+                                ' The sales invoice id comes from the argument, not the row.
+                                ' FlagaNumer is set only here, so it stays -1 when no group 4
+                                ' row comes back.
+                                FlagaFSId = IdFlagaFS
+                                FlagaNumer = DRFlagi("flg_Numer")
+                                FlagaFSNazwa = DRFlagi("flg_Text").ToString
+                            Case 5   'Korekta faktury sprzedaży
+                                FlagaKFSId = DRFlagi("flg_id")
+                                FlagaKFSNazwa = DRFlagi("flg_Text").ToString
+                            Case 6   'Paragon, rachunek
+                                FlagaPAiId = DRFlagi("flg_id")
+                                FlagaPAiNazwa = DRFlagi("flg_Text").ToString
+                            Case 12 'Wezwanie
+                                FlagaWZId = DRFlagi("flg_id")
+                                FlagaWZNazwa = DRFlagi("flg_Text").ToString
+                            Case 16 'KM
+                                FlagaKMId = DRFlagi("flg_id")
+                                FlagaKMNazwa = DRFlagi("flg_Text").ToString
+                        End Select
+                    Next
                 End If
-            Catch ex As Exception
-                Throw
-            End Try
+            End If
 
         End Sub
 
