@@ -344,28 +344,9 @@ Partial Public Class Form1
     ''' </summary>
     Private Function PobierzOpisEmail(dv As DataGridViewRow) As String
         Dim Opis As String = ""
-        Dim buffer As Byte() = New Byte(4096) {}
-
-        Dim zpms As System.IO.Compression.DeflateStream
-        Dim ms As MemoryStream
         If dv.Cells("eml_OpisJest").Value AndAlso Not IsDBNull(dv.Cells("eml_Opis").Value) Then
-            Try
-                ms = New MemoryStream(CType(dv.Cells("eml_Opis").Value, Byte()))
-                zpms = New System.IO.Compression.DeflateStream(ms, CompressionMode.Decompress, True)
-                Dim readCount As Integer
-                Dim wynik As New MemoryStream
-                readCount = zpms.Read(buffer, 0, buffer.Length)
-                Do While readCount <> 0
-                    wynik.Write(buffer, 0, readCount)
-                    readCount = zpms.Read(buffer, 0, buffer.Length)
-                Loop
-                Opis = System.Text.Encoding.UTF8.GetString(wynik.ToArray)
-                wynik.Close()
-                zpms.Close()
-                ms.Close()
-            Catch ex As Exception
-                Opis = ""
-            End Try
+            ' The same raw Deflate and UTF-8 as the communication log's descriptions.
+            Opis = GTLogDB.DeCompressOpisInfo(TryCast(dv.Cells("eml_Opis").Value, Byte()))
         End If
         Return Opis
     End Function
