@@ -261,7 +261,7 @@ Public Class GT_TwList
     Public Shared Sub ObsluzKlawiszKeyDown(ByRef e As KeyEventArgs, ByRef SzukajTekst As String)
         If ((e.KeyCode >= Keys.A And e.KeyCode <= Keys.Z) Or (e.KeyCode >= Keys.D0 And e.KeyCode <= Keys.D9) _
         Or (e.KeyCode = Keys.Space) Or (e.KeyCode = Keys.Back) Or (e.KeyCode >= Keys.OemSemicolon And e.KeyCode <= Keys.Oemtilde) _
-        Or e.KeyCode = Keys.ShiftKey Or e.KeyCode = Keys.Alt Or e.KeyCode = Keys.Menu) OrElse (e.KeyCode >= Keys.OemOpenBrackets AndAlso e.KeyCode <= Keys.Oem7) Then
+        Or e.KeyCode = Keys.ShiftKey Or e.KeyCode = Keys.Menu) OrElse (e.KeyCode >= Keys.OemOpenBrackets AndAlso e.KeyCode <= Keys.Oem7) Then
 
             'czyszczenie na Backspace
             Select Case e.KeyCode
@@ -324,7 +324,7 @@ Public Class GT_TwList
                         SzukajTekst &= "X"
                     End If
                 Case Keys.ShiftKey
-                Case Keys.Alt, Keys.Menu
+                Case Keys.Menu
                 Case Else
                     SzukajTekst &= GetAsciiCharacter(e.KeyCode).ToString.ToUpper
             End Select
