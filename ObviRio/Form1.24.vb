@@ -83,7 +83,8 @@ Partial Public Class Form1
             Dim RwPodmiot As DataRow = DanePodmiotu(Wszystko.Contains("{Podmiot"))
             If RwPodmiot Is Nothing Then Return "Błąd odczytu danych podmiotu"
             Dim RwFirma As DataRow = Nothing
-            If Wszystko.Contains("{Firma") Then
+            ' The test mail's sample rows have no payer on a database without contractors; the Firma tags then stay.
+            If Wszystko.Contains("{Firma") AndAlso Not IsDBNull(Rw0("PlatnikId")) Then
                 RwFirma = DaneFirmy(CInt(Rw0("PlatnikId")))
                 If RwFirma Is Nothing Then Return "Błąd odczytu danych kontrahenta. Firma: " & KhNazwa
             End If
