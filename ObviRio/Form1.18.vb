@@ -132,10 +132,10 @@ Partial Public Class Form1
             For q = 0 To wiersze.Length - 1
                 Try
                     DRwysylka = wiersze(q)
+                    TytulNumer = DRwysylka("Dokum").ToString
                     iDokId = CInt(DRwysylka("dok_id"))
                     iDokStatus = CInt(DRwysylka("KSeFStatus"))
                     iPlatnikId = CInt(DRwysylka("PlatnikId"))
-                    TytulNumer = DRwysylka("Dokum").ToString
                     logWysylki = New cWysylkaKSeFLog() With {.iDokId = iDokId, .iPlatnikId = iPlatnikId, .sDokNr = TytulNumer, .sPlatnikNazwa = If(IsDBNull(DRwysylka("Nazwa")), "", DRwysylka("Nazwa").ToString.Trim)}
                     ' Label updates in the loop depend on pSynchAutomat, while the progress bar
                     ' depends on the CzyAutomat parameter.
@@ -352,6 +352,7 @@ Partial Public Class Form1
                     If Not CzyAutomat Then blad("Wystąpił błąd podczas wysyłki KSeF. Możliwy problem z dokumentem: " & TytulNumer & " Opis błędu: " & Environment.NewLine & RaportWysylki, Nothing, Nothing, Nothing)
                     bWysylkaWystapilyBledy = True
                     LogFL.ZapiszLog(RaportWysylki, True)
+                    RaportWysylkiWszystkie &= RaportWysylki & NewLine(1)
                 End Try
             Next q
 

@@ -97,6 +97,9 @@ Public Class KSeFTests
         Dim Maildir As String = Path.Combine(If(Environment.GetEnvironmentVariable("OBVIRIO_MAILDIR"), "/tmp/obvirio_maildir"), "new")
         Dim Przed As Integer = If(Directory.Exists(Maildir), Directory.GetFiles(Maildir).Length, 0)
         Dim BezNip As Integer = Faktura(7, Nothing, 1)
+        ' an invoice without a payer fails in the send loop itself: its error reaches the report too
+        Dim BezPlatnika As Integer = Faktura(1, "5213017228", 1)
+        Sql("UPDATE dbo.dok__Dokument SET dok_PlatnikId=NULL WHERE dok_Id=@P1", BezPlatnika)
         Dim Dobra As Integer = Faktura(7, "5213017228", 1)
         Assert.True(CBool(Wywolaj(fm, "DodajKSeFAutomatem", Date.Now)))
 
@@ -114,6 +117,7 @@ Public Class KSeFTests
         Assert.Equal(Przed + 1, Nowe.Length)
         Dim Mail As String = File.ReadAllText(Nowe.Last)
         Assert.Contains("To: admin@example.com", Mail)
+        Assert.Contains("problem z dokumentem: FS " & BezPlatnika.ToString & "/2026", Mail)
     End Sub
 
     ''' <summary>A re-sent rejected invoice still lacking positions is rejected by KSeF again: the send error comes from dok_BladKSeF.</summary>
