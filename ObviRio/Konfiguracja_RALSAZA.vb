@@ -511,8 +511,8 @@ Public Class Konfiguracja_RALSAZA
                 Case 2
                     Dim licznik As Integer = 0
                     retBool = sql_Select_Value(pMyConn, True, licznik, "SELECT COUNT (*) as il FROM dbo.ralsaza_konfiguracja", "il", "", sqlT, 1500, Nothing)
-                    ' An empty table is not rebuilt, and True is returned without any change.
-                    If retBool = True AndAlso licznik > 0 Then
+                    ' An empty table is rebuilt too, so that it gains the new columns.
+                    If retBool = True Then
 
                         ' The primary key is dropped first because the new table created by
                         ' init_KonfigTable reuses the constraint name PK___gkonf_id. The old table
@@ -574,7 +574,7 @@ Public Class Konfiguracja_RALSAZA
         Dim startDt As New DataTable
         Dim vdt As New Data.DataTable
 
-        ' If this query fails, the table is treated as missing and init_KonfigTable creates it.
+        ' If this query fails, init_KonfigTable creates the table, but only when it is missing.
         If sql_Select(pMyConn, True, startDt, "SELECT *, konf_bool9 as tmp1 FROM dbo.ralsaza_konfiguracja WHERE konf_prgId=" & IdProgram.ToString & " AND konf_konfId=" & IdParam.ToString, Nothing, sqlTrans, 1500, Nothing) = True Then 'jest tabelka
 
 
@@ -628,7 +628,10 @@ Public Class Konfiguracja_RALSAZA
             End If
 
         Else
-            If init_KonfigTable(pMyConn, sqlTrans) = True Then
+            ' A select that failed on an existing table (a timeout, a lock, a lost connection)
+            ' leaves it and its rows in place.
+            Dim Tabel As Integer = -1
+            If sql_Select_Value(pMyConn, True, Tabel, "SELECT COUNT(*) AS il FROM sysobjects WHERE id = object_id('[dbo].[ralsaza_konfiguracja]') AND xtype = 'U'", "il", Nothing, sqlTrans, 1500, Nothing) AndAlso Tabel = 0 AndAlso init_KonfigTable(pMyConn, sqlTrans) = True Then
                 PMyConnection = pMyConn
                 Pinitialized = True
                 PrgId = IdProgram

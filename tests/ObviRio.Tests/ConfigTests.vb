@@ -143,6 +143,24 @@ Public Class ConfigTests
         Assert.Equal("Nazwa", dgvFS.Columns("htm_Nazwa").HeaderText)
         Assert.False(dgvFS.Columns("htm_Dane").Visible)
         fm.Close()
+
+        ' An empty table of the old format (without the nvarchar(max) slots) is rebuilt at start,
+        ' so that a save finds its columns. The table of the tests waits aside meanwhile.
+        Dim Wykonaj = Sub(Polecenie As String) Assert.True(Wspolne_RALSAZA.sql_Exec(Form1.Myconn.SqlConn, True, Polecenie))
+        Wykonaj("ALTER TABLE dbo.ralsaza_konfiguracja DROP CONSTRAINT PK___gkonf_id; EXEC sp_rename 'dbo.ralsaza_konfiguracja', 'ralsaza_konfiguracja_testy'")
+        Dim Teksty As New List(Of String)
+        Dim tm = Odpowiadaj("OK", Teksty)
+        Try
+            Assert.True(CBool(Pole(New Konfiguracja_RALSAZA(Form1.Myconn.SqlConn, 1, 42, Nothing), "Pinitialized")))
+            Wykonaj("ALTER TABLE dbo.ralsaza_konfiguracja DROP COLUMN konf_strSL11, konf_strSL12")
+            Dim Stara As New Konfiguracja_RALSAZA(Form1.Myconn.SqlConn, 1, 42, Nothing) With {.VStr2 = "łódź@example.com"}
+            Assert.True(Stara.WriteConfig())
+            Assert.Equal("łódź@example.com", New Konfiguracja_RALSAZA(Form1.Myconn.SqlConn, 1, 42, Nothing).VStr2)
+            Assert.Empty(Teksty)
+        Finally
+            tm.Stop()
+            Wykonaj("DROP TABLE dbo.ralsaza_konfiguracja; EXEC sp_rename 'dbo.ralsaza_konfiguracja_testy', 'ralsaza_konfiguracja'; ALTER TABLE dbo.ralsaza_konfiguracja ADD CONSTRAINT PK___gkonf_id PRIMARY KEY (konf_id)")
+        End Try
     End Sub
 
     <Fact, Trait("Baza", "Tak")>
