@@ -7,7 +7,7 @@ Imports System.Security.Principal
 ''' Database choice and SQL login. Keeps the user's servers and databases in an XML file in the
 ''' program's configuration folder, offers the databases of a server, reads the company name and
 ''' the GT version of the chosen database, and takes the connection handed over by the Subiekt
-''' add-in (a hex parameter ending in TzG3) without showing the window.
+''' add-in (a hex parameter ending in TzG3, on standard input) without showing the window.
 ''' </summary>
 Partial Public Class fm_konfiguracja_bazy
 
@@ -58,8 +58,9 @@ Partial Public Class fm_konfiguracja_bazy
     Private pDaneOdczytane As Boolean
 
     ''' <summary>
-    ''' Prepares the choice. With the add-in's parameter (ParametrCOM, or a command-line argument
-    ''' ending in TzG3 when ParametrCOM is empty) the connection is taken from it and fmResult is
+    ''' Prepares the choice. With the add-in's parameter (ParametrCOM; when it is empty, a
+    ''' command-line argument ending in TzG3, or the line on standard input when that argument is
+    ''' TzG3 alone, as the add-in starts the program) the connection is taken from it and fmResult is
     ''' True at once. At login without /Z (Zapisz other than LogowanieDoBazyNawetJakJestJedna) the
     ''' database chosen last, or the only one on the list, is used without the window when it
     ''' answers; SQLWybranaBaza then names it. Otherwise SQLWybranaBaza stays empty and the caller
@@ -79,6 +80,7 @@ Partial Public Class fm_konfiguracja_bazy
                 If a.EndsWith(KoniecParametruCOM, StringComparison.Ordinal) Then ParametrCOM = a
                 If PlikXML = "" AndAlso a.EndsWith(".xml", StringComparison.OrdinalIgnoreCase) AndAlso File.Exists(a) Then PlikXML = Path.GetFullPath(a)
             Next
+            If ParametrCOM = KoniecParametruCOM AndAlso Rodzaj = RodzajUzyciaEnum.Logowanie Then ParametrCOM = Console.In.ReadLine()
         End If
         If Rodzaj = RodzajUzyciaEnum.Logowanie AndAlso Not String.IsNullOrEmpty(ParametrCOM) Then
             If Not DekodujParametrCOM(ParametrCOM) Then

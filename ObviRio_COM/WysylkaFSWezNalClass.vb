@@ -84,7 +84,7 @@ Public Class WysylkaFSWezNalClass
                 Parametr = Parametr & parametrysplitX(i) & Chr(&HFE)
             Next
 
-            ' The joined text is encoded so that it can be passed as one command-line parameter.
+            ' The joined text is encoded so that it can be passed as one line.
             Parametr = Str2Hex(Parametr, 2)
 
             plik = GT_COM.DllFileName(NazwaAssmebly & "." & NazwaClass)
@@ -94,8 +94,12 @@ Public Class WysylkaFSWezNalClass
             plik = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(plik), Nazwapliku)
 
             If File.Exists(plik) Then
-                ' The quotes keep the encoded text and its suffix together as a single argument.
-                Process.Start(plik, Chr(34) & Parametr & "TzG3" & Chr(34))
+                ' The parameter holds the passwords, so it goes to the program's standard input, which
+                ' other processes cannot read; the command line carries only its suffix.
+                Using Proces As Process = Process.Start(New ProcessStartInfo(plik, "TzG3") With {.UseShellExecute = False, .RedirectStandardInput = True})
+                    Proces.StandardInput.WriteLine(Parametr & "TzG3")
+                    Proces.StandardInput.Close()
+                End Using
             Else
                 blad("Brak pliku z programem głównym", Nothing, Nothing, Nothing)
             End If
