@@ -37,13 +37,18 @@ Public Class ConfigTests
 
     ''' <summary>
     ''' Drives a dialog that a job shows modally: once an open form of type T has been seen shown
-    ''' on two ticks of a timer (its Load is over), Akcja runs on it inside the dialog's loop.
+    ''' on two ticks of a timer inside a modal loop, Akcja runs on it there. Load, showing and
+    ''' activating the dialog let the timer tick too (DoEvents, a progress window), before the
+    ''' dialog's loop has started.
     ''' </summary>
     Friend Shared Sub GdyOtwarty(Of T As Form)(Akcja As Action(Of T))
         Dim Widziany As Integer = 0
         Dim tm As New Timer With {.Interval = 150}
         AddHandler tm.Tick, Sub()
                                 Dim f As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal)
+                                Dim Stos As List(Of String) = New Diagnostics.StackTrace().GetFrames().Select(Function(r) r.GetMethod().Name).ToList
+                                Dim Petla As Integer = Stos.IndexOf("RunLoop")
+                                If Petla < 1 OrElse Stos(Petla - 1) <> "GetMessage" Then f = Nothing
                                 Widziany = If(f Is Nothing, 0, Widziany + 1)
                                 If Widziany < 2 Then Return
                                 tm.Stop() : tm.Dispose()

@@ -104,6 +104,8 @@ Public Class KSeFTests
         Assert.True(CBool(Wywolaj(fm, "DodajKSeFAutomatem", Date.Now)))
 
         Assert.True(CBool(Wywolaj(fm, "WysylkaKSeF", True)))
+        ' The lists of the other jobs take every invoice with a payer.
+        Sql("DELETE FROM dbo.dok__Dokument WHERE dok_Id=@P1", BezPlatnika)
 
         Assert.True(Form1.bWysylkaWystapilyBledy)
         Dim R = Wiersz(BezNip)
