@@ -104,7 +104,7 @@ Public Class KSeFTests
         Assert.True(CBool(Wywolaj(fm, "DodajKSeFAutomatem", Date.Now)))
 
         Assert.True(CBool(Wywolaj(fm, "WysylkaKSeF", True)))
-        ' The lists of the other jobs take every invoice with a payer.
+        ' The document lists of the other jobs expect a payer on every invoice.
         Sql("DELETE FROM dbo.dok__Dokument WHERE dok_Id=@P1", BezPlatnika)
 
         Assert.True(Form1.bWysylkaWystapilyBledy)
